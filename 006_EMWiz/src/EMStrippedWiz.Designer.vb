@@ -1,0 +1,166 @@
+Partial Class EMStrippedWiz
+    Inherits System.Windows.Forms.Form
+
+    'Form overrides dispose to clean up the component list.
+    Protected Overloads Overrides Sub Dispose(ByVal disposing As Boolean)
+        If disposing Then
+            If Not (components Is Nothing) Then
+                components.Dispose()
+            End If
+        End If
+        MyBase.Dispose(disposing)
+    End Sub
+
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+
+    Friend WithEvents btnClose As System.Windows.Forms.Button
+    Friend WithEvents LogIn As System.Windows.Forms.Button
+    Friend WithEvents classList As System.Windows.Forms.ListBox
+    Friend WithEvents Server As System.Windows.Forms.TextBox
+    Friend WithEvents TextPass As System.Windows.Forms.TextBox
+    Friend WithEvents TextUName As System.Windows.Forms.TextBox
+    Friend WithEvents URL As System.Windows.Forms.Label
+    Friend WithEvents SelectClass As System.Windows.Forms.Label
+    Friend WithEvents Import As System.Windows.Forms.Button
+    Friend WithEvents Password As System.Windows.Forms.Label
+    Friend WithEvents UsName As System.Windows.Forms.Label
+
+    'NOTE: The following procedure is required by the Windows Form Designer
+    'It can be modified using the Windows Form Designer.  
+    'Do not modify it using the code editor.
+    <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
+        Me.btnClose = New System.Windows.Forms.Button
+        Me.LogIn = New System.Windows.Forms.Button
+        Me.classList = New System.Windows.Forms.ListBox
+        Me.Server = New System.Windows.Forms.TextBox
+        Me.TextPass = New System.Windows.Forms.TextBox
+        Me.TextUName = New System.Windows.Forms.TextBox
+        Me.URL = New System.Windows.Forms.Label
+        Me.SelectClass = New System.Windows.Forms.Label
+        Me.Import = New System.Windows.Forms.Button
+        Me.Password = New System.Windows.Forms.Label
+        Me.UsName = New System.Windows.Forms.Label
+        Me.SuspendLayout()
+        '
+        'btnClose
+        '
+        Me.btnClose.FlatStyle = System.Windows.Forms.FlatStyle.System
+        Me.btnClose.Location = New System.Drawing.Point(323, 105)
+        Me.btnClose.Name = "btnClose"
+        Me.btnClose.Size = New System.Drawing.Size(72, 24)
+        Me.btnClose.TabIndex = 29
+        Me.btnClose.Text = "Close"
+        '
+        'LogIn
+        '
+        Me.LogIn.FlatStyle = System.Windows.Forms.FlatStyle.System
+        Me.LogIn.Location = New System.Drawing.Point(51, 105)
+        Me.LogIn.Name = "LogIn"
+        Me.LogIn.Size = New System.Drawing.Size(72, 24)
+        Me.LogIn.TabIndex = 23
+        Me.LogIn.Text = "Log In"
+        '
+        'classList
+        '
+        Me.classList.Location = New System.Drawing.Point(219, 28)
+        Me.classList.Name = "classList"
+        Me.classList.Size = New System.Drawing.Size(208, 69)
+        Me.classList.TabIndex = 28
+        '
+        'Server
+        '
+        Me.Server.Location = New System.Drawing.Point(67, 9)
+        Me.Server.Name = "Server"
+        Me.Server.Size = New System.Drawing.Size(136, 20)
+        Me.Server.TabIndex = 19
+        Me.Server.Text = ""
+        '
+        'TextPass
+        '
+        Me.TextPass.Location = New System.Drawing.Point(67, 75)
+        Me.TextPass.Name = "TextPass"
+        Me.TextPass.PasswordChar = Global.Microsoft.VisualBasic.ChrW(42)
+        Me.TextPass.Size = New System.Drawing.Size(136, 20)
+        Me.TextPass.TabIndex = 22
+        Me.TextPass.Text = ""
+        '
+        'TextUName
+        '
+        Me.TextUName.Location = New System.Drawing.Point(67, 43)
+        Me.TextUName.Name = "TextUName"
+        Me.TextUName.Size = New System.Drawing.Size(136, 20)
+        Me.TextUName.TabIndex = 21
+        Me.TextUName.Text = ""
+        '
+        'URL
+        '
+        Me.URL.Location = New System.Drawing.Point(3, 9)
+        Me.URL.Name = "URL"
+        Me.URL.Size = New System.Drawing.Size(72, 16)
+        Me.URL.TabIndex = 25
+        Me.URL.Text = "Server:"
+        Me.URL.TextAlign = System.Drawing.ContentAlignment.MiddleLeft
+        '
+        'SelectClass
+        '
+        Me.SelectClass.Location = New System.Drawing.Point(211, 4)
+        Me.SelectClass.Name = "SelectClass"
+        Me.SelectClass.Size = New System.Drawing.Size(216, 16)
+        Me.SelectClass.TabIndex = 27
+        Me.SelectClass.Text = "Please Select a Class from the List:"
+        Me.SelectClass.TextAlign = System.Drawing.ContentAlignment.MiddleCenter
+        '
+        'Import
+        '
+        Me.Import.Enabled = False
+        Me.Import.FlatStyle = System.Windows.Forms.FlatStyle.System
+        Me.Import.Location = New System.Drawing.Point(243, 105)
+        Me.Import.Name = "Import"
+        Me.Import.Size = New System.Drawing.Size(72, 24)
+        Me.Import.TabIndex = 24
+        Me.Import.Text = "Import"
+        '
+        'Password
+        '
+        Me.Password.Location = New System.Drawing.Point(3, 77)
+        Me.Password.Name = "Password"
+        Me.Password.Size = New System.Drawing.Size(72, 16)
+        Me.Password.TabIndex = 30
+        Me.Password.Text = "Password:"
+        Me.Password.TextAlign = System.Drawing.ContentAlignment.MiddleLeft
+        '
+        'UsName
+        '
+        Me.UsName.Location = New System.Drawing.Point(3, 45)
+        Me.UsName.Name = "UsName"
+        Me.UsName.Size = New System.Drawing.Size(72, 16)
+        Me.UsName.TabIndex = 31
+        Me.UsName.Text = "User Name:"
+        Me.UsName.TextAlign = System.Drawing.ContentAlignment.MiddleLeft
+        '
+        'EMStrippedWiz
+        '
+        Me.AutoScaleBaseSize = New System.Drawing.Size(5, 13)
+        Me.ClientSize = New System.Drawing.Size(433, 133)
+        Me.Controls.Add(Me.btnClose)
+        Me.Controls.Add(Me.LogIn)
+        Me.Controls.Add(Me.classList)
+        Me.Controls.Add(Me.Server)
+        Me.Controls.Add(Me.TextPass)
+        Me.Controls.Add(Me.TextUName)
+        Me.Controls.Add(Me.URL)
+        Me.Controls.Add(Me.SelectClass)
+        Me.Controls.Add(Me.Import)
+        Me.Controls.Add(Me.Password)
+        Me.Controls.Add(Me.UsName)
+        Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
+        Me.MaximizeBox = False
+        Me.MinimizeBox = False
+        Me.Name = "EMStrippedWiz"
+        Me.Text = "DraleZa Enterprise Manager Interface"
+        Me.ResumeLayout(False)
+
+    End Sub
+
+End Class

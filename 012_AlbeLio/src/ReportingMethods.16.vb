@@ -40,6 +40,7 @@ Partial Public Module ReportingMethods
         Dim NeedsReset As Boolean
         Dim NumAnswers() As Integer
         Dim CorrectAnswer As Boolean
+        Dim zerobased As Boolean
         Dim TotalNumRespondents As Integer
         Dim CurQuestStandCount As Integer
         Dim QuestionsNode As Xml.XmlElement

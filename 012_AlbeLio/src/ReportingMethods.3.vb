@@ -175,6 +175,7 @@ Public Module ReportingMethods
         Dim count As Integer 'Incrementor
         Dim PartCount As Integer 'Incrementor
         Dim LocIndex As Integer
+        Dim xp As Integer
         Dim XDoc As XmlDocument 'An instance of an Xml disk object in memory
         Dim XLSess As Excel.Application = New Excel.ApplicationClass 'gets a new excel application instance, in required by VB.
 

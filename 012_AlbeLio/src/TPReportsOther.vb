@@ -312,6 +312,8 @@ Public Module TPReportsOther
         FileInfo.lpszProgressTitle = DISPLAYTEXT("RecSnd") & " " & sPath & " " & DISPLAYTEXT("RecBin")
         Try
             SHFileOperation(FileInfo)
+        Catch eX As DllNotFoundException
+            FileIO.FileSystem.DeleteFile(sPath, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.SendToRecycleBin)
         Catch eX As System.Exception
             MsgBox(eX.Message)
         End Try

@@ -64,7 +64,7 @@ Partial Public Class frmMain
 
         'Exit if Not at least two sessions selected for merging
         If lvTempView.SelectedItems.Count < 2 Then
-            MessageBox.Show(CStr(DISPLAYTEXT.Item("BtnMrg2Fil")), CStr(DISPLAYTEXT.Item("Turning")), vbOKOnly, MessageBoxIcon.Information)
+            MessageBox.Show(CStr(DISPLAYTEXT.Item("BtnMrg2Fil")), CStr(DISPLAYTEXT.Item("Turning")), MessageBoxButtons.OK, MessageBoxIcon.Information)
             Exit Sub
         End If
 
@@ -111,7 +111,7 @@ Partial Public Class frmMain
 
         'Exit if Not at least one Session Selected for Exporting
         If lvTempView.SelectedItems.Count = 0 Then
-            MessageBox.Show(CStr(DISPLAYTEXT.Item("BtnExtSel2Cont")), CStr(DISPLAYTEXT.Item("TP-Reps")), vbOKOnly, MessageBoxIcon.Information)
+            MessageBox.Show(CStr(DISPLAYTEXT.Item("BtnExtSel2Cont")), CStr(DISPLAYTEXT.Item("TP-Reps")), MessageBoxButtons.OK, MessageBoxIcon.Information)
             Exit Sub
         End If
 

@@ -413,7 +413,7 @@ Partial Public Class frmMain
       ' Index 0 is the program path, so index 1 is the first argument. With no arguments, the
       ' exception is swallowed by the Catch below.
       If File.Exists(sCmdLine(1)) Then
-        sTrueName = sCmdLine(1).Substring(sCmdLine(1).LastIndexOf("\") + 1)
+        sTrueName = sCmdLine(1).Substring(sCmdLine(1).LastIndexOfAny("\/") + 1)
         sTempName = sCmdLine(1)
         Me.Text = DISPLAYTEXT("TmrCmdWiz")
         m_sCurSession = sTempName

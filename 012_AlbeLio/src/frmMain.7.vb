@@ -289,6 +289,7 @@ Partial Public Class frmMain
             Me.Text = "DraleZa - " & DISPLAYTEXT(Me.Name)
         End If
         optGenerateReports.Checked = True
+        lblStepChoice.Text = optGenerateReports.Text
         ' UBound above 0 means at least one other process with this name is running.
         Dim PreviousInstances As Integer = UBound(Process.GetProcessesByName(Process.GetCurrentProcess.ProcessName))
         If PreviousInstances > 0 Then
@@ -423,7 +424,7 @@ Partial Public Class frmMain
         sFiles = OpenFileDialog1.FileNames
         If UBound(sFiles) = 0 Then
             sFile = OpenFileDialog1.FileName
-            sFile = sFile.Substring(sFile.LastIndexOf("\") + 1)
+            sFile = sFile.Substring(sFile.LastIndexOfAny("\/") + 1)
             sLoadFile = CopySession(sFiles(0), sFile)
             ' CopySession returns Nothing when there was no name clash, so the original name is
             ' used.
@@ -434,7 +435,7 @@ Partial Public Class frmMain
         Else
             For i = 0 To UBound(sFiles)
                 sFile = sFiles(i)
-                sFile = sFile.Substring(sFile.LastIndexOf("\") + 1)
+                sFile = sFile.Substring(sFile.LastIndexOfAny("\/") + 1)
                 ' Only the last selected file's name is kept for selecting it in the list
                 ' afterwards.
                 If i = UBound(sFiles) Then
@@ -457,7 +458,7 @@ Partial Public Class frmMain
         For i = 0 To SessionView.Items.Count - 1
             ' sLoadFile may be a bare file name or a full path; taking the text after the last
             ' backslash matches either against the item text.
-            If SessionView.Items(i).Text = sLoadFile.Substring(sLoadFile.LastIndexOf("\") + 1) Then
+            If SessionView.Items(i).Text = sLoadFile.Substring(sLoadFile.LastIndexOfAny("\/") + 1) Then
                 SessionView.Items(i).Selected = True
                 lCurIndex = i
                 Exit For
@@ -523,7 +524,7 @@ Partial Public Class frmMain
                 ' A file name without a dot makes Substring throw, and the empty Catch skips that
                 ' file. The comparison is case-sensitive, so ".TPZ" is not listed.
                 If sFiles(i).Substring(sFiles(i).LastIndexOf(".")) = ".tpz" Then
-                    tViewItem = tListView.Items.Add((sFiles(i).Substring(sFiles(i).LastIndexOf("\") + 1)), 10)
+                    tViewItem = tListView.Items.Add((sFiles(i).Substring(sFiles(i).LastIndexOfAny("\/") + 1)), 10)
                     tViewItem.Name = tViewItem.Text
                     tViewItem.SubItems.Add(Convert.ToString(System.IO.File.GetCreationTime(sFiles(i))))
                 End If

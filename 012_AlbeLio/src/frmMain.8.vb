@@ -445,7 +445,7 @@ Partial Public Class frmMain
         ' Parts are not zero-padded and dots separate the time fields. For example, "Demo" at
         ' 9:05:07 gets the time part "9.5.7", so names do not sort by time as text. Month always
         ' comes before day, whatever the culture.
-        sDate = Month(Now) & "-" & Day(Now) & "-" & Year(Now)
+        sDate = Month(Now) & "-" & Now.Day & "-" & Year(Now)
         sTime = Hour(Now) & "." & Minute(Now) & "." & Second(Now)
         sTotal = CurName & " " & sDate & " " & sTime
 

@@ -117,14 +117,14 @@ Namespace Microsoft.Office.Interop.Excel
         ' Copies the sheet, with its cells and formats, before or after the sheet given (into that sheet's workbook).
         Public Sub Copy(Optional ByVal Before As Object = Nothing, Optional ByVal After As Object = Nothing)
             Dim target As Worksheet = CType(If(Before, After), Worksheet)
-            Dim book As Workbook = If(target Is Nothing, Book, target.Book)
+            Dim oBook As Workbook = If(target Is Nothing, Book, target.Book)
             Dim sName As String = Name
             Dim n As Integer = 2
-            Do While book.Sheets.List.Exists(Function(s) String.Compare(CType(s, Worksheet).Name, sName, True) = 0)
+            Do While oBook.Sheets.List.Exists(Function(s) String.Compare(CType(s, Worksheet).Name, sName, True) = 0)
                 sName = Name & " (" & n & ")"
                 n += 1
             Loop
-            Dim copy As New Worksheet(book, sName)
+            Dim copy As New Worksheet(oBook, sName)
             For Each k As Long In CellStore.Keys
                 copy.CellStore(k) = CopyCell(CellStore(k))
             Next
@@ -132,8 +132,8 @@ Namespace Microsoft.Office.Interop.Excel
                 copy.ColumnFormats(k) = New Dictionary(Of String, Object)(ColumnFormats(k))
             Next
             copy.Visible = Visible
-            book.Sheets.Insert(copy, Before, After)
-            book.ActiveSheet = copy
+            oBook.Sheets.Insert(copy, Before, After)
+            oBook.ActiveSheet = copy
         End Sub
 
         Friend Shared Function CopyCell(ByVal c As Cell) As Cell

@@ -134,16 +134,22 @@ Public Module Host
 
     ''' <summary>
     ''' Starts AlbeLio.exe under Mono as the README's start command does, with HOME in a new
-    ''' temporary folder, lets it run for the given time, ends it and returns that HOME.
+    ''' temporary folder, waits (30 s at most) until the path under that HOME that the job
+    ''' should make exists, ends the program and returns that HOME.
     ''' </summary>
-    Public Function RunProgram(ByVal ms As Integer, ParamArray args() As String) As String
+    Public Function RunProgram(ByVal sUntil As String, ParamArray args() As String) As String
         Dim sHome As String = Path.Combine(Path.GetTempPath(), "draleza-run-" & Guid.NewGuid().ToString("N"))
         Directory.CreateDirectory(sHome)
         Dim psi As New ProcessStartInfo("mono", """" & Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "AlbeLio.exe") & """ " & String.Join(" ", args.Select(Function(a) """" & a & """"))) With {.UseShellExecute = False}
         psi.EnvironmentVariables("HOME") = sHome
         psi.EnvironmentVariables("MONO_IOMAP") = "all"
         Using p As Process = Process.Start(psi)
-            If Not p.WaitForExit(ms) Then p.Kill()
+            Dim tEnd As Date = Now.AddSeconds(30)
+            Do Until File.Exists(Path.Combine(sHome, sUntil)) OrElse Directory.Exists(Path.Combine(sHome, sUntil)) OrElse Now > tEnd OrElse p.HasExited
+                Thread.Sleep(200)
+            Loop
+            Thread.Sleep(500)
+            If Not p.HasExited Then p.Kill()
         End Using
         Return sHome
     End Function

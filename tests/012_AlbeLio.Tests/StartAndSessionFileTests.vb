@@ -20,7 +20,7 @@ Public Class StartAndSessionFileTests
                  End Try
              End Sub)
         ' The program itself, started from its folder, unzips its default scheme.
-        Dim sHome As String = RunProgram(6000)
+        Dim sHome As String = RunProgram(Path.Combine(".config", "AlvaTra", "DraleZa", "Bundle"))
         Assert.True(File.Exists(Path.Combine(sHome, "DraleZa", "Export Schemes", "Default.tpx")))
         Assert.True(Directory.Exists(Path.Combine(sHome, ".config", "AlvaTra", "DraleZa", "Current Report")))
     End Sub
@@ -28,9 +28,9 @@ Public Class StartAndSessionFileTests
     <Fact>
     Public Sub CommandLine_SessionFileIsCopiedIntoSessions_AndXlUsesTheOtherFolders()
         Dim sSource As String = MakeSession(Path.Combine(Path.GetTempPath(), "draleza-cmd", "Given.tpz"))
-        Dim sHome As String = RunProgram(6000, sSource)
+        Dim sHome As String = RunProgram(Path.Combine("DraleZa", "Sessions", "Given.tpz"), sSource)
         Assert.True(File.Exists(Path.Combine(sHome, "DraleZa", "Sessions", "Given.tpz")))
-        sHome = RunProgram(6000, "/xl")
+        sHome = RunProgram(Path.Combine("Turning eXtended Learning", "Sessions"), "/xl")
         Assert.True(Directory.Exists(Path.Combine(sHome, "Turning eXtended Learning", "Sessions")))
         Assert.False(Directory.Exists(Path.Combine(sHome, "DraleZa")))
     End Sub

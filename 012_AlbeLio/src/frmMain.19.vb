@@ -25,11 +25,20 @@ Partial Public Class frmMain
     ''' m_tQnA), "" when there is none.
     ''' </summary>
     Private Function GetPartResponse(ByVal Loc As Integer, ByVal PartIdx As Integer, ByVal Ques As Integer) As String
-        Dim lUnit As Long = Val(m_tCurPartList.Location(Loc).Participant(PartIdx).UnitID)
-        If m_tResponses(Loc).PartResps Is Nothing OrElse lUnit > UBound(m_tResponses(Loc).PartResps) Then Return ""
-        Dim sParts() As String = Split(m_tResponses(Loc).PartResps(lUnit).Responses, ";")
+        If Not PartHasResponses(Loc, PartIdx) Then Return ""
+        Dim sParts() As String = Split(m_tResponses(Loc).PartResps(Val(m_tCurPartList.Location(Loc).Participant(PartIdx).UnitID)).Responses, ";")
         If Ques - 1 > UBound(sParts) OrElse sParts(Ques - 1) = "-" Then Return ""
         Return sParts(Ques - 1)
+    End Function
+
+    ''' <summary>
+    ''' Whether the participant has responses: only such participants get lines of their own in
+    ''' the export, so only they get response fields on question lines too.
+    ''' </summary>
+    Private Function PartHasResponses(ByVal Loc As Integer, ByVal PartIdx As Integer) As Boolean
+        Dim lUnit As Long = Val(m_tCurPartList.Location(Loc).Participant(PartIdx).UnitID)
+        If m_tResponses(Loc).PartResps Is Nothing OrElse lUnit > UBound(m_tResponses(Loc).PartResps) Then Return False
+        Return m_tResponses(Loc).PartResps(lUnit).Responses <> ""
     End Function
 
     ''' <summary>
@@ -58,7 +67,7 @@ Partial Public Class frmMain
                     ' A question line holds the responses of every participant to that question.
                     For l = 0 To UBound(m_tCurPartList.Location)
                         For p = 0 To UBound(m_tCurPartList.Location(l).Participant)
-                            sLine &= ExportField(GetPartResponse(l, p, Index + 1))
+                            If PartHasResponses(l, p) Then sLine &= ExportField(GetPartResponse(l, p, Index + 1))
                         Next
                     Next
                 Else
@@ -69,12 +78,12 @@ Partial Public Class frmMain
                         End If
                     Next
                 End If
-            Case "Sp"
-                sLine = ExportField(GetScore(m_iLocIndex, Index, 1))
-            Case "Sl"
-                sLine = ExportField(GetScore(m_iLocIndex, Index, 2))
-            Case "Sv"
-                sLine = ExportField(GetScore(m_iLocIndex, Index, 3))
+            Case "Sp", "Sl", "Sv"
+                ' With horizontal responses GetLine serves question lines only; the scores stand on
+                ' the participant lines, which BuildExport writes itself.
+                If Not m_tExport.HorizontalResults Then
+                    sLine = ExportField(GetScore(m_iLocIndex, Index, InStr("plv", Tag.Substring(1))))
+                End If
             Case Else
                 If IsNumeric(Tag) Then
                     Dim tPart As PartListFields = m_tCurPartList.Location(m_iLocIndex).Participant(Index)
@@ -205,7 +214,7 @@ Partial Public Class frmMain
             ResultsView.Columns.Add(LanguageInitialization.DISPLAYTEXT("Ques"), 150)
             For l = 0 To UBound(m_tCurPartList.Location)
                 For p = 0 To UBound(m_tCurPartList.Location(l).Participant)
-                    ResultsView.Columns.Add(m_tCurPartList.LocIndex(l) & " - " & m_tCurPartList.Location(l).Participant(p).UnitID, 80)
+                    If PartHasResponses(l, p) Then ResultsView.Columns.Add(m_tCurPartList.LocIndex(l) & " - " & m_tCurPartList.Location(l).Participant(p).UnitID, 80)
                 Next
             Next
             For i = 1 To UBound(m_tQnA)
@@ -213,7 +222,7 @@ Partial Public Class frmMain
                 Dim oItem As ListViewItem = ResultsView.Items.Add(m_tQnA(i).Question, 13)
                 For l = 0 To UBound(m_tCurPartList.Location)
                     For p = 0 To UBound(m_tCurPartList.Location(l).Participant)
-                        oItem.SubItems.Add(GetPartResponse(l, p, i))
+                        If PartHasResponses(l, p) Then oItem.SubItems.Add(GetPartResponse(l, p, i))
                     Next
                 Next
             Next
@@ -224,6 +233,7 @@ Partial Public Class frmMain
             Next
             For l = 0 To UBound(m_tCurPartList.Location)
                 For p = 0 To UBound(m_tCurPartList.Location(l).Participant)
+                    If Not PartHasResponses(l, p) Then Continue For
                     Dim oItem As ListViewItem = ResultsView.Items.Add(m_tCurPartList.LocIndex(l) & " - " & m_tCurPartList.Location(l).Participant(p).UnitID, 13)
                     For i = 1 To UBound(m_tQnA)
                         If QuestionView.Items(i - 1).Checked Then oItem.SubItems.Add(GetPartResponse(l, p, i))

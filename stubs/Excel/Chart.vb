@@ -3,14 +3,10 @@ Imports Microsoft.Office.Core
 
 Namespace Microsoft.Office.Interop.Excel
 
-    Public Class ChartObjects
-        Friend ReadOnly List As New List(Of ChartObject)
-        Public Function Add(ByVal Left As Double, ByVal Top As Double, ByVal Width As Double, ByVal Height As Double) As ChartObject
-            Dim o As New ChartObject With {.Left = Left, .Top = Top, .Width = Width, .Height = Height}
-            List.Add(o)
-            Return o
-        End Function
-        Default Public ReadOnly Property Item(ByVal Index As Object) As ChartObject
+    ' A collection whose items are reached by a 1-based index, as the Office collections are.
+    Public MustInherit Class ItemList(Of T)
+        Friend ReadOnly List As New List(Of T)
+        Default Public ReadOnly Property Item(ByVal Index As Object) As T
             Get
                 Return List(CInt(Index) - 1)
             End Get
@@ -20,6 +16,15 @@ Namespace Microsoft.Office.Interop.Excel
                 Return List.Count
             End Get
         End Property
+    End Class
+
+    Public Class ChartObjects
+        Inherits ItemList(Of ChartObject)
+        Public Function Add(ByVal Left As Double, ByVal Top As Double, ByVal Width As Double, ByVal Height As Double) As ChartObject
+            Dim o As New ChartObject With {.Left = Left, .Top = Top, .Width = Width, .Height = Height}
+            List.Add(o)
+            Return o
+        End Function
     End Class
 
     Public Class ChartObject
@@ -85,22 +90,12 @@ Namespace Microsoft.Office.Interop.Excel
     End Class
 
     Public Class SeriesCollection
-        Friend ReadOnly List As New List(Of Series)
+        Inherits ItemList(Of Series)
         Public Function NewSeries() As Series
             Dim s As New Series()
             List.Add(s)
             Return s
         End Function
-        Default Public ReadOnly Property Item(ByVal Index As Object) As Series
-            Get
-                Return List(CInt(Index) - 1)
-            End Get
-        End Property
-        Public ReadOnly Property Count As Integer
-            Get
-                Return List.Count
-            End Get
-        End Property
     End Class
 
     Public Class Series

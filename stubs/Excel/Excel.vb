@@ -213,7 +213,7 @@ Namespace Microsoft.Office.Interop.Excel
         Private ReadOnly m_oBooks As Workbooks
         Private ReadOnly m_oSheets As Sheets
         Friend ActiveSheet As Worksheet
-        Public ReadOnly CustomDocumentProperties As New DocumentProperties()
+        Public ReadOnly CustomDocumentProperties As New Microsoft.Office.Core.DocumentProperties()
         Public Property FullName As String
 
         Friend Sub New(ByVal app As Application, ByVal books As Workbooks, Optional ByVal sheetCount As Integer = 3)
@@ -260,36 +260,6 @@ Namespace Microsoft.Office.Interop.Excel
             book.ActiveSheet = book.Sheets.List(0)
             Return book
         End Function
-    End Class
-
-    ' Custom document properties: name and value, added and read back.
-    Public Class DocumentProperties
-        Implements IEnumerable
-        Friend ReadOnly List As New List(Of DocumentProperty)
-        Public Function Add(ByVal Name As String, ByVal LinkToContent As Boolean, Optional ByVal Type As Object = Nothing, Optional ByVal Value As Object = Nothing, Optional ByVal LinkSource As Object = Nothing) As DocumentProperty
-            Dim p As New DocumentProperty With {.Name = Name, .Value = Value}
-            List.Add(p)
-            Return p
-        End Function
-        Default Public ReadOnly Property Item(ByVal index As Object) As DocumentProperty
-            Get
-                If TypeOf index Is String Then Return List.Find(Function(p) p.Name = CStr(index))
-                Return List(CInt(index) - 1)
-            End Get
-        End Property
-        Public ReadOnly Property Count As Integer
-            Get
-                Return List.Count
-            End Get
-        End Property
-        Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
-            Return List.GetEnumerator()
-        End Function
-    End Class
-
-    Public Class DocumentProperty
-        Public Property Name As String
-        Public Property Value As Object
     End Class
 
     ' The sheets of a workbook (or a selection of them), by 1-based index or by name.

@@ -490,7 +490,8 @@ Namespace Microsoft.Office.Interop.Excel
         End Function
     End Class
 
-    ' A format group of a range (Font, Interior, one border): each property is kept on the cells under its own name.
+    ' A format group of a range (Font, Interior, one border): each property is kept on the cells under its own name;
+    ' the colour index is common to all of them.
     Public MustInherit Class RangeFormat
         Private ReadOnly m_oRange As Range
         Private ReadOnly m_sPrefix As String
@@ -504,6 +505,14 @@ Namespace Microsoft.Office.Interop.Excel
         Protected Sub SetF(ByVal sName As String, ByVal v As Object)
             m_oRange.SetFormat(m_sPrefix & sName, v)
         End Sub
+        Public Property ColorIndex As Object
+            Get
+                Return GetF("ColorIndex")
+            End Get
+            Set(ByVal v As Object)
+                SetF("ColorIndex", v)
+            End Set
+        End Property
     End Class
 
     Public Class Font
@@ -559,14 +568,6 @@ Namespace Microsoft.Office.Interop.Excel
                 SetF("Color", v)
             End Set
         End Property
-        Public Property ColorIndex As Object
-            Get
-                Return GetF("ColorIndex")
-            End Get
-            Set(ByVal v As Object)
-                SetF("ColorIndex", v)
-            End Set
-        End Property
         Public Property Underline As Object
             Get
                 Return GetF("Underline")
@@ -588,14 +589,6 @@ Namespace Microsoft.Office.Interop.Excel
             End Get
             Set(ByVal v As Object)
                 SetF("Color", v)
-            End Set
-        End Property
-        Public Property ColorIndex As Object
-            Get
-                Return GetF("ColorIndex")
-            End Get
-            Set(ByVal v As Object)
-                SetF("ColorIndex", v)
             End Set
         End Property
         Public Property Pattern As Object
@@ -650,14 +643,6 @@ Namespace Microsoft.Office.Interop.Excel
             End Get
             Set(ByVal v As Object)
                 SetF("Weight", v)
-            End Set
-        End Property
-        Public Property ColorIndex As Object
-            Get
-                Return GetF("ColorIndex")
-            End Get
-            Set(ByVal v As Object)
-                SetF("ColorIndex", v)
             End Set
         End Property
     End Class

@@ -36,7 +36,7 @@ Namespace Microsoft.Office.Interop.Excel
             If book.CustomDocumentProperties.Count > 0 Then
                 wb.CreateInformationProperties()
                 Dim props As New NPOI.HPSF.CustomProperties()
-                For Each p As DocumentProperty In book.CustomDocumentProperties.List
+                For Each p As Microsoft.Office.Core.DocumentProperty In book.CustomDocumentProperties
                     props.Put(p.Name, CStr(p.Value))
                 Next
                 wb.DocumentSummaryInformation.CustomProperties = props

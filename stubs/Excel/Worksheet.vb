@@ -94,7 +94,7 @@ Namespace Microsoft.Office.Interop.Excel
 
         Public Function OLEObjects(Optional ByVal Index As Object = Nothing) As Object
             If Index Is Nothing Then Return m_oOLE
-            Return m_oOLE.List(CInt(Index) - 1)
+            Return m_oOLE.Item(Index)
         End Function
 
         Public Sub [Select](Optional ByVal Replace As Object = Nothing)
@@ -169,17 +169,12 @@ Namespace Microsoft.Office.Interop.Excel
     End Class
 
     Public Class OLEObjects
-        Friend ReadOnly List As New List(Of OLEObject)
+        Inherits ItemList(Of OLEObject)
         Public Function Add(Optional ByVal ClassType As Object = Nothing, Optional ByVal Filename As Object = Nothing, Optional ByVal Link As Object = Nothing, Optional ByVal DisplayAsIcon As Object = Nothing) As OLEObject
             Dim o As New OLEObject With {.FileName = CStr(Filename), .Link = CBool(If(Link, False)), .DisplayAsIcon = CBool(If(DisplayAsIcon, False))}
             List.Add(o)
             Return o
         End Function
-        Public ReadOnly Property Count As Integer
-            Get
-                Return List.Count
-            End Get
-        End Property
     End Class
 
     ' An embedded file (MakeBundle embeds the Word reports).

@@ -56,7 +56,7 @@ Namespace Microsoft.Office.Interop.Word
         Friend ReadOnly Text As New StringBuilder()
         Friend ReadOnly BoldParagraphs As New HashSet(Of Integer)
         Private ReadOnly m_oSection As New Section()
-        Public ReadOnly Property CustomDocumentProperties As New DocumentProperties()
+        Public ReadOnly Property CustomDocumentProperties As New Microsoft.Office.Core.DocumentProperties()
         Public Property Saved As Boolean
         Public Property FullName As String
 
@@ -89,7 +89,7 @@ Namespace Microsoft.Office.Interop.Word
                 run.SetText(texts(i))
                 run.IsBold = BoldParagraphs.Contains(i + 1)
             Next
-            For Each p As DocumentProperty In CustomDocumentProperties.List
+            For Each p As Microsoft.Office.Core.DocumentProperty In CustomDocumentProperties
                 doc.GetProperties().CustomProperties.AddProperty(p.Name, CStr(p.Value))
             Next
             Using fs As New FileStream(FullName.Replace("\"c, Path.DirectorySeparatorChar), FileMode.Create)
@@ -204,21 +204,4 @@ Namespace Microsoft.Office.Interop.Word
         End Sub
     End Class
 
-    Public Class DocumentProperties
-        Implements IEnumerable
-        Friend ReadOnly List As New List(Of DocumentProperty)
-        Public Function Add(ByVal Name As String, ByVal LinkToContent As Boolean, Optional ByVal Type As Object = Nothing, Optional ByVal Value As Object = Nothing, Optional ByVal LinkSource As Object = Nothing) As DocumentProperty
-            Dim p As New DocumentProperty With {.Name = Name, .Value = Value}
-            List.Add(p)
-            Return p
-        End Function
-        Public Function GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
-            Return List.GetEnumerator()
-        End Function
-    End Class
-
-    Public Class DocumentProperty
-        Public Property Name As String
-        Public Property Value As Object
-    End Class
 End Namespace

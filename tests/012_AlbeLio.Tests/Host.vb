@@ -44,8 +44,30 @@ Public Module Host
         If oError IsNot Nothing Then Throw New Exception("UI work failed", oError)
     End Sub
 
+    ''' <summary>
+    ''' Runs a test on the UI thread against the main window, started from empty folders as the
+    ''' program starts, and disposes the window afterwards.
+    ''' </summary>
+    Public Sub WithMain(ByVal test As Action(Of frmMain))
+        OnUi(Sub()
+                 Dim f As frmMain = StartMain()
+                 Try
+                     test(f)
+                 Finally
+                     ' Disposed, not closed: closing the window ends the program.
+                     f.Dispose()
+                 End Try
+             End Sub)
+    End Sub
+
+    ''' <summary>Clicks Next and lets the window settle.</summary>
+    Public Sub GoNext(ByVal f As frmMain)
+        f.btnNext.PerformClick()
+        Pump(300)
+    End Sub
+
     ''' <summary>Starts from empty folders: fills the language table, then shows the default instance of frmMain.</summary>
-    Public Function StartMain() As frmMain
+    Private Function StartMain() As frmMain
         For Each sDir As String In {Docs, AppData}
             If Directory.Exists(sDir) Then Directory.Delete(sDir, True)
         Next
@@ -56,11 +78,6 @@ Public Module Host
         Pump(400)
         Return oForm
     End Function
-
-    ''' <summary>Disposes the window without closing it (closing ends the program).</summary>
-    Public Sub Finish(ByVal oForm As Form)
-        oForm.Dispose()
-    End Sub
 
     Public Sub Pump(ByVal ms As Integer)
         Dim tEnd As Date = Now.AddMilliseconds(ms)

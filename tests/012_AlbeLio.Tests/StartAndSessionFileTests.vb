@@ -5,9 +5,7 @@ Public Class StartAndSessionFileTests
 
     <Fact>
     Public Sub Start_OpensStep1WithTextsAndMakesTheFoldersAndDefaultScheme()
-        OnUi(Sub()
-                 Dim f As frmMain = StartMain()
-                 Try
+        WithMain(Sub(f)
                      Assert.True(f.pnlStep1.Visible, "step 1")
                      Assert.Equal("DraleZa - " & LanguageInitialization.DISPLAYTEXT("frmMain"), f.Text)
                      Assert.Equal(LanguageInitialization.DISPLAYTEXT("optGenerateReports"), f.optGenerateReports.Text)
@@ -15,10 +13,7 @@ Public Class StartAndSessionFileTests
                      For Each sDir As String In {Sessions, Backup, Path.Combine(Docs, "Export Schemes"), Path.Combine(AppData, "Current Report"), Path.Combine(AppData, "Current Session"), Path.Combine(AppData, "Temp"), Path.Combine(AppData, "Bundle")}
                          Assert.True(Directory.Exists(sDir), sDir)
                      Next
-                 Finally
-                     Finish(f)
-                 End Try
-             End Sub)
+                 End Sub)
         ' The program itself, started from its folder, unzips its default scheme.
         Dim sHome As String = RunProgram(Path.Combine(".config", "AlvaTra", "DraleZa", "Bundle"))
         Assert.True(File.Exists(Path.Combine(sHome, "DraleZa", "Export Schemes", "Default.tpx")))
@@ -37,14 +32,11 @@ Public Class StartAndSessionFileTests
 
     <Fact>
     Public Sub Step2_ListsSessionsByName_SortsAndShowsBackups_AndNextGoesToReports()
-        OnUi(Sub()
-                 Dim f As frmMain = StartMain()
-                 Try
+        WithMain(Sub(f)
                      MakeSession(Path.Combine(Sessions, "Week2.tpz"))
                      MakeSession(Path.Combine(Sessions, "Week1.tpz"))
                      MakeSession(Path.Combine(Backup, "Old.tpz"))
-                     f.btnNext.PerformClick()
-                     Pump(300)
+                     GoNext(f)
                      Assert.True(f.pnlStep2.Visible)
                      Dim names = f.SessionView.Items.Cast(Of ListViewItem).Select(Function(i) i.Text).ToList()
                      Assert.Equal(2, names.Count)
@@ -70,41 +62,29 @@ Public Class StartAndSessionFileTests
                      Pump(500)
                      Assert.True(f.pnlGenReports.Visible)
                      Assert.True(File.Exists(Path.Combine(AppData, "Current Report", "TPSession.xml")))
-                 Finally
-                     Finish(f)
-                 End Try
-             End Sub)
+                 End Sub)
     End Sub
 
     <Fact>
     Public Sub OpenSessionFiles_CopiesIntoSessions_WithCopyOfOnAClash()
         Dim sSource As String = MakeSession(Path.Combine(Path.GetTempPath(), "draleza-open", "Lecture.tpz"))
-        OnUi(Sub()
-                 Dim f As frmMain = StartMain()
-                 Try
-                     f.btnNext.PerformClick()
-                     Pump(300)
+        WithMain(Sub(f)
+                     GoNext(f)
                      Answering(Sub() ClickToolBar(f, f.ToolBar5, 0, "ToolBar5_ButtonClick"), sSource)
                      Assert.True(File.Exists(Path.Combine(Sessions, "Lecture.tpz")))
                      Answering(Sub() ClickToolBar(f, f.ToolBar5, 0, "ToolBar5_ButtonClick"), sSource)
                      Dim sCopy As String = LanguageInitialization.DISPLAYTEXT("CpySessCpyOf") & " Lecture.tpz"
                      Assert.True(File.Exists(Path.Combine(Sessions, sCopy)))
                      Assert.Equal(sCopy, f.SessionView.SelectedItems(0).Text)
-                 Finally
-                     Finish(f)
-                 End Try
-             End Sub)
+                 End Sub)
     End Sub
 
     <Fact>
     Public Sub DeleteSession_AsksThenRemovesTheFileAndRefreshes()
-        OnUi(Sub()
-                 Dim f As frmMain = StartMain()
-                 Try
+        WithMain(Sub(f)
                      MakeSession(Path.Combine(Sessions, "Keep.tpz"))
                      MakeSession(Path.Combine(Sessions, "Drop.tpz"))
-                     f.btnNext.PerformClick()
-                     Pump(300)
+                     GoNext(f)
                      f.SessionView.Items.Cast(Of ListViewItem).First(Function(i) i.Text = "Drop.tpz").Selected = True
                      Answering(Sub() ClickToolBar(f, f.ToolBar5, 1, "ToolBar5_ButtonClick"), "No")
                      Assert.True(File.Exists(Path.Combine(Sessions, "Drop.tpz")))
@@ -113,21 +93,15 @@ Public Class StartAndSessionFileTests
                      Assert.False(File.Exists(Path.Combine(Sessions, "Drop.tpz")))
                      Assert.True(File.Exists(Path.Combine(Sessions, "Keep.tpz")))
                      Assert.Equal({"Keep.tpz"}, f.SessionView.Items.Cast(Of ListViewItem).Select(Function(i) i.Text).ToArray())
-                 Finally
-                     Finish(f)
-                 End Try
-             End Sub)
+                 End Sub)
     End Sub
 
     <Fact>
     Public Sub ClearBackupSessions_DeletesAllBackupsOnlyWhenConfirmed()
-        OnUi(Sub()
-                 Dim f As frmMain = StartMain()
-                 Try
+        WithMain(Sub(f)
                      MakeSession(Path.Combine(Backup, "B1.tpz"))
                      MakeSession(Path.Combine(Backup, "B2.tpz"))
-                     f.btnNext.PerformClick()
-                     Pump(300)
+                     GoNext(f)
                      f.optBackup.Checked = True
                      CallPrivate(f, "optBackup_Click", f.optBackup, EventArgs.Empty)
                      Pump(200)
@@ -137,10 +111,7 @@ Public Class StartAndSessionFileTests
                      Answering(Sub() f.BtnClearBkUpSession.PerformClick(), "Yes")
                      Assert.Empty(Directory.GetFiles(Backup))
                      Assert.Equal(0, f.BackupView.Items.Count)
-                 Finally
-                     Finish(f)
-                 End Try
-             End Sub)
+                 End Sub)
     End Sub
 
 End Class

@@ -456,11 +456,10 @@ Partial Public Module ReportingMethods
 
                             ' With no groups, each question gets only its title and header rows.
                             If groupInfo.GroupIndex Is Nothing = False Then
-                                ' intLoop4 advances once per answer slot and is set to zero only
-                                ' here, before the group loop. It keeps counting through every
-                                ' group of this question when indexing Attended.
-                                intLoop4 = 0
+                                ' intLoop4 advances once per answer slot and is set to zero for
+                                ' each group, so it indexes Attended by participant.
                                 For demo = 0 To UBound(groupInfo.GroupIndex)
+                                    intLoop4 = 0
                                     strOutputRecord = ""
                                     Select Case CurrentQuestion.GetAttribute("type")
                                         Case "F"

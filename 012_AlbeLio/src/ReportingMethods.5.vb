@@ -410,8 +410,8 @@ Partial Public Module ReportingMethods
                                             End If
                                         Next
                                     End If
-                                    intCounted = 0
                                     For m = 0 To UBound(t_GrpINFO.GroupIndex)
+                                        intCounted = 0
                                         t_strAnswerText = ""
                                         Select Case t_xmlDemographicNode.GetAttribute("type")
                                             Case "F"
@@ -616,10 +616,11 @@ Partial Public Module ReportingMethods
 
                                     'charts values based on a row.. you cant highlight both row and column and chart both like answers and data.
                                     t_objExcelChartObj.Chart.SetSourceData(t_objExcelWorkSheet.Range("A" & CStr(t_intRowTypeStart) & ":" & Mid("ABCDEFGHIJKLMNOPQRSTUVWXYZ", t_AnswerCount, 1) & CStr((t_intRowQuestionText - 1))), 1)
-                                    ' This reuses m after the group loop has finished. X values
-                                    ' come from the header row just above the table, and series
-                                    ' that cannot be set are skipped.
-                                    For m = 1 To UBound(t_GrpINFO.GroupIndex)
+                                    ' This reuses m after the group loop has finished: one
+                                    ' series per group, numbered from 1. X values come from the
+                                    ' header row just above the table, and series that cannot
+                                    ' be set are skipped.
+                                    For m = 1 To UBound(t_GrpINFO.GroupIndex) + 1
                                         t_objExcelWorkRange = t_objExcelWorkSheet.Range("B" & CStr(t_intRowTypeStart - 1) & ":" & Mid("ABCDEFGHIJKLMNOPQRSTUVWXYZ", t_AnswerCount, 1) & CStr((t_intRowTypeStart - 1)))
                                         Try
                                             t_objExcelSeriesCollection = DirectCast(t_objExcelChartObj.Chart.SeriesCollection(m), Excel.Series)

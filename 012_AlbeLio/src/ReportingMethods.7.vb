@@ -282,11 +282,11 @@ Partial Public Module ReportingMethods
                                         Else
                                             NewLine = NewLine & ControlChars.CrLf
                                         End If
+                                        ReDim Preserve bgColor(UBound(bgColor) + 1)
                                     End If
                                 End If
                             End If
                         End If
-                        ReDim Preserve bgColor(UBound(bgColor) + 1)
                     Next
                 Next
                 If FoundResp Then

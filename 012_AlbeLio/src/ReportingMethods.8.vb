@@ -271,13 +271,13 @@ Partial Public Module ReportingMethods
                                             ' Takes the major version from the Version string, for
                                             ' example "11.0" gives 11.
                                             iMathRslt = CInt(oXLApp.Version.Remove(oXLApp.Version.IndexOf(".")))
-                                            ' The current sheet is kept only while the next block
-                                            ' (about qStatCount rows) fits under 65,536 rows and
-                                            ' the Excel major version is below 12. In every other
-                                            ' case the Else branch moves to another sheet. For
-                                            ' example, qRow 65500 with qStatCount 40 gives 65541,
-                                            ' so a new sheet is started.
-                                            If qRow + qStatCount + 1 <= 65536 And iMathRslt < 12 Then 'limit of 65,536 rows per worksheet, Excel 2000
+                                            ' The current sheet is kept while the next block
+                                            ' (about qStatCount rows) fits under the row limit of
+                                            ' the Excel version (65,536 below 12, 1,048,576 from
+                                            ' 12). Else the Else branch moves to another sheet. For
+                                            ' example, qRow 65500 with qStatCount 40 on Excel 11
+                                            ' gives 65541, so a new sheet is started.
+                                            If qRow + qStatCount + 1 <= IIf(iMathRslt < 12, 65536, 1048576) Then 'limit of rows per worksheet
                                                 'enter participant name in first row
                                                 oXLRange = oXLSheet.Range("A" & qRow & ":F" & qRow)
                                                 With oXLRange

@@ -53,6 +53,7 @@ Partial Public Module ReportingMethods
         Dim ParticipantCount As Integer
 
         tempNode = ParticipantsNode.SelectSingleNode("participants")
+        If tempNode IsNot Nothing Then ReDim Groups.Attended(tempNode.ChildNodes.Count)
         ParticipantCount = 0
         Dim count As Integer
         Dim count2 As Integer
@@ -67,8 +68,7 @@ Partial Public Module ReportingMethods
                         If SubNode.InnerText Then
                             testGroups = Array.IndexOf(Groups.GroupIndex, SubNode.GetAttribute("name"))
                             Try
-                                ' A failure here, such as Attended being too short for this index,
-                                ' is ignored and the participant is still grouped.
+                                ' Attended holds one slot per participant, in document order.
                                 If xmlNode.HasAttribute("attendance") Then
                                     Groups.Attended(ParticipantCount) = xmlNode.GetAttribute("attendance")
                                 End If

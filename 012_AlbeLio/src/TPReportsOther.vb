@@ -958,7 +958,7 @@ Public Module TPReportsOther
                 Next
             Else
                 PartFields = Split("location,unitid,firstname,lastname,id,team,weight,company,title,address1,address2,city,stateprovince," & _
-                               "zippostalcode,country,phone1,mobile,fax,email", ",")
+                               "zippostalcode,country,phone,mobile,fax,email", ",")
 
                 ' Maps a spreadsheet column index to a slot of PartFields. Columns 0 and 1 hold
                 ' the unit ID and location and skip the map. From column 2 on, the value at that

@@ -263,6 +263,8 @@ Finished:
         ' Working folder that every report reads TPSession.xml from.
         Dim FromPath As String = USERAPPDATA & "\Current Report"
         xDoc = New XmlDocument()
+        ' The session list that is shown: sessions or backups.
+        Dim SessionView As ListView = IIf(optSessions.Checked, Me.SessionView, BackupView)
 
         'Setting up this way since I don't know what tag values each menu item will receive
         If e.ClickedItem.Name = DISPLAYTEXT.Item("CurSess") Then

@@ -120,7 +120,28 @@ Namespace Microsoft.Office.Interop.Excel
             End Get
         End Property
 
+        Private m_bVisible As Boolean
+        Private Shared m_iShown As Integer
+
+        ' Showing the workbooks: each open one is written as an .xls file into the folder
+        ' "Excel stand-in" under the temp folder, and its path goes to standard output.
         Public Property Visible As Boolean
+            Get
+                Return m_bVisible
+            End Get
+            Set(ByVal value As Boolean)
+                m_bVisible = value
+                If Not value Then Return
+                Dim sFolder As String = System.IO.Path.Combine(System.IO.Path.GetTempPath(), "Excel stand-in")
+                System.IO.Directory.CreateDirectory(sFolder)
+                For Each book As Workbook In m_oBooks
+                    m_iShown += 1
+                    Dim sFile As String = System.IO.Path.Combine(sFolder, System.Diagnostics.Process.GetCurrentProcess().Id & "-" & m_iShown & ".xls")
+                    WorkbookFile.Save(book, sFile)
+                    Console.WriteLine(sFile)
+                Next
+            End Set
+        End Property
         Public Property CutCopyMode As Object
 
         ' The version of this stand-in.

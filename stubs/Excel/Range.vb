@@ -94,7 +94,7 @@ Namespace Microsoft.Office.Interop.Excel
         Public ReadOnly Property Range(ByVal Cell1 As Object, Optional ByVal Cell2 As Object = Nothing) As Range
             Get
                 Dim a As Range = If(TypeOf Cell1 Is Range, CType(Cell1, Range), Parse(CStr(Cell1)))
-                If Cell2 Is Nothing Then Return a
+                If Cell2 Is Nothing OrElse TypeOf Cell2 Is System.Reflection.Missing Then Return a
                 Dim b As Range = If(TypeOf Cell2 Is Range, CType(Cell2, Range), Parse(CStr(Cell2)))
                 Return New Range(Sheet, Math.Min(a.m_r1, b.m_r1), Math.Min(a.m_c1, b.m_c1), Math.Max(a.m_r2, b.m_r2), Math.Max(a.m_c2, b.m_c2))
             End Get
@@ -456,7 +456,13 @@ Namespace Microsoft.Office.Interop.Excel
             Dim dest As Range = CType(Destination, Range)
             For Each kv As KeyValuePair(Of Long, Cell) In ExistingCells()
                 Dim r As Integer = CInt(kv.Key \ 100000L) - m_r1, c As Integer = CInt(kv.Key Mod 100000L) - m_c1
-                dest.Sheet.CellStore(Worksheet.Key(dest.m_r1 + r, dest.m_c1 + c)) = Worksheet.CopyCell(kv.Value)
+                Dim n As Cell = Worksheet.CopyCell(kv.Value)
+                ' A merged area moves with its cells.
+                If kv.Value.MergeArea IsNot Nothing Then
+                    Dim a As Range = Sheet.Range(kv.Value.MergeArea)
+                    n.MergeArea = New Range(dest.Sheet, a.m_r1 + dest.m_r1 - m_r1, a.m_c1 + dest.m_c1 - m_c1, a.m_r2 + dest.m_r1 - m_r1, a.m_c2 + dest.m_c1 - m_c1).Address
+                End If
+                dest.Sheet.CellStore(Worksheet.Key(dest.m_r1 + r, dest.m_c1 + c)) = n
             Next
             Return True
         End Function

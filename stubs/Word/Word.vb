@@ -1,6 +1,7 @@
 ' Stand-in for Word (Microsoft.Office.Interop.Word), a host program that can't be had here. A document keeps
 ' its text, paragraph formats, page numbering and custom properties; SaveAs writes it through NPOI (XWPF)
 ' and Documents.Add(file) reads such a file back.
+Imports System.Diagnostics
 Imports System.IO
 Imports System.Text
 Imports NPOI.XWPF.UserModel
@@ -18,7 +19,28 @@ Namespace Microsoft.Office.Interop.Word
 
     Public Class Application
         Public ReadOnly Property Documents As New Documents()
+        Private m_bVisible As Boolean
+        Private Shared m_iShown As Integer
+
+        ' Showing the documents: each open one is written as a .docx file into the folder
+        ' "Word stand-in" under the temp folder, and its path goes to standard output.
         Public Property Visible As Boolean
+            Get
+                Return m_bVisible
+            End Get
+            Set(ByVal value As Boolean)
+                m_bVisible = value
+                If Not value Then Return
+                Dim sFolder As String = Path.Combine(Path.GetTempPath(), "Word stand-in")
+                Directory.CreateDirectory(sFolder)
+                For Each doc As Document In Documents
+                    m_iShown += 1
+                    Dim sFile As String = Path.Combine(sFolder, Process.GetCurrentProcess().Id & "-" & m_iShown & ".docx")
+                    doc.Write(sFile)
+                    Console.WriteLine(sFile)
+                Next
+            End Set
+        End Property
         Public ReadOnly Property ActiveDocument As Document
             Get
                 Return Documents.Active
@@ -82,6 +104,11 @@ Namespace Microsoft.Office.Interop.Word
 
         Public Sub SaveAs(Optional ByVal FileName As Object = Nothing)
             FullName = CStr(FileName)
+            Write(FullName)
+            Saved = True
+        End Sub
+
+        Friend Sub Write(ByVal sFile As String)
             Dim doc As New XWPFDocument()
             Dim texts() As String = ParagraphTexts()
             For i As Integer = 0 To texts.Length - 1
@@ -92,10 +119,9 @@ Namespace Microsoft.Office.Interop.Word
             For Each p As Microsoft.Office.Core.DocumentProperty In CustomDocumentProperties
                 doc.GetProperties().CustomProperties.AddProperty(p.Name, CStr(p.Value))
             Next
-            Using fs As New FileStream(FullName.Replace("\"c, Path.DirectorySeparatorChar), FileMode.Create)
+            Using fs As New FileStream(sFile.Replace("\"c, Path.DirectorySeparatorChar), FileMode.Create)
                 doc.Write(fs)
             End Using
-            Saved = True
         End Sub
 
         Friend Sub Load(ByVal sFile As String)

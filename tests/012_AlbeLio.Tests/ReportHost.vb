@@ -1,0 +1,72 @@
+Imports NPOI.HSSF.UserModel
+Imports NPOI.SS.UserModel
+
+''' <summary>
+''' Runs the report wizard as the user does, and reads back what the Excel and Word stand-ins
+''' showed.
+''' </summary>
+Public Module ReportHost
+    Public ReadOnly Property Shown As String() = {Path.Combine(Path.GetTempPath(), "Excel stand-in"), Path.Combine(Path.GetTempPath(), "Word stand-in")}
+
+    ''' <summary>
+    ''' Puts the session file in Sessions, opens it on step 2, goes on to the report tree, ticks
+    ''' the reports by tag and clicks Generate. Returns the files shown since, oldest first.
+    ''' </summary>
+    Public Function Generate(ByVal f As frmMain, ByVal sData As String, ParamArray tags() As String) As List(Of String)
+        MakeSession(Path.Combine(Sessions, "Reports.tpz"), sData)
+        GoNext(f)
+        f.SessionView.Items(0).Selected = True
+        GoNext(f)
+        Dim lBefore As List(Of String) = ShownFiles()
+        For Each n As TreeNode In f.ReportTree.Nodes.Cast(Of TreeNode).SelectMany(Function(t) t.Nodes.Cast(Of TreeNode))
+            n.Checked = tags.Contains(CStr(n.Tag))
+        Next
+        f.BtnGenReport.PerformClick()
+        Pump(300)
+        Return ShownFiles().Except(lBefore).ToList()
+    End Function
+
+    Private Function ShownFiles() As List(Of String)
+        Return Shown.Where(AddressOf Directory.Exists).SelectMany(AddressOf Directory.GetFiles).OrderBy(Function(s) File.GetLastWriteTimeUtc(s)).ThenBy(Function(s) s).ToList()
+    End Function
+
+    ''' <summary>The rows of a sheet of a shown workbook, each as its cell texts joined by "|", without trailing empty cells.</summary>
+    Public Function Rows(ByVal sFile As String, Optional ByVal iSheet As Integer = 0) As List(Of String)
+        Dim l As New List(Of String)
+        Using fs As New FileStream(sFile, FileMode.Open, FileAccess.Read)
+            Dim ws As ISheet = New HSSFWorkbook(fs).GetSheetAt(iSheet)
+            For r As Integer = 0 To ws.LastRowNum
+                Dim row As IRow = ws.GetRow(r)
+                If row Is Nothing Then l.Add("") : Continue For
+                Dim cells As New List(Of String)
+                For c As Integer = 0 To Math.Max(row.LastCellNum - 1, 0)
+                    Dim cell As ICell = row.GetCell(c)
+                    cells.Add(If(cell Is Nothing, "", cell.ToString()))
+                Next
+                l.Add(String.Join("|", cells).TrimEnd("|"c))
+            Next
+        End Using
+        Return l
+    End Function
+
+    ''' <summary>The paragraphs of a shown document.</summary>
+    Public Function Paragraphs(ByVal sFile As String) As List(Of String)
+        Using fs As New FileStream(sFile, FileMode.Open, FileAccess.Read)
+            Return New NPOI.XWPF.UserModel.XWPFDocument(fs).Paragraphs.Select(Function(p) p.Text).ToList()
+        End Using
+    End Function
+
+    ''' <summary>The rows of every sheet of a shown workbook, or the paragraphs of a shown document with tabs as "|".</summary>
+    Public Function Content(ByVal sFile As String) As List(Of String)
+        If sFile.EndsWith(".docx") Then Return Paragraphs(sFile).Select(Function(p) p.Replace(vbTab, "|")).ToList()
+        Return Enumerable.Range(0, SheetNames(sFile).Count).SelectMany(Function(i) Rows(sFile, i)).ToList()
+    End Function
+
+    ''' <summary>The names of the sheets of a shown workbook.</summary>
+    Public Function SheetNames(ByVal sFile As String) As List(Of String)
+        Using fs As New FileStream(sFile, FileMode.Open, FileAccess.Read)
+            Dim wb As New HSSFWorkbook(fs)
+            Return Enumerable.Range(0, wb.NumberOfSheets).Select(Function(i) wb.GetSheetName(i)).ToList()
+        End Using
+    End Function
+End Module

@@ -398,7 +398,7 @@ Public Module LanguageInitialization
 
         'left nav bar links
         DISPLAYTEXT.Add("optGenerateReportsTTip", "Generate reports from DraleZa Sessions")
-        DISPLAYTEXT.Add("optExporTTipt", "Export data from a DraleZa Session")
+        DISPLAYTEXT.Add("optExportTTip", "Export data from a DraleZa Session")
         DISPLAYTEXT.Add("optMergeTTip", "Merge two or more DraleZa Sessions together")
         DISPLAYTEXT.Add("optExtractPPTTTip", "Extract a PowerPoint Presentation from a DraleZa Session")
         DISPLAYTEXT.Add("optSendMailTTip", "Send DraleZa Session Files using Outlook")

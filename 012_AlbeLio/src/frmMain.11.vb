@@ -396,7 +396,7 @@ Partial Public Class frmMain
                 m_oHeaderFieldDefs.Add(DISPLAYTEXT("stateprovince"), "stateprovince")
                 m_oHeaderFieldDefs.Add(DISPLAYTEXT("zippostalcode"), "zippostalcode")
                 m_oHeaderFieldDefs.Add(DISPLAYTEXT("Country"), "country")
-                m_oHeaderFieldDefs.Add(DISPLAYTEXT("phone1"), "phone1")
+                m_oHeaderFieldDefs.Add(DISPLAYTEXT("phone1"), "phone")
                 m_oHeaderFieldDefs.Add(DISPLAYTEXT("mobile"), "mobile")
                 m_oHeaderFieldDefs.Add(DISPLAYTEXT("fax"), "fax")
                 m_oHeaderFieldDefs.Add(DISPLAYTEXT("email"), "email")

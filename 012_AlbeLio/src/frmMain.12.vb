@@ -216,7 +216,7 @@ Partial Public Class frmMain
                                             If (Len(tcal) = 0) Then
                                                 tcal = m_tExport.Qualifier & m_tExport.JoinDelimiter
                                             Else
-                                                tcal = tcal.Substring(0, tcal.Length - Len(m_tExport.Qualifier & m_tExport.Delimiter) - 1)
+                                                tcal = tcal.Substring(0, tcal.Length - Len(m_tExport.Qualifier & m_tExport.Delimiter))
                                             End If
                                         Else
                                             ' The second argument is the participant position

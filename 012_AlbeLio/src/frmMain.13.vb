@@ -65,8 +65,8 @@ Partial Public Class frmMain
     End Sub
 
     Private Sub optAnsCor_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles optAnsCor.CheckedChanged
-        Dim nAnsIndex As Integer
-        Dim nQstIndex As Integer
+        Dim nAnsIndex As Integer = -1
+        Dim nQstIndex As Integer = -1
         Dim lstViewItem As ListViewItem
         For nListIndex As Integer = 0 To DataView.Items.Count - 1
             Select Case CStr(DataView.Items(nListIndex).Tag)
@@ -76,8 +76,8 @@ Partial Public Class frmMain
                     nQstIndex = nListIndex
             End Select
         Next nListIndex
-        If nAnsIndex = 0 Then
-            If nQstIndex <> 0 Then
+        If nAnsIndex = -1 Then
+            If nQstIndex <> -1 Then
                 lstViewItem = DataView.Items.Insert(nQstIndex + 1, DISPLAYTEXT.Item("Ans+"), 14)
                 lstViewItem.Tag = "A" : lstViewItem.ForeColor = System.Drawing.Color.Blue
             Else

@@ -364,7 +364,7 @@ Partial Public Class frmMain
                         Case "CORRECT"
                             sCorrectAnswerText = CStr(DISPLAYTEXT.Item("SelfAssCor"))
                         Case "INCORRECT"
-                            sCorrectAnswerText = CStr(DISPLAYTEXT.Item("RespByPartInc"))
+                            sCorrectAnswerText = CStr(DISPLAYTEXT.Item("RespByPartResInc"))
                         Case Else
                             sCorrectAnswerText = xKeywords.GetAttribute("value")
                     End Select

@@ -28,7 +28,7 @@ Partial Public Class frmMain
 
     Dim sSaveName As String
     Dim sFilename As String = SaveFileDialog1.FileName
-    sSaveName = sFilename.Substring(sFilename.LastIndexOf("\") + 1)
+    sSaveName = sFilename.Substring(sFilename.LastIndexOfAny("\/") + 1)
 
     If File.Exists(sFilename) = True Then
       ' A backup is made only if none exists under that name, so later saves keep the first
@@ -183,7 +183,7 @@ Partial Public Class frmMain
 		If SaveFileDialog1.ShowDialog() = Windows.Forms.DialogResult.Cancel Then Exit Sub
 
 		sSaveFile = SaveFileDialog1.FileName
-		sTitle = sSaveFile.Substring(sSaveFile.LastIndexOf("\") + 1)
+		sTitle = sSaveFile.Substring(sSaveFile.LastIndexOfAny("\/") + 1)
 		' Any existing file is deleted first, so the saved list never keeps old content.
 		If File.Exists(sSaveFile) Then
 			File.Delete(sSaveFile)

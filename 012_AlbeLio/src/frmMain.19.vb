@@ -14,9 +14,14 @@ Partial Public Class frmMain
     End Enum
 
     ''' <summary>
-    ''' One export field: the value between qualifiers, followed by the delimiter.
+    ''' One export field: the value between qualifiers, followed by the delimiter. After a join
+    ''' column (m_bJoin) the field is still open, so the value follows the join delimiter.
     ''' </summary>
     Private Function ExportField(ByVal Value As String) As String
+        If m_bJoin Then
+            m_bJoin = False
+            Return m_tExport.JoinDelimiter & Value & m_tExport.Qualifier & m_tExport.Delimiter
+        End If
         Return m_tExport.Qualifier & Value & m_tExport.Qualifier & m_tExport.Delimiter
     End Function
 
@@ -208,7 +213,7 @@ Partial Public Class frmMain
     ''' </summary>
     Private Sub FillResults()
         Dim l, p, i As Integer
-        If m_tQnA Is Nothing OrElse m_tResponses Is Nothing OrElse m_tCurPartList.Location Is Nothing Then Exit Sub
+        If m_tQnA Is Nothing OrElse m_tResponses Is Nothing OrElse m_tCurPartList.Location Is Nothing OrElse QuestionView.Items.Count < UBound(m_tQnA) Then Exit Sub
         ResultsView.Clear()
         If optHorizontal.Checked Then
             ResultsView.Columns.Add(LanguageInitialization.DISPLAYTEXT("Ques"), 150)

@@ -523,8 +523,9 @@ Partial Public Class frmMain
                         End If
 
                         strResponses = ""
-                        ' Only the first response element is taken for this type.
-                        strResponses = xmlNode.SelectSingleNode("responses").SelectSingleNode("response").InnerText 'should be only 1 response...
+                        ' The response elements (one per location) are joined with "/", as for
+                        ' the other types.
+                        strResponses = String.Join("/", xmlNode.SelectSingleNode("responses").SelectNodes("response").Cast(Of XmlNode).Select(Function(n) n.InnerText))
 
                         ' Each keyword becomes one answer, and all of them share the keywords
                         ' value. "red;blue" gives AnswerCnt 2 stored in Answers(1) and Answers(2).

@@ -309,7 +309,7 @@ Partial Public Class frmMain
                         ' ends with one spare slot left as Nothing. With two .ppt files it holds
                         ' three entries and the last one is empty.
                         ReDim Preserve PPTFileName(iPPTFound)
-                        PPTFileName(iPPTFound - 1) = ExtractedFiles(iCtr).Substring(ExtractedFiles(iCtr).LastIndexOf("\") + 1)
+                        PPTFileName(iPPTFound - 1) = ExtractedFiles(iCtr).Substring(ExtractedFiles(iCtr).LastIndexOfAny("\/") + 1)
                         bPPTFound = True
                     End If
                 Next

@@ -123,20 +123,20 @@ Partial Public Class frmMain
                 result = sFiles(j).Substring(sFiles(j).LastIndexOf("."))
                 result = result.ToUpper
                 If result = ".PPT" Then
-                    If File.Exists(USERAPPDATA + "\Temp\Master\" + sFiles(j).Substring(sFiles(j).LastIndexOf("\"))) Then
-                        Dest = USERAPPDATA + "\Temp\Master\" + sFiles(j).Substring(sFiles(j).LastIndexOf("\"))
+                    If File.Exists(USERAPPDATA + "\Temp\Master\" + sFiles(j).Substring(sFiles(j).LastIndexOfAny("\/"))) Then
+                        Dest = USERAPPDATA + "\Temp\Master\" + sFiles(j).Substring(sFiles(j).LastIndexOfAny("\/"))
                         cnt = 1
                         ' File.Copy here does not overwrite, so a free name is searched for by
                         ' inserting "(n)" before the extension, counting from 1. For example,
                         ' deck.ppt becomes deck(1).ppt, then deck(2).ppt.
                         While File.Exists(Dest)
-                            Dest = USERAPPDATA + "\Temp\Master\" + sFiles(j).Substring(sFiles(j).LastIndexOf("\"))
+                            Dest = USERAPPDATA + "\Temp\Master\" + sFiles(j).Substring(sFiles(j).LastIndexOfAny("\/"))
                             Dest = Dest.Insert(Dest.LastIndexOf("."), "(" & CStr(cnt) & ")")
                             cnt = cnt + 1
                         End While
                         File.Copy(sFiles(j), Dest)
                     Else
-                        File.Copy(sFiles(j), USERAPPDATA + "\Temp\Master\" + sFiles(j).Substring(sFiles(j).LastIndexOf("\")))
+                        File.Copy(sFiles(j), USERAPPDATA + "\Temp\Master\" + sFiles(j).Substring(sFiles(j).LastIndexOfAny("\/")))
                     End If
                     ' Lets the form repaint between copies from different sessions.
                     Application.DoEvents()
@@ -195,21 +195,14 @@ Partial Public Class frmMain
             Dim sSelected As String
             If UBound(a) = 0 Then
                 Dim sTest As String = OpenFileDialog1.FileName
-                sTest = sTest.Substring(sTest.LastIndexOf("\") + 1)
-                CopySession(a(0), sTest)
+                sTest = sTest.Substring(sTest.LastIndexOfAny("\/") + 1)
                 CopyScheme(a(0), sTest)
                 sSelected = OpenFileDialog1.FileName
-                Exit Sub
             Else
                 For i As Long = 0 To UBound(a)
                     Dim sTest As String = a(i)
-                    sTest = sTest.Substring(sTest.LastIndexOf("\") + 1)
-                    CopySession(a(i), sTest)
-                    If Len(a(0)) = 3 Then
-                        CopyScheme(a(0) & a(i), a(i))
-                    Else
-                        CopyScheme(a(0) & "\" & a(i), a(i))
-                    End If
+                    sTest = sTest.Substring(sTest.LastIndexOfAny("\/") + 1)
+                    CopyScheme(a(i), sTest)
                     If i = 1 Then
                         sSelected = a(i)
                     End If
@@ -262,7 +255,7 @@ Partial Public Class frmMain
                 ' Only names whose last extension is exactly ".tpx" (case-sensitive) are listed.
                 ' Contains is just a quick pre-check.
                 If a(i).Substring(a(i).LastIndexOf(".")) = ".tpx" Then
-                    LsItem = SchemeView.Items.Add(a(i).Substring(a(i).LastIndexOf("\") + 1))
+                    LsItem = SchemeView.Items.Add(a(i).Substring(a(i).LastIndexOfAny("\/") + 1))
                     ' The second column shows the file creation time in the current culture's
                     ' format.
                     LsItem.SubItems.Add(Convert.ToString(File.GetCreationTime(a(i))))

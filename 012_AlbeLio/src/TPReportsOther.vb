@@ -420,11 +420,11 @@ Public Module TPReportsOther
 
         Dim sConString As String = "Provider=vfpoledb.1" _
                 & ";Data Source=" & Path & "\TP.dbc;Password=MyPassWord;Collating Sequence=machine"
-        Dim VFPCnt As System.Data.OleDb.OleDbConnection = New System.Data.OleDb.OleDbConnection(sConString)
+        Dim VFPCnt As System.Data.OleDb.OleDbConnection
         ' A second connection carries the answer and rankitems queries, so they can run while the
         ' outer reader on the first connection stays open.
-        Dim VFPCnt2 As System.Data.OleDb.OleDbConnection = New System.Data.OleDb.OleDbConnection(sConString)
-        Dim VFPCmd As New System.Data.OleDb.OleDbCommand
+        Dim VFPCnt2 As System.Data.OleDb.OleDbConnection
+        Dim VFPCmd As System.Data.OleDb.OleDbCommand
         Dim CMD As System.Data.OleDb.OleDbCommand
         Dim VFPRead As System.Data.OleDb.OleDbDataReader
         Dim AnsRead As System.Data.OleDb.OleDbDataReader
@@ -456,6 +456,10 @@ Public Module TPReportsOther
 
 
         Try
+            ' Made inside the Try: where OLE DB is missing (Mono) they throw, and the Catch shows it.
+            VFPCnt = New System.Data.OleDb.OleDbConnection(sConString)
+            VFPCnt2 = New System.Data.OleDb.OleDbConnection(sConString)
+            VFPCmd = New System.Data.OleDb.OleDbCommand
 
             ' Any earlier TPSession.xml is removed first, so the conversion always rebuilds it
             ' from the database. A failed delete throws into the Catch below.

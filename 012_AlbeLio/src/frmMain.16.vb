@@ -230,6 +230,13 @@ Partial Public Class frmMain
 		End Try
 		'1. GET PARTICIPANT LIST - COUNT #HEADERS & GROUPS
 		oPList = oDoc.DocumentElement.SelectSingleNode("participantlist")
+		' A session without a participant list has nothing to extract: the user is told.
+		If oPList Is Nothing Then
+			Windows.Forms.Cursor.Current = Cursors.Default
+			MessageBox.Show(DISPLAYTEXT("ExpXMLPListNotFound"), DISPLAYTEXT("TP-Reps"))
+			m_bOnHold = False
+			Exit Sub
+		End If
 		If oPList Is Nothing = False Then
 
 		oHeaderItems = oPList.SelectSingleNode("headeritems")

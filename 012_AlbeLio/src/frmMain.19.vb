@@ -284,6 +284,12 @@ Partial Public Class frmMain
                 File.Copy(USERAPPDATA & "\Current Session\TPSession.xml", sTemp & "\" & n & "\TPSession.xml")
             Else
                 UnZipFile(sFolder & "\" & oItem.Text, sTemp & "\" & n)
+                If tpzNeedsConverted(sTemp & "\" & n) Then tpzConvert(sTemp & "\" & n)
+            End If
+            ' A session that could not be converted (the converter has shown why) ends the merge.
+            If Not File.Exists(sTemp & "\" & n & "\TPSession.xml") Then
+                Me.Cursor = Cursors.Default
+                Exit Sub
             End If
             Dim oDoc As New XmlDocument
             oDoc.Load(sTemp & "\" & n & "\TPSession.xml")

@@ -170,7 +170,7 @@ Partial Public Class frmMain
 
    Public Sub SendIt()
         Dim objMailItem As Microsoft.Office.Interop.Outlook.MailItem
-        Dim objOL As New Microsoft.Office.Interop.Outlook.Application
+        Dim objOL As Microsoft.Office.Interop.Outlook.Application
         Dim iCtr As Integer
         Dim recipient As Microsoft.Office.Interop.Outlook.Recipient
         Dim bResult As Boolean
@@ -186,6 +186,7 @@ Partial Public Class frmMain
         End If
 
         Try
+            objOL = New Microsoft.Office.Interop.Outlook.Application
             objMailItem = objOL.CreateItem(Microsoft.Office.Interop.Outlook.OlItemType.olMailItem)
             With objMailItem
                 ' Addresses are split on ";" and added as typed. A single address with no ";"

@@ -1,5 +1,8 @@
 ' Stand-in for Outlook (Microsoft.Office.Interop.Outlook), a host program that can't be had here.
-' A mail item keeps its recipients, attachments and subject; Send and Display record that they were asked for.
+' A mail item keeps its recipients, attachments and subject. Send sends it through System.Net.Mail into a
+' pickup folder, as a mail server would take it: the folder named by the environment variable
+' OUTLOOK_PICKUP_FOLDER, else "Outlook stand-in" under the temp folder. Display writes it there too.
+Imports System.Net.Mail
 Namespace Microsoft.Office.Interop.Outlook
     Public Enum OlItemType
         olMailItem = 0
@@ -19,10 +22,32 @@ Namespace Microsoft.Office.Interop.Outlook
         Public Property Sent As Boolean
         Public Property Displayed As Boolean
         Public Sub Send()
+            Deliver()
             Sent = True
         End Sub
         Public Sub Display(Optional ByVal Modal As Object = Nothing)
+            Deliver()
             Displayed = True
+        End Sub
+
+        Private Sub Deliver()
+            Dim sFolder As String = Environment.GetEnvironmentVariable("OUTLOOK_PICKUP_FOLDER")
+            If String.IsNullOrEmpty(sFolder) Then sFolder = IO.Path.Combine(IO.Path.GetTempPath(), "Outlook stand-in")
+            IO.Directory.CreateDirectory(sFolder)
+            Using msg As New MailMessage()
+                msg.From = New MailAddress(Environment.UserName & "@localhost")
+                For Each r As Recipient In Recipients
+                    msg.To.Add(r.Name)
+                Next
+                msg.Subject = Subject
+                msg.Body = If(Body, "")
+                For Each sFile As String In Attachments
+                    msg.Attachments.Add(New Attachment(sFile))
+                Next
+                Using client As New SmtpClient("localhost") With {.DeliveryMethod = SmtpDeliveryMethod.SpecifiedPickupDirectory, .PickupDirectoryLocation = sFolder}
+                    client.Send(msg)
+                End Using
+            End Using
         End Sub
     End Class
 

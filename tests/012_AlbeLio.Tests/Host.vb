@@ -99,7 +99,7 @@ Public Module Host
 
     ''' <summary>
     ''' Answers the next modal dialogs in turn while work runs: a message box by the caption of
-    ''' the button to click, a file dialog by the path to type. Returns the texts of the dialogs met.
+    ''' the button to click, a file dialog by the path to type, an input box by the text to type. Returns the texts of the dialogs met.
     ''' </summary>
     Public Function Answering(ByVal work As Action, ParamArray answers() As String) As List(Of String)
         Dim lSeen As New List(Of String)
@@ -120,6 +120,13 @@ Public Module Host
                                             oCombo.Text = answers(iNext)
                                             iNext += 1
                                             Dim oButton As Button = lButtons.FirstOrDefault(Function(b) {"Open", "Save", "OK"}.Contains(b.Text.Replace("&", "")))
+                                            If oButton IsNot Nothing Then oButton.PerformClick()
+                                        ElseIf AllControls(f).OfType(Of TextBox).Any() Then
+                                            ' An input box: the answer is typed, then OK.
+                                            lSeen.Add(f.Text)
+                                            AllControls(f).OfType(Of TextBox).First().Text = answers(iNext)
+                                            iNext += 1
+                                            Dim oButton As Button = lButtons.FirstOrDefault(Function(b) b.Text.Replace("&", "") = "OK")
                                             If oButton IsNot Nothing Then oButton.PerformClick()
                                         End If
                                     Next

@@ -21,8 +21,9 @@ Public Module ReportHost
         For Each n As TreeNode In f.ReportTree.Nodes.Cast(Of TreeNode).SelectMany(Function(t) t.Nodes.Cast(Of TreeNode))
             n.Checked = tags.Contains(CStr(n.Tag))
         Next
-        f.BtnGenReport.PerformClick()
-        Pump(300)
+        ' A report shows no message; one that does is answered and fails the test with its text.
+        Dim seen As List(Of String) = Answering(Sub() f.BtnGenReport.PerformClick(), "OK", "OK", "OK")
+        If seen.Count > 0 Then Throw New Exception("The report showed: " & String.Join(" // ", seen))
         Return ShownFiles().Except(lBefore).ToList()
     End Function
 

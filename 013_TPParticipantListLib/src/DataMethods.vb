@@ -91,11 +91,11 @@ Module DataMethods
 
         Try
             sValue = ""
-            ' The scan runs from the bottom row up and stops at the first row that has a cell in
+            ' The scan runs from the bottom row up and stops at the first row that has a value in
             ' column 2 or later, so that row becomes the last participant exported.
             For j = PLGridView.Rows.Count - 1 To 0 Step -1
                 For k = 2 To PLGridView.Columns.Count - 1
-                    If Not PLGridView.Item(k, j) Is Nothing Then
+                    If Not PLGridView.Item(k, j).Value Is Nothing AndAlso CStr(PLGridView.Item(k, j).Value) <> "" Then
                         ' A cell in row has valid data. Set count of rows to here.
                         iMaxRow = j
                         Exit For
@@ -105,14 +105,14 @@ Module DataMethods
                 ' on row 1 or later.
                 If iMaxRow > 0 Then Exit For
             Next
-            ' When the scan ended on row 0, every row in the grid is exported.
-            If j = 0 Then iMaxRow = PLGridView.Rows.Count - 1
+            ' When the scan found no row with a value past row 0, every row in the grid is exported.
+            If j < 0 Then iMaxRow = PLGridView.Rows.Count - 1
 
             'Create headeritems root element
             xmlElem = xmlDoc.CreateElement("participantlist")
             xmlDoc.AppendChild(xmlElem)
             xmlElem = xmlDoc.CreateElement("headeritems")
-            xmlElem.SetAttribute("count", (PLGridView.Columns.Count - 1).ToString)
+            xmlElem.SetAttribute("count", PLGridView.Columns.Count.ToString)
             iDeviceCol = -1
             For icol As Integer = 0 To PLGridView.Columns.Count - 1
                 xmlChild = xmlDoc.CreateElement("item") ' item

@@ -229,6 +229,7 @@ Module Language
         DISPLAYTEXT.Add("txtimport-Import", "Import")
 
         'InfoDialog to the Hash Table
+        DISPLAYTEXT.Add("InfoDlg-Loading", "Loading...")
         DISPLAYTEXT.Add("InfoDlg-InputLocMsg", "Please input the participant's location.")
         DISPLAYTEXT.Add("InfoDlg-InputLocTitle", "Input Location")
         DISPLAYTEXT.Add("InfoDlg-SetToAuto", "Set Column Contents to ""Auto""")

@@ -872,14 +872,14 @@ Public Class TPPartInfoDialog
         ' cell is allowed. Bad cells get DuplicateStyle, and m_InvalidWeight stays set until a
         ' later check finds none. Returns False when no column of that name exists.
         Dim bInvalid As Boolean = False
-        If (PLGridView.Columns.Contains(Language.DISPLAYTEXT("Voting Weight"))) = False Then
+        If (PLGridView.Columns.Contains("fld-Voting Weight")) = False Then
             Return False
         Else
             m_InvalidWeight = False
             Dim i As Integer
             Dim VoteWeight As String
             For i = 0 To (PLGridView.Rows.Count - 1)
-                VoteWeight = CType(PLGridView(Language.DISPLAYTEXT("Voting Weight"), i).Value, String)
+                VoteWeight = CType(PLGridView("fld-Voting Weight", i).Value, String)
                 If VoteWeight IsNot Nothing Then VoteWeight = VoteWeight.Replace(" ", "")
                 If IsNumeric(VoteWeight) = True Then
                     ' IsNumeric accepts decimals, and CType to Integer rounds half to even. So
@@ -887,18 +887,18 @@ Public Class TPPartInfoDialog
                     ' 10000 and fails. Text too large for Integer raises OverflowException here,
                     ' which this method does not catch.
                     If (CType(VoteWeight, Integer) > 0 AndAlso CType(VoteWeight, Integer) < 10000) = True Then
-                        PLGridView.Rows.Item(i).Cells.Item(Language.DISPLAYTEXT("Voting Weight")).Style = Me.NormalStyle
+                        PLGridView.Rows.Item(i).Cells.Item("fld-Voting Weight").Style = Me.NormalStyle
                     Else
-                        PLGridView.Rows.Item(i).Cells.Item(Language.DISPLAYTEXT("Voting Weight")).Style = Me.DuplicateStyle
+                        PLGridView.Rows.Item(i).Cells.Item("fld-Voting Weight").Style = Me.DuplicateStyle
                         m_InvalidWeight = True
                         bInvalid = True
                     End If
                 ElseIf VoteWeight <> "" And VoteWeight IsNot Nothing Then
-                    PLGridView.Rows.Item(i).Cells.Item(Language.DISPLAYTEXT("Voting Weight")).Style = Me.DuplicateStyle
+                    PLGridView.Rows.Item(i).Cells.Item("fld-Voting Weight").Style = Me.DuplicateStyle
                     m_InvalidWeight = True
                     bInvalid = True
                 Else
-                    PLGridView.Rows.Item(i).Cells.Item(Language.DISPLAYTEXT("Voting Weight")).Style = Me.NormalStyle
+                    PLGridView.Rows.Item(i).Cells.Item("fld-Voting Weight").Style = Me.NormalStyle
                 End If
             Next
             'Force the screen to update
@@ -1410,14 +1410,12 @@ skip_value_cell:
         If PListData.m_sText = Nothing Then
         Else
             'Goto the max cell point
-            If PLGridView.SelectedCells.Count > 0 Then
-                For icnt = PLGridView.SelectedCells.Count - 1 To 0 Step -1
-                    PLGridView.SelectedCells(icnt).Selected = False
-                Next
-            End If
+            ' ClearSelection, as Mono's grid shrinks SelectedCells by more than one cell a step.
+            If PLGridView.SelectedCells.Count > 0 Then PLGridView.ClearSelection()
             ' The import block starts at the first value cell of the first row, which needs a
             ' third column and at least one row.
             PLGridView(2, 0).Selected = True
+            m_iRow = 0 : m_iCol = 2
             mnuPaste_Click(sender, New System.EventArgs)
             PListData.m_sText = Nothing
         End If
@@ -1649,6 +1647,7 @@ skip_value_cell:
         Dim iOuter As Integer = PLGridView.SelectedCells(0).ColumnIndex
         PLGridView.SelectionMode = DataGridViewSelectionMode.FullColumnSelect
         PLGridView(iOuter, 0).Selected = True
+        ClearSelection(sender, e)
         PLGridView.SelectionMode = DataGridViewSelectionMode.CellSelect
     End Sub
 

@@ -38,8 +38,8 @@ Friend Class frmInput
     Private Sub SetFormText()
         btnOK.Text = CStr(Language.DISPLAYTEXT.Item("OK"))
         btnCancel.Text = CStr(Language.DISPLAYTEXT.Item("Cancel"))
-        Label1.Text = CStr(Language.DISPLAYTEXT.Item("StartNum"))
-        Label2.Text = CStr(Language.DISPLAYTEXT.Item("EndNum"))
+        Label1.Text = CStr(Language.DISPLAYTEXT.Item("Input-StartNum"))
+        Label2.Text = CStr(Language.DISPLAYTEXT.Item("Input-EndNum"))
     End Sub
 
     Private Sub frmInput_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Resize
@@ -94,30 +94,30 @@ Friend Class frmInput
         Dim bOK As Boolean = True
 
         If Not IsNumeric(txtStart.Text) Or Not IsNumeric(txtEnd.Text) Then
-            MessageBox.Show(CStr(Language.DISPLAYTEXT.Item("MsgStartEndRange")), "DraleZa", MessageBoxButtons.OK, MessageBoxIcon.Information)
+            MessageBox.Show(CStr(Language.DISPLAYTEXT.Item("Input-MsgStartEndRange")), "DraleZa", MessageBoxButtons.OK, MessageBoxIcon.Information)
             bOK = False
         End If
 
         If Val(txtStart.Text) > Val(txtEnd.Text) And bOK Then
-            MessageBox.Show(CStr(Language.DISPLAYTEXT.Item("MsgEndDevice")), "DraleZa", MessageBoxButtons.OK, MessageBoxIcon.Information)
+            MessageBox.Show(CStr(Language.DISPLAYTEXT.Item("Input-MsgEndDevice")), "DraleZa", MessageBoxButtons.OK, MessageBoxIcon.Information)
             bOK = False
         End If
 
         If Val(txtEnd.Text) > 0 And Val(txtStart.Text) > 0 Then
             ' The span counts both ends: 1 to 9999 gives 9999 and is allowed.
             If Val(txtEnd.Text) - Val(txtStart.Text) + 1 > 9999 And bOK Then
-                MessageBox.Show(CStr(Language.DISPLAYTEXT.Item("MsgTotRange")), "DraleZa", MessageBoxButtons.OK, MessageBoxIcon.Information)
+                MessageBox.Show(CStr(Language.DISPLAYTEXT.Item("Input-MsgTotRange")), "DraleZa", MessageBoxButtons.OK, MessageBoxIcon.Information)
                 bOK = False
             End If
         Else
             If Val(txtStart.Text) < 1 And bOK Then
-                MessageBox.Show(CStr(Language.DISPLAYTEXT.Item("MsgStartValue")), "DraleZa", MessageBoxButtons.OK, MessageBoxIcon.Information)
+                MessageBox.Show(CStr(Language.DISPLAYTEXT.Item("Input-MsgStartValue")), "DraleZa", MessageBoxButtons.OK, MessageBoxIcon.Information)
                 bOK = False
             End If
         End If
 
         If Val(txtStart.Text) > 9999 Or Val(txtEnd.Text) > 9999 And bOK Then
-            MessageBox.Show(CStr(Language.DISPLAYTEXT.Item("MsgEndValue")), "DraleZa", MessageBoxButtons.OK, MessageBoxIcon.Information)
+            MessageBox.Show(CStr(Language.DISPLAYTEXT.Item("Input-MsgEndValue")), "DraleZa", MessageBoxButtons.OK, MessageBoxIcon.Information)
             bOK = False
         End If
         Return bOK

@@ -450,6 +450,8 @@ Partial Friend Class frmPList
                 SaveTemplate()
             End If
             m_bFinished = True
+            ' As the last page says, the new list opens in the Participant Information Dialog.
+            m_fmDataGrid.ShowPartInfoDialog(m_sPListName)
             Me.Close()
         End If
     End Sub
@@ -465,9 +467,8 @@ Partial Friend Class frmPList
         Catch
 
         End Try
-        ' Checking btnEdu runs Generic_CheckedChanged, which sets m_bRefill. The first move to
-        ' step 2 then fills the fields.
-        btnEdu.Checked = True
+        ' The constructor checked the saved template's button, which ran Generic_CheckedChanged
+        ' and set m_bRefill. The first move to step 2 then fills the fields.
         Timer1.Enabled = True
         m_bAllowEdit = False
 

@@ -22,7 +22,7 @@ Partial Friend Class frmPList
             For i As Integer = 0 To lstFieldsAdded.Items.Count - 1
                 Dim item As String = lstFieldsAdded.Items(i)
                 If txtMyField.Text.ToUpper() = item.ToUpper() Then
-                    MessageBox.Show(Language.DISPLAYTEXT("plwiz-MsgFieldExists") & " " & txtMyField.Text & ". " & Language.DISPLAYTEXT("plwiz-MsgFieldExists2"), "DraleZa - " & Language.DISPLAYTEXT("plwiz-PListWiz"), MessageBoxButtons.OK, MessageBoxIcon.Information)
+                    MessageBox.Show(Language.DISPLAYTEXT("plwiz-MsgFieldExists1") & " " & txtMyField.Text & ". " & Language.DISPLAYTEXT("plwiz-MsgFieldExists2"), "DraleZa - " & Language.DISPLAYTEXT("plwiz-PListWiz"), MessageBoxButtons.OK, MessageBoxIcon.Information)
                     Exit Sub
                 End If
             Next

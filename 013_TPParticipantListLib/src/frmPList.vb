@@ -224,7 +224,8 @@ Partial Friend Class frmPList
     '
     '*******************************************************************************
     Public Sub SetFormText()
-        With Language
+        ' Language is a module, so the With takes an object that holds its DISPLAYTEXT table.
+        With New With {Key .DISPLAYTEXT = Language.DISPLAYTEXT}
             Me.btnModify.Text = .DISPLAYTEXT("plwiz-Edit") ' changed 11/14/03
             Me.ToolTip1.SetToolTip(btnModify, .DISPLAYTEXT("plwiz-TTipEdit")) ' added 11/14/03
             Me.ToolBarButton5.ToolTipText = .DISPLAYTEXT("plwiz-TTipAddFields")

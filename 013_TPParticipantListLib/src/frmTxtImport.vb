@@ -219,8 +219,10 @@ Friend Class frmTxtImport
         Me.PVGridView.Visible = False
 
         PVGridView.SelectAll()
-        ' The grid content reaches PListData as text, by way of the clipboard.
-        Clipboard.SetDataObject(PVGridView.GetClipboardContent(), False)
+        ' The grid content reaches PListData as text, by way of the clipboard. Only its text goes
+        ' there (Mono's clipboard blocks on the grid's other formats), its rows ended by CrLf as
+        ' the paste splits them (Mono's grid ends them by Lf).
+        Clipboard.SetDataObject(PVGridView.GetClipboardContent().GetText().Replace(vbCrLf, vbLf).Replace(vbLf, vbCrLf), False)
 
         PListData.m_sText = CStr(Clipboard.GetDataObject.GetData(System.Type.GetType("System.String")))
 

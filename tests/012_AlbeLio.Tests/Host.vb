@@ -5,44 +5,13 @@ Imports System.Threading
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 ''' <summary>
-''' Runs AlbeLio's main window in the test process as its start does, on one UI thread, and
-''' answers its modal dialogs.
+''' Runs AlbeLio's main window in the test process as its start does, on the UI thread of Ui.
 ''' </summary>
 Public Module Host
-    Private ReadOnly m_oWork As New Concurrent.BlockingCollection(Of Action)
-    Private m_oThread As Thread
-
     Public ReadOnly Property Docs As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Personal), "DraleZa")
     Public ReadOnly Property AppData As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), "AlvaTra", "DraleZa")
     Public ReadOnly Property Sessions As String = Path.Combine(Docs, "Sessions")
     Public ReadOnly Property Backup As String = Path.Combine(Sessions, "Backup")
-
-    ''' <summary>Runs work on the UI thread and waits for it; its exception is thrown here.</summary>
-    Public Sub OnUi(ByVal work As Action)
-        If m_oThread Is Nothing Then
-            m_oThread = New Thread(Sub()
-                                       For Each a As Action In m_oWork.GetConsumingEnumerable()
-                                           a()
-                                       Next
-                                   End Sub)
-            m_oThread.SetApartmentState(ApartmentState.STA)
-            m_oThread.IsBackground = True
-            m_oThread.Start()
-        End If
-        Dim oError As Exception = Nothing
-        Dim oDone As New ManualResetEventSlim()
-        m_oWork.Add(Sub()
-                        Try
-                            work()
-                        Catch ex As Exception
-                            oError = ex
-                        Finally
-                            oDone.Set()
-                        End Try
-                    End Sub)
-        If Not oDone.Wait(TimeSpan.FromSeconds(60)) Then Throw New TimeoutException("UI work did not end")
-        If oError IsNot Nothing Then Throw New Exception("UI work failed", oError)
-    End Sub
 
     ''' <summary>
     ''' Runs a test on the UI thread against the main window, started from empty folders as the
@@ -79,14 +48,6 @@ Public Module Host
         Return oForm
     End Function
 
-    Public Sub Pump(ByVal ms As Integer)
-        Dim tEnd As Date = Now.AddMilliseconds(ms)
-        Do
-            Application.DoEvents()
-            Thread.Sleep(20)
-        Loop While Now < tEnd
-    End Sub
-
     ''' <summary>Calls a private member of the form, as its event would.</summary>
     Public Function CallPrivate(ByVal oForm As Object, ByVal sName As String, ParamArray args() As Object) As Object
         Return oForm.GetType().GetMethod(sName, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).Invoke(oForm, args)
@@ -97,64 +58,6 @@ Public Module Host
         CallPrivate(oForm, sHandler, oBar, New ToolBarButtonClickEventArgs(oBar.Buttons(iButton)))
     End Sub
 
-    ''' <summary>
-    ''' Answers the next modal dialogs in turn while work runs: a message box by the caption of
-    ''' the button to click, a file dialog by the path to type, an input box by the text to type. Returns the texts of the dialogs met.
-    ''' </summary>
-    Public Function Answering(ByVal work As Action, ParamArray answers() As String) As List(Of String)
-        Dim lSeen As New List(Of String)
-        Dim iNext As Integer = 0
-        Dim oTimer As New System.Windows.Forms.Timer With {.Interval = 150}
-        AddHandler oTimer.Tick, Sub()
-                                    For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
-                                        If Not f.Modal OrElse iNext >= answers.Length Then Continue For
-                                        Dim lButtons As List(Of Button) = AllControls(f).OfType(Of Button).ToList()
-                                        Dim oCombo As ComboBox = AllControls(f).OfType(Of ComboBox).FirstOrDefault(Function(c) c.Name = "fileNameComboBox" OrElse c.DropDownStyle = ComboBoxStyle.DropDown)
-                                        If f.GetType().Name.Contains("MessageBox") Then
-                                            lSeen.Add(String.Join(" ", AllControls(f).Select(Function(c) c.Text)) & " " & f.Text & " " & MessageText(f))
-                                            Dim oButton As Button = lButtons.FirstOrDefault(Function(b) b.Text.Replace("&", "") = answers(iNext))
-                                            iNext += 1
-                                            If oButton IsNot Nothing Then oButton.PerformClick()
-                                        ElseIf oCombo IsNot Nothing Then
-                                            lSeen.Add(f.Text)
-                                            oCombo.Text = answers(iNext)
-                                            iNext += 1
-                                            Dim oButton As Button = lButtons.FirstOrDefault(Function(b) {"Open", "Save", "OK"}.Contains(b.Text.Replace("&", "")))
-                                            If oButton IsNot Nothing Then oButton.PerformClick()
-                                        ElseIf AllControls(f).OfType(Of TextBox).Any() Then
-                                            ' An input box: the answer is typed, then OK.
-                                            lSeen.Add(f.Text)
-                                            AllControls(f).OfType(Of TextBox).First().Text = answers(iNext)
-                                            iNext += 1
-                                            Dim oButton As Button = lButtons.FirstOrDefault(Function(b) b.Text.Replace("&", "") = "OK")
-                                            If oButton IsNot Nothing Then oButton.PerformClick()
-                                        End If
-                                    Next
-                                End Sub
-        oTimer.Start()
-        Try
-            work()
-            Pump(300)
-        Finally
-            oTimer.Stop()
-            oTimer.Dispose()
-        End Try
-        Return lSeen
-    End Function
-
-    Private Function MessageText(ByVal f As Form) As String
-        Dim fld As FieldInfo = f.GetType().GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic)
-        Return If(fld Is Nothing, "", CStr(fld.GetValue(f)))
-    End Function
-
-    Private Function AllControls(ByVal c As Control) As IEnumerable(Of Control)
-        Dim l As New List(Of Control)
-        For Each child As Control In c.Controls
-            l.Add(child)
-            l.AddRange(AllControls(child))
-        Next
-        Return l
-    End Function
 
     ''' <summary>
     ''' Starts AlbeLio.exe under Mono as the README's start command does, with HOME in a new

@@ -15,12 +15,6 @@ Public Class SessionJobTests
         Next
     End Sub
 
-    Private Shared Function Load(ByVal sFile As String) As XmlDocument
-        Dim doc As New XmlDocument()
-        doc.Load(sFile)
-        Return doc
-    End Function
-
     ''' <summary>The TPSession.xml of a session file.</summary>
     Private Shared Function SessionOf(ByVal sTpz As String) As XmlDocument
         Using z As ZipArchive = ZipFile.OpenRead(sTpz)
@@ -78,7 +72,7 @@ Public Class SessionJobTests
                      Dim sOut As String = Path.Combine(Path.GetTempPath(), "draleza-out.xml")
                      File.Delete(sOut)
                      Answering(Sub() f.BtnExtractSessionXML.PerformClick(), sOut, "OK")
-                     Assert.Equal("Reports", Load(sOut).DocumentElement.GetAttribute("name"))
+                     Assert.Equal("Reports", LoadXml(sOut).DocumentElement.GetAttribute("name"))
                  End Sub)
     End Sub
 
@@ -90,14 +84,14 @@ Public Class SessionJobTests
                      Dim sOut As String = Path.Combine(Path.GetTempPath(), "draleza-out.tpp")
                      File.Delete(sOut)
                      Answering(Sub() f.BtnExtractPartList.PerformClick(), sOut, "OK")
-                     Dim doc As XmlDocument = Load(sOut)
+                     Dim doc As XmlDocument = LoadXml(sOut)
                      Assert.Equal("participantlist", doc.DocumentElement.Name)
                      Assert.NotNull(doc.SelectSingleNode("//headeritems/item[@type='group' and .='Second']"))
                      Dim oDi As XmlElement = CType(doc.SelectSingleNode("//participant[@location='Room2']"), XmlElement)
                      Assert.Equal("True", oDi.SelectSingleNode("group[@name='Second']").InnerText)
                      Assert.Null(oDi.SelectSingleNode("group[@name='First']"))
 
-                     Dim xDoc As XmlDocument = Load(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Data", "Reports.xml"))
+                     Dim xDoc As XmlDocument = LoadXml(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Data", "Reports.xml"))
                      xDoc.DocumentElement.RemoveChild(xDoc.SelectSingleNode("/session/participantlist"))
                      Dim sNoList As String = Path.Combine(Path.GetTempPath(), "draleza-nolist.xml")
                      xDoc.Save(sNoList)

@@ -1,0 +1,216 @@
+Imports System.Xml
+
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' The participant-list library through its public classes, as a presenting program calls it:
+''' the wizard, the Participant Information Dialog and the caption-to-key map.
+''' </summary>
+Public Class ParticipantListTests
+    Private Shared ReadOnly Property Participants As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Personal), "DraleZa", "Participants")
+
+    ''' <summary>
+    ''' Runs work on the UI thread while a timer calls drive with each open form (and oMain), one
+    ''' call at a time, until work returns.
+    ''' </summary>
+    Private Shared Sub Driving(ByVal work As Action, ByVal drive As Action(Of Form), Optional ByVal oMain As Form = Nothing)
+        OnUi(Sub()
+                 Dim bBusy As Boolean
+                 Dim oTimer As New Timer With {.Interval = 100}
+                 AddHandler oTimer.Tick, Sub()
+                                             If bBusy Then Return
+                                             bBusy = True
+                                             Try
+                                                 ' Mono may drop the main form from OpenForms once a dialog over it has closed.
+                                                 Dim lForms As List(Of Form) = Application.OpenForms.Cast(Of Form).ToList()
+                                                 If oMain IsNot Nothing AndAlso oMain.Visible AndAlso Not lForms.Contains(oMain) Then lForms.Add(oMain)
+                                                 For Each f As Form In lForms
+                                                     drive(f)
+                                                 Next
+                                             Finally
+                                                 bBusy = False
+                                             End Try
+                                         End Sub
+                 oTimer.Start()
+                 Try
+                     work()
+                 Finally
+                     oTimer.Dispose()
+                 End Try
+             End Sub)
+    End Sub
+
+    ''' <summary>A copy of the hand-made list (Data/List.tpp) in a new file.</summary>
+    Private Shared Function ListCopy() As String
+        Dim sFile As String = Path.Combine(Path.GetTempPath(), "plist-" & Guid.NewGuid().ToString("N") & ".tpp")
+        File.Copy(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Data", "List.tpp"), sFile)
+        Return sFile
+    End Function
+
+    <Fact>
+    Public Sub Wizard_WritesTheListOfTheCurrentLocations_AndOpensItInTheDialog()
+        Dim sAppData As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), "AlvaTra", "DraleZa")
+        Directory.CreateDirectory(sAppData)
+        File.WriteAllText(Path.Combine(sAppData, "responsedevices.xml"), "<responsedevices/>")
+        If Directory.Exists(Participants) Then Array.ForEach(Directory.GetFiles(Participants, "Class A*"), AddressOf File.Delete)
+        Dim Locations(0, 2) As String
+        Locations(0, 0) = "COM3" : Locations(0, 1) = "1" : Locations(0, 2) = "3"
+        Dim sPath As String = Nothing
+        Dim bDialog As Boolean, bStarted As Boolean
+        Driving(Sub() sPath = New TPParticipantListWizard().ShowWizard(Locations),
+                Sub(f)
+                    If AnswerMessage(f) IsNot Nothing Then Return
+                    If TypeOf f Is TPPartInfoDialog AndAlso Application.OpenForms.Count <= 2 Then
+                        bDialog = True
+                        f.BeginInvoke(New Action(AddressOf f.Close))
+                    ElseIf TypeOf f Is frmPList AndAlso Not bStarted Then
+                        bStarted = True
+                        Dim w As frmPList = CType(f, frmPList)
+                        w.txtNamePlist.Text = "Class A"
+                        w.optCurrent.Checked = True
+                        For i As Integer = 1 To 4
+                            w.btnNext.PerformClick()
+                            Pump(100)
+                        Next
+                        f.BeginInvoke(New Action(Sub() w.btnNext.PerformClick()))
+                    End If
+                End Sub)
+        Assert.Equal(Path.Combine(Participants, "Class A.tpp"), sPath.Replace("\", "/"))
+        Assert.True(bDialog, "the list opens in the Participant Information Dialog")
+        Dim doc As XmlDocument = LoadXml(sPath)
+        Assert.Equal({"COM3:1", "COM3:2", "COM3:3"}, doc.SelectNodes("//participant").Cast(Of XmlElement).Select(Function(p) p.GetAttribute("location") & ":" & p.GetAttribute("unitid")).ToArray())
+        Assert.Equal({"Location", "Device #", "Last Name", "First Name", "Device ID", "Student ID"}, doc.SelectNodes("//headeritems/item").Cast(Of XmlElement).Select(Function(i) i.InnerText).ToArray())
+    End Sub
+
+    ''' <summary>A caption shown in another language (Language.xml, section partlist) turns back into its English key.</summary>
+    <Fact>
+    Public Sub GetKeyFromValueShared_TurnsATranslatedCaptionBackIntoItsKey()
+        Dim sFile As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), "AlvaTra", "DraleZa", "Language.xml")
+        Directory.CreateDirectory(Path.GetDirectoryName(sFile))
+        File.WriteAllText(sFile, "<Language><partlist><String Key=""Voting Weight"">Stimmgewicht</String></partlist></Language>")
+        Try
+            Language.InitLanguage()
+            Dim oWizard As New TPParticipantListWizard()
+            Assert.Equal("Voting Weight", oWizard.GetKeyFromValueShared("Stimmgewicht"))
+            Assert.Equal("Shoe", oWizard.GetKeyFromValueShared("Shoe"))
+        Finally
+            File.Delete(sFile)
+            Language.InitLanguage()
+        End Try
+    End Sub
+    ''' <summary>Answers a message box with OK (or No) and returns its text; Nothing for any other form.</summary>
+    Private Shared Function AnswerMessage(ByVal f As Form) As String
+        If Not f.GetType().Name.Contains("MessageBox") Then Return Nothing
+        Dim sText As String = String.Join(" ", AllControls(f).Select(Function(c) c.Text)) & " " & CStr(f.GetType().GetField("msgbox_text", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)?.GetValue(f))
+        Dim lButtons As List(Of Button) = AllControls(f).OfType(Of Button).ToList()
+        Dim oButton As Button = If(lButtons.FirstOrDefault(Function(b) b.Text.Replace("&", "") = "OK"), lButtons.FirstOrDefault(Function(b) b.Text.Replace("&", "") = "No"))
+        f.BeginInvoke(New Action(Sub() oButton.PerformClick()))
+        Return sText
+    End Function
+
+    ''' <summary>
+    ''' Edit the list in the dialog: a duplicate Device ID and a bad voting weight are marked and
+    ''' block saving; once mended, Save writes a list that opens again with the same content.
+    ''' </summary>
+    <Fact>
+    Public Sub Dialog_DuplicateIdsAndBadWeightsBlockSaving_SaveWritesTheEdits()
+        Dim sFile As String = ListCopy()
+        Dim lSeen As New List(Of String)
+        Dim iStage As Integer = 0
+        Driving(Sub() Call New TPPartInfoDialog().ShowPartInfoDialog(sFile),
+                Sub(f)
+                    Dim sMessage As String = AnswerMessage(f)
+                    If sMessage IsNot Nothing Then lSeen.Add(sMessage) : Return
+                    If Not TypeOf f Is TPPartInfoDialog OrElse Application.OpenForms.Count > 1 Then Return
+                    Dim d As TPPartInfoDialog = CType(f, TPPartInfoDialog)
+                    If d.PLGridView.Rows.Count < 2 Then Return
+                    Select Case iStage
+                        Case 0
+                            d.PLGridView("fld-Device ID", 1).Value = "AB12"
+                            d.BeginInvoke(New Action(Sub() d.mnuSave.PerformClick()))
+                        Case 1
+                            d.PLGridView("fld-Device ID", 1).Value = "AB14"
+                            d.PLGridView("fld-Voting Weight", 1).Value = "0"
+                            d.BeginInvoke(New Action(Sub() d.mnuSave.PerformClick()))
+                        Case 2
+                            d.PLGridView("fld-Voting Weight", 1).Value = "3"
+                            d.BeginInvoke(New Action(Sub() d.mnuSave.PerformClick()))
+                        Case 3
+                            d.BeginInvoke(New Action(Sub() d.btnDone.PerformClick()))
+                    End Select
+                    iStage += 1
+                End Sub)
+        Assert.Equal(3, lSeen.Count)
+        Assert.Contains(Language.DISPLAYTEXT("InfoDlg-DupsFound1"), lSeen(0))
+        Assert.Contains(Language.DISPLAYTEXT("InfoDlg-InvalWeight1"), lSeen(1))
+        Assert.Contains(Language.DISPLAYTEXT("InfoDlg-Saved"), lSeen(2))
+        Dim doc As XmlDocument = LoadXml(sFile)
+        Assert.Equal("7", CType(doc.SelectSingleNode("//headeritems"), XmlElement).GetAttribute("count"))
+        Dim oJones As XmlElement = CType(doc.SelectSingleNode("//participant[@unitid='2']"), XmlElement)
+        Assert.Equal("AB14", oJones.GetAttribute("id"))
+        Assert.Equal("3", oJones.SelectSingleNode("weight").InnerText)
+        Assert.Equal("40", oJones.SelectSingleNode("custom[@name='Shoe']").InnerText)
+        Assert.Equal("True", doc.SelectSingleNode("//participant[@unitid='1']/group[@name='Team A']").InnerText)
+    End Sub
+    ''' <summary>Import into the open list: comma-separated text, and the first sheet of an .xls file, land from the first row on and are saved.</summary>
+    <Theory>
+    <InlineData(False)>
+    <InlineData(True)>
+    Public Sub Dialog_ImportsDelimitedTextAndExcelFromTheFirstRow(ByVal bXls As Boolean)
+        Dim sFile As String = ListCopy()
+        Dim sImport As String = Path.Combine(Path.GetTempPath(), "plist-import" & If(bXls, ".xls", ".txt"))
+        Dim rows As String()() = {New String() {"Brown", "CC01", "1", "44"}, New String() {"Green", "CC02", "2", "45"}}
+        If bXls Then
+            Dim wb As New NPOI.HSSF.UserModel.HSSFWorkbook()
+            Dim ws = wb.CreateSheet("Sheet1")
+            For r As Integer = 0 To 1
+                Dim oRow = ws.CreateRow(r)
+                For c As Integer = 0 To 3
+                    oRow.CreateCell(c).SetCellValue(rows(r)(c))
+                Next
+            Next
+            Using fs As New FileStream(sImport, FileMode.Create)
+                wb.Write(fs)
+            End Using
+        Else
+            File.WriteAllText(sImport, String.Join(vbCrLf, rows.Select(Function(r) String.Join(",", r))))
+        End If
+        Dim iStage As Integer = 0
+        Dim bImported As Boolean
+        Dim oDialog As New TPPartInfoDialog()
+        Driving(Sub() oDialog.ShowPartInfoDialog(sFile),
+                Sub(f)
+                    If AnswerMessage(f) IsNot Nothing Then Return
+                    Dim oCombo As ComboBox = AllControls(f).OfType(Of ComboBox).FirstOrDefault(Function(c) c.Name = "fileNameComboBox" OrElse c.DropDownStyle = ComboBoxStyle.DropDown)
+                    If oCombo IsNot Nothing AndAlso TypeOf f IsNot frmTxtImport Then
+                        oCombo.Text = sImport
+                        Dim oOpen As Button = AllControls(f).OfType(Of Button).First(Function(b) b.Text.Replace("&", "") = "Open")
+                        f.BeginInvoke(New Action(Sub() oOpen.PerformClick()))
+                    ElseIf TypeOf f Is frmTxtImport Then
+                        Dim t As frmTxtImport = CType(f, frmTxtImport)
+                        If Not bXls Then t.radComma.Checked = True
+                        bImported = True
+                        t.btnImport.PerformClick()
+                    ElseIf f Is oDialog AndAlso Not Application.OpenForms.Cast(Of Form).Any(Function(x) x IsNot oDialog) Then
+                        Dim d As TPPartInfoDialog = CType(f, TPPartInfoDialog)
+                        If d.PLGridView.Rows.Count < 2 Then Return
+                        If iStage = 0 Then
+                            d.PLGridView.CurrentCell = d.PLGridView(4, 1)
+                            d.BeginInvoke(New Action(Sub() d.mnuGetDelText.PerformClick()))
+                        ElseIf iStage = 1 Then
+                            ' The import has landed once the dialog has taken its text.
+                            If Not bImported OrElse PListData.m_sText IsNot Nothing Then Return
+                            d.BeginInvoke(New Action(Sub() d.mnuSave.PerformClick()))
+                        Else
+                            d.BeginInvoke(New Action(Sub() d.btnDone.PerformClick()))
+                        End If
+                        iStage += 1
+                    End If
+                End Sub, oDialog)
+        Dim doc As XmlDocument = LoadXml(sFile)
+        Dim oFirst As XmlElement = CType(doc.SelectSingleNode("//participant[@unitid='1']"), XmlElement)
+        Assert.Equal("Brown", oFirst.SelectSingleNode("lastname").InnerText)
+        Assert.Equal("CC01", oFirst.GetAttribute("id"))
+        Assert.Equal("45", doc.SelectSingleNode("//participant[@unitid='2']/custom[@name='Shoe']").InnerText)
+    End Sub
+End Class

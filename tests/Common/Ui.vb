@@ -1,0 +1,112 @@
+Imports System.Reflection
+Imports System.Threading
+
+''' <summary>
+''' One UI thread for the tests of a part, and the answers to the modal dialogs that its forms
+''' show (shared by the test projects).
+''' </summary>
+Public Module Ui
+    Private ReadOnly m_oWork As New Concurrent.BlockingCollection(Of Action)
+    Private m_oThread As Thread
+
+    ''' <summary>Runs work on the UI thread and waits for it; its exception is thrown here.</summary>
+    Public Sub OnUi(ByVal work As Action)
+        If m_oThread Is Nothing Then
+            m_oThread = New Thread(Sub()
+                                       For Each a As Action In m_oWork.GetConsumingEnumerable()
+                                           a()
+                                       Next
+                                   End Sub)
+            m_oThread.SetApartmentState(ApartmentState.STA)
+            m_oThread.IsBackground = True
+            m_oThread.Start()
+        End If
+        Dim oError As Exception = Nothing
+        Dim oDone As New ManualResetEventSlim()
+        m_oWork.Add(Sub()
+                        Try
+                            work()
+                        Catch ex As Exception
+                            oError = ex
+                        Finally
+                            oDone.Set()
+                        End Try
+                    End Sub)
+        If Not oDone.Wait(TimeSpan.FromSeconds(60)) Then Throw New TimeoutException("UI work did not end")
+        If oError IsNot Nothing Then Throw New Exception("UI work failed", oError)
+    End Sub
+
+    Public Sub Pump(ByVal ms As Integer)
+        Dim tEnd As Date = Now.AddMilliseconds(ms)
+        Do
+            Application.DoEvents()
+            Thread.Sleep(20)
+        Loop While Now < tEnd
+    End Sub
+
+    ''' <summary>
+    ''' Answers the next modal dialogs in turn while work runs: a message box by the caption of
+    ''' the button to click, a file dialog by the path to type, an input box by the text to type. Returns the texts of the dialogs met.
+    ''' </summary>
+    Public Function Answering(ByVal work As Action, ParamArray answers() As String) As List(Of String)
+        Dim lSeen As New List(Of String)
+        Dim iNext As Integer = 0
+        Dim oTimer As New System.Windows.Forms.Timer With {.Interval = 150}
+        AddHandler oTimer.Tick, Sub()
+                                    For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
+                                        If Not f.Modal OrElse iNext >= answers.Length Then Continue For
+                                        Dim lButtons As List(Of Button) = AllControls(f).OfType(Of Button).ToList()
+                                        Dim oCombo As ComboBox = AllControls(f).OfType(Of ComboBox).FirstOrDefault(Function(c) c.Name = "fileNameComboBox" OrElse c.DropDownStyle = ComboBoxStyle.DropDown)
+                                        If f.GetType().Name.Contains("MessageBox") Then
+                                            lSeen.Add(String.Join(" ", AllControls(f).Select(Function(c) c.Text)) & " " & f.Text & " " & MessageText(f))
+                                            Dim oButton As Button = lButtons.FirstOrDefault(Function(b) b.Text.Replace("&", "") = answers(iNext))
+                                            iNext += 1
+                                            If oButton IsNot Nothing Then oButton.PerformClick()
+                                        ElseIf oCombo IsNot Nothing Then
+                                            lSeen.Add(f.Text)
+                                            oCombo.Text = answers(iNext)
+                                            iNext += 1
+                                            Dim oButton As Button = lButtons.FirstOrDefault(Function(b) {"Open", "Save", "OK"}.Contains(b.Text.Replace("&", "")))
+                                            If oButton IsNot Nothing Then oButton.PerformClick()
+                                        ElseIf AllControls(f).OfType(Of TextBox).Any() Then
+                                            ' An input box: the answer is typed, then OK.
+                                            lSeen.Add(f.Text)
+                                            AllControls(f).OfType(Of TextBox).First().Text = answers(iNext)
+                                            iNext += 1
+                                            Dim oButton As Button = lButtons.FirstOrDefault(Function(b) b.Text.Replace("&", "") = "OK")
+                                            If oButton IsNot Nothing Then oButton.PerformClick()
+                                        End If
+                                    Next
+                                End Sub
+        oTimer.Start()
+        Try
+            work()
+            Pump(300)
+        Finally
+            oTimer.Stop()
+            oTimer.Dispose()
+        End Try
+        Return lSeen
+    End Function
+
+    Private Function MessageText(ByVal f As Form) As String
+        Dim fld As FieldInfo = f.GetType().GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic)
+        Return If(fld Is Nothing, "", CStr(fld.GetValue(f)))
+    End Function
+
+    ''' <summary>An XML file as a document.</summary>
+    Public Function LoadXml(ByVal sFile As String) As Xml.XmlDocument
+        Dim doc As New Xml.XmlDocument()
+        doc.Load(sFile)
+        Return doc
+    End Function
+
+    Public Function AllControls(ByVal c As Control) As IEnumerable(Of Control)
+        Dim l As New List(Of Control)
+        For Each child As Control In c.Controls
+            l.Add(child)
+            l.AddRange(AllControls(child))
+        Next
+        Return l
+    End Function
+End Module

@@ -17,6 +17,8 @@ Public Class ZaltaRo
     End Sub
 
     Private Sub InitializeObj()
+        ' The texts (such as "NA" for no licence code) load on first use.
+        If Language.DISPLAYTEXT.Count = 0 Then Language.InitLanguage()
         If Not IO.Directory.Exists(COMMONAPPDATA) Then
             IO.Directory.CreateDirectory(COMMONAPPDATA)
         End If

@@ -17,6 +17,10 @@ namespace EVENGINE2Lib {
     [ComImport()]
     public class DataAccessClass : IDataAccess, DataAccess, _IDataEvents_Event {
         
+        public virtual extern event _IDataEvents_OnLoadDataEventHandler OnLoadData;
+        
+        public virtual extern event _IDataEvents_OnUnLoadDataEventHandler OnUnLoadData;
+        
         [DispId(0x60020000)]
         public virtual extern void LoadFile([In()] [MarshalAs(UnmanagedType.BStr)] String fileName);
         

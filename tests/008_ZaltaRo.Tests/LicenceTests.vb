@@ -69,4 +69,28 @@ Public Class LicenceTests
     Private Shared Function CallPrivate(ByVal o As Object, ByVal sName As String, ParamArray args() As Object) As Object
         Return o.GetType().GetMethod(sName, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public).Invoke(o, args)
     End Function
+    ''' <summary>Proxy settings: a manual address and port are kept and shown again; credentials take the DES path, which ends in its message.</summary>
+    <Fact>
+    Public Sub ProxySettings_ManualAddressIsKept_CredentialsEndInTheDesMessage()
+        OnUi(Sub()
+                 Dim f As New Global.ZaltaRo.frmProxySettings()
+                 f.Show()
+                 f.radManual.Checked = True
+                 f.txtAddress.Text = "proxy.invalid"
+                 f.txtPort.Text = "8080"
+                 f.btnDone.PerformClick()
+                 Dim g As New Global.ZaltaRo.frmProxySettings()
+                 g.Show()
+                 Assert.Equal("proxy.invalid", g.txtAddress.Text)
+                 Assert.Equal("8080", g.txtPort.Text)
+                 Assert.True(g.radManual.Checked)
+                 g.chkAuth.Checked = True
+                 g.txtuser.Text = "ann"
+                 Dim ex As Exception = Record.Exception(Sub() g.btnDone.PerformClick())
+                 Assert.IsType(Of NotSupportedException)(ex)
+                 Assert.Contains("DES strings are not handled", ex.Message)
+                 g.Dispose()
+                 f.Dispose()
+             End Sub)
+    End Sub
 End Class

@@ -27,31 +27,54 @@ Public Class LicenceTests
         Assert.False(oLicence.VerifyUserArea("0A1B-C3D00005A0000000000"))
     End Sub
 
-    ''' <summary>The activation wizard shows its three information dialogs with their texts; closed, it leaves no licence.</summary>
+    ''' <summary>
+    ''' The activation wizard: its information dialogs show their texts; the field checks name the
+    ''' wrong code, the blank name and the bad e-mail; phone activation refuses a wrong code and web
+    ''' activation ends in the DES message; nothing is written as a licence.
+    ''' </summary>
     <Fact>
-    Public Sub Activation_ShowsTheInformationDialogs_AndCancelledActivatesNothing()
-        Dim lTexts As New List(Of String)
-        Dim bClicked As Boolean
-        Dim oLicence As New Global.ZaltaRo.ZaltaRo()
+    Public Sub Activation_ChecksTheFields_AndRefusesPhoneAndWebActivation()
+        Dim lSeen As New List(Of String)
+        Dim oWebError As Exception = Nothing
+        Dim bStarted As Boolean
+        Dim sStore As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData), "AlvaTra", "DraleZa", "Common", "appdata.dat")
+        If File.Exists(sStore) Then File.Delete(sStore)
+        Dim oLicence As New Global.ZaltaRo.ZaltaRo(New ResponsiveInnovations.RIDevice())
         Dim bResult As Boolean = True
         OnUi(Sub()
                  Dim oTimer As New Timer With {.Interval = 150}
                  AddHandler oTimer.Tick, Sub()
                                              For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
                                                  If TypeOf f Is Global.ZaltaRo.frmInformation Then
-                                                     lTexts.Add(f.Text & ": " & AllControls(f).OfType(Of TextBox).First().Text)
+                                                     lSeen.Add(f.Text & ": " & AllControls(f).OfType(Of TextBox).First().Text)
                                                      f.Close()
-                                                 ElseIf TypeOf f Is Global.ZaltaRo.frmActivate AndAlso Application.OpenForms.Count = 1 Then
+                                                 ElseIf f.GetType().Name.Contains("MessageBox") Then
+                                                     lSeen.Add(CStr(f.GetType().GetField("msgbox_text", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(f)))
+                                                     AllControls(f).OfType(Of Button).First().PerformClick()
+                                                 ElseIf TypeOf f Is Global.ZaltaRo.frmActivate AndAlso Not bStarted Then
+                                                     bStarted = True
                                                      Dim a As Global.ZaltaRo.frmActivate = CType(f, Global.ZaltaRo.frmActivate)
-                                                     If Not bClicked Then
-                                                         bClicked = True
-                                                         a.BeginInvoke(New Action(Sub()
-                                                                                      CallPrivate(a, "lblDongle_Click", a, EventArgs.Empty)
-                                                                                      CallPrivate(a, "lblPrivacy_Click", a, EventArgs.Empty)
-                                                                                      CallPrivate(a, "lblEvaluate_Click", a, EventArgs.Empty)
-                                                                                      a.Close()
-                                                                                  End Sub))
-                                                     End If
+                                                     a.BeginInvoke(New Action(Sub()
+                                                                                  For Each sLink As String In {"lblDongle_Click", "lblPrivacy_Click", "lblEvaluate_Click"}
+                                                                                      CallPrivate(a, sLink, a, EventArgs.Empty)
+                                                                                  Next
+                                                                                  a.btnNext.PerformClick()
+                                                                                  a.btnNext.PerformClick()
+                                                                                  a.txtLC1.Text = "ABCD" : a.txtLC2.Text = "EFGH" : a.txtLC3.Text = "IJKL" : a.txtLC4.Text = "MNOP"
+                                                                                  a.txtName.Text = "" : a.txtEmail.Text = "ann"
+                                                                                  a.btnNext.PerformClick()
+                                                                                  a.txtLC1.Text = "ABAD" : a.txtName.Text = "Ann" : a.txtPhone.Text = "555" : a.txtEmail.Text = "ann@example.org"
+                                                                                  a.txtOrg.Text = "School" : a.txtZip.Text = "1000" : a.txtCountry.Text = "NL"
+                                                                                  a.optPhone.Checked = True
+                                                                                  a.btnNext.PerformClick()
+                                                                                  a.txtActivation.Text = "1"
+                                                                                  a.btnNext.PerformClick()
+                                                                                  a.btnBack.PerformClick()
+                                                                                  a.optOnline.Checked = True
+                                                                                  a.btnNext.PerformClick()
+                                                                                  oWebError = Record.Exception(Sub() a.btnNext.PerformClick())
+                                                                                  a.btnCancel.PerformClick()
+                                                                              End Sub))
                                                  End If
                                              Next
                                          End Sub
@@ -59,11 +82,19 @@ Public Class LicenceTests
                  bResult = oLicence.ActivateLicense()
                  oTimer.Dispose()
              End Sub)
+        Dim D As Func(Of String, String) = Function(k) CStr(Global.ZaltaRo.Language.DISPLAYTEXT(k))
+        Assert.Contains(lSeen, Function(t) t = D("Dongle-Whatis") & ": " & D("Dongle-Define"))
+        Assert.Contains(lSeen, Function(t) t.Contains(D("Privacy-EmailStatement")))
+        Assert.Contains(lSeen, Function(t) t.Contains(D("Evaluate-Define")))
+        Dim sChecks As String = lSeen.First(Function(t) t.StartsWith(D("Activate-MsgPleaseCorrect")))
+        Assert.Contains(D("Activate-ErrLicCodeInvalid"), sChecks)
+        Assert.Contains(D("Activate-ErrNameBlank"), sChecks)
+        Assert.Contains(D("Activate-ErrEmailInvalid"), sChecks)
+        Assert.Contains(D("Activate-MsgInvalidActCode"), lSeen)
+        Assert.IsType(Of NotSupportedException)(oWebError)
         Assert.False(bResult)
         Assert.False(oLicence.LicenseActivated)
-        Assert.Equal(3, lTexts.Count)
-        Assert.Contains(lTexts, Function(t) t.StartsWith(Global.ZaltaRo.Language.DISPLAYTEXT("Dongle-Whatis") & ": " & Global.ZaltaRo.Language.DISPLAYTEXT("Dongle-Define")))
-        Assert.Contains(lTexts, Function(t) t.Contains(Global.ZaltaRo.Language.DISPLAYTEXT("Privacy-EmailStatement")))
+        Assert.True(Not File.Exists(sStore) OrElse New FileInfo(sStore).Length = 0, "no licence record in the computer store")
     End Sub
 
     Private Shared Function CallPrivate(ByVal o As Object, ByVal sName As String, ParamArray args() As Object) As Object

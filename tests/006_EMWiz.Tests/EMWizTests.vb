@@ -1,0 +1,98 @@
+Imports System.Net
+Imports System.Net.Sockets
+
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' The Enterprise Manager dialogs through their public members, against the SOAP stand-in host
+''' (stubs/SoapHost, its data file web/em-data.xml) started on a free loopback port.
+''' </summary>
+Public Class EMWizTests
+    Implements IClassFixture(Of HostFixture)
+
+    Private ReadOnly m_sServer As String
+
+    Public Sub New(ByVal oHost As HostFixture)
+        m_sServer = oHost.Server
+    End Sub
+
+    <Fact>
+    Public Sub MainWizard_RefusesAWrongPassword_ThenReturnsTheCheckedClassesRosters()
+        Dim sRows(,) As String = Nothing
+        Dim lBad As New List(Of String)
+        Dim bStarted As Boolean
+        OnUi(Sub()
+                 Dim oTimer As New Timer With {.Interval = 150}
+                 AddHandler oTimer.Tick, Sub()
+                                             For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
+                                                 If TypeOf f Is Global.EMWiz.EMMainWiz AndAlso Not bStarted Then
+                                                     bStarted = True
+                                                     Dim w As Global.EMWiz.EMMainWiz = CType(f, Global.EMWiz.EMMainWiz)
+                                                     w.BeginInvoke(New Action(Sub()
+                                                                                  w.rdImp.Checked = True
+                                                                                  w.btnNext.PerformClick()
+                                                                                  w.server.Text = m_sServer : w.uname.Text = "teacher" : w.pass.Text = "wrong"
+                                                                                  w.btnNext.PerformClick()
+                                                                                  lBad.Add(w.lblBad.Text)
+                                                                                  w.pass.Text = "secret"
+                                                                                  w.btnNext.PerformClick()
+                                                                                  For Each i As ListViewItem In w.classList.Items
+                                                                                      i.Checked = i.Text.StartsWith("MATH1")
+                                                                                  Next
+                                                                                  w.btnNext.PerformClick()
+                                                                              End Sub))
+                                                 ElseIf f.GetType().Name.Contains("MessageBox") Then
+                                                     lBad.Add(CStr(f.GetType().GetField("msgbox_text", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(f)))
+                                                     AllControls(f).OfType(Of Button).First().PerformClick()
+                                                 End If
+                                             Next
+                                         End Sub
+                 oTimer.Start()
+                 sRows = New Global.EMWiz.EMMainWiz().ShowWizard()
+                 oTimer.Dispose()
+             End Sub)
+        Assert.NotEmpty(lBad(0))
+        Assert.Equal(1, sRows.GetLength(0))
+        Assert.Equal("MATH1 Algebra", sRows(0, 0))
+        Assert.StartsWith("Lee,Ann,0A1B2C,Ng,Bo,0A1B2D", sRows(0, 1))
+    End Sub
+
+    <Fact>
+    Public Sub StrippedWizard_ImportsTheChosenClassRoster()
+        Dim sList As String = Nothing
+        OnUi(Sub()
+                 Dim w As New Global.EMWiz.EMStrippedWiz()
+                 w.Show()
+                 w.Server.Text = m_sServer : w.TextUName.Text = "teacher" : w.TextPass.Text = "secret"
+                 w.LogIn.PerformClick()
+                 Assert.Equal({"MATH1 Algebra", "GEO2 Geography"}, w.classList.Items.Cast(Of Object).Select(Function(o) o.ToString()).ToArray())
+                 w.classList.SelectedIndex = 1
+                 w.Import.PerformClick()
+                 sList = w.getList()
+                 w.Dispose()
+             End Sub)
+        Assert.Equal("Oz,Cy,0A1B2E,", sList)
+    End Sub
+End Class
+
+''' <summary>Starts the SOAP stand-in host on a free loopback port for the tests, and ends it after.</summary>
+Public Class HostFixture
+    Implements IDisposable
+    Private ReadOnly m_oHost As Process
+    Public ReadOnly Property Server As String
+
+    Public Sub New()
+        Dim oSocket As New TcpListener(IPAddress.Loopback, 0)
+        oSocket.Start()
+        Dim iPort As Integer = CType(oSocket.LocalEndpoint, IPEndPoint).Port
+        oSocket.Stop()
+        Dim sExe As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "..", "..", "stubs", "SoapHost", "bin", "Debug", "net48", "SoapHost.exe"))
+        m_oHost = Process.Start(New ProcessStartInfo("mono", """" & sExe & """ " & iPort) With {.UseShellExecute = False, .RedirectStandardOutput = True})
+        m_oHost.StandardOutput.ReadLine()
+        Server = "http://127.0.0.1:" & iPort
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        If Not m_oHost.HasExited Then m_oHost.Kill()
+    End Sub
+End Class

@@ -42,7 +42,7 @@ Public Class EMWizTests
                                                                                   w.btnNext.PerformClick()
                                                                               End Sub))
                                                  ElseIf f.GetType().Name.Contains("MessageBox") Then
-                                                     lBad.Add(CStr(f.GetType().GetField("msgbox_text", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(f)))
+                                                     lBad.Add(MessageText(f))
                                                      AllControls(f).OfType(Of Button).First().PerformClick()
                                                  End If
                                              Next

@@ -49,7 +49,7 @@ Public Class LicenceTests
                                                      lSeen.Add(f.Text & ": " & AllControls(f).OfType(Of TextBox).First().Text)
                                                      f.Close()
                                                  ElseIf f.GetType().Name.Contains("MessageBox") Then
-                                                     lSeen.Add(CStr(f.GetType().GetField("msgbox_text", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).GetValue(f)))
+                                                     lSeen.Add(MessageText(f))
                                                      AllControls(f).OfType(Of Button).First().PerformClick()
                                                  ElseIf TypeOf f Is Global.ZaltaRo.frmActivate AndAlso Not bStarted Then
                                                      bStarted = True
@@ -96,10 +96,6 @@ Public Class LicenceTests
         Assert.False(oLicence.LicenseActivated)
         Assert.True(Not File.Exists(sStore) OrElse New FileInfo(sStore).Length = 0, "no licence record in the computer store")
     End Sub
-
-    Private Shared Function CallPrivate(ByVal o As Object, ByVal sName As String, ParamArray args() As Object) As Object
-        Return o.GetType().GetMethod(sName, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Public).Invoke(o, args)
-    End Function
     ''' <summary>Proxy settings: a manual address and port are kept and shown again; credentials take the DES path, which ends in its message.</summary>
     <Fact>
     Public Sub ProxySettings_ManualAddressIsKept_CredentialsEndInTheDesMessage()

@@ -48,11 +48,6 @@ Public Module Host
         Return oForm
     End Function
 
-    ''' <summary>Calls a private member of the form, as its event would.</summary>
-    Public Function CallPrivate(ByVal oForm As Object, ByVal sName As String, ParamArray args() As Object) As Object
-        Return oForm.GetType().GetMethod(sName, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).Invoke(oForm, args)
-    End Function
-
     ''' <summary>Clicks a toolbar button as the user would.</summary>
     Public Sub ClickToolBar(ByVal oForm As Object, ByVal oBar As ToolBar, ByVal iButton As Integer, ByVal sHandler As String)
         CallPrivate(oForm, sHandler, oBar, New ToolBarButtonClickEventArgs(oBar.Buttons(iButton)))

@@ -101,7 +101,7 @@ Public Class ParticipantListTests
     ''' <summary>Answers a message box with OK (or No) and returns its text; Nothing for any other form.</summary>
     Private Shared Function AnswerMessage(ByVal f As Form) As String
         If Not f.GetType().Name.Contains("MessageBox") Then Return Nothing
-        Dim sText As String = String.Join(" ", AllControls(f).Select(Function(c) c.Text)) & " " & CStr(f.GetType().GetField("msgbox_text", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)?.GetValue(f))
+        Dim sText As String = String.Join(" ", AllControls(f).Select(Function(c) c.Text)) & " " & MessageText(f)
         Dim lButtons As List(Of Button) = AllControls(f).OfType(Of Button).ToList()
         Dim oButton As Button = If(lButtons.FirstOrDefault(Function(b) b.Text.Replace("&", "") = "OK"), lButtons.FirstOrDefault(Function(b) b.Text.Replace("&", "") = "No"))
         f.BeginInvoke(New Action(Sub() oButton.PerformClick()))

@@ -89,9 +89,15 @@ Public Module Ui
         Return lSeen
     End Function
 
-    Private Function MessageText(ByVal f As Form) As String
+    ''' <summary>The text of a message box (Mono's form keeps it in a private field).</summary>
+    Public Function MessageText(ByVal f As Form) As String
         Dim fld As FieldInfo = f.GetType().GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic)
         Return If(fld Is Nothing, "", CStr(fld.GetValue(f)))
+    End Function
+
+    ''' <summary>Calls a private member of a form, as its event would.</summary>
+    Public Function CallPrivate(ByVal oForm As Object, ByVal sName As String, ParamArray args() As Object) As Object
+        Return oForm.GetType().GetMethod(sName, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).Invoke(oForm, args)
     End Function
 
     ''' <summary>An XML file as a document.</summary>

@@ -152,7 +152,11 @@ Class MyComm
             Return m_oPort.ReceivedBytesThreshold
         End Get
         Set(ByVal Value As Integer)
-            m_oPort.ReceivedBytesThreshold = Value
+            ' Mono's SerialPort has no setter for it.
+            Try
+                m_oPort.ReceivedBytesThreshold = Value
+            Catch ex As NotImplementedException
+            End Try
         End Set
     End Property
 

@@ -33,7 +33,7 @@ Public Class frmMagnify
         lstView.Refresh()
     End Sub
 
-    Private Sub lstView_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub lstView_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles lstView.Click
         Me.Close()
     End Sub
 
@@ -97,7 +97,7 @@ Public Class frmMagnify
         If LANGUAGEFILE.Substring(LANGUAGEFILE.Length - 1, 1) <> "\" Then
             LANGUAGEFILE = LANGUAGEFILE & "\"
         End If
-        LANGUAGEFILE = LANGUAGEFILE & "AlvaTra\DraleZa\language.xml"
+        LANGUAGEFILE = LANGUAGEFILE & "language.xml"
     End Sub
 
 End Class

@@ -60,7 +60,7 @@ Partial Friend Class frmSetup
         Label10.Text = DISPLAYTEXT("Setup-SearchForRespDevs")
         btnAgain.Text = DISPLAYTEXT("Setup-SearchAgain")
         btnMoveOn.Text = DISPLAYTEXT("Setup-NotFnd")
-        lblChannels.Text = DISPLAYTEXT("Setup-Channel:")
+        lblChannels.Text = DISPLAYTEXT("Setup-Channel")
         Label9.Text = DISPLAYTEXT("Setup-ProgFixed")
         Label15.Text = DISPLAYTEXT("Setup-EndDevNum")
         ToolTip1.SetToolTip(UseView, DISPLAYTEXT("Setup-RefreshCapacity"))

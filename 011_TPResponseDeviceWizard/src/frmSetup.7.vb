@@ -57,12 +57,12 @@ Partial Friend Class frmSetup
                 If sSerNum Is Nothing Then sSerNum = ""
                 sString = Split(sSerNum, vbCrLf) 'Split data by line
 
-                If sSerNum.Length > 2 AndAlso sSerNum.Substring(sSerNum.Length - 3) <> vbCrLf Then 'Only save what's after the last vbCrLf
-                    ' The last split piece is held in SBuffer and put in front of the next read.
+                If sSerNum.Length > 1 AndAlso sSerNum.Substring(sSerNum.Length - 2) <> vbCrLf Then 'Only save what's after the last vbCrLf
+                    ' The last split piece is held in SBuffer and put in front of the next read; it is not decoded now.
                     LocInfo.SBuffer = sString(UBound(sString))
                 End If
 
-                For i = 0 To UBound(sString) 'Check each line of data
+                For i = 0 To UBound(sString) - 1 'Check each line of data
                     ' A line holds a 6-character keypad ID and a 1-character answer. For example,
                     ' "0012343" gives ID "001234" and answer "3".
                     If Len(sString(i)) = 7 Then 'Does the Length equal 7?
@@ -332,7 +332,7 @@ Partial Friend Class frmSetup
                     LocInfo.SBuffer = sString(UBound(sString))
                 End If
 
-                For i = 0 To UBound(sString)
+                For i = 0 To UBound(sString) - 1
                     Select Case Len(sString(i))
                         ' Six characters means an electronic ID line. It is skipped when the
                         ' entity manager is in use.
@@ -388,7 +388,7 @@ Partial Friend Class frmSetup
                     LocInfo.SBuffer = sString(UBound(sString))
                 End If
 
-                For i = 0 To UBound(sString) 'Check each line of data
+                For i = 0 To UBound(sString) - 1 'Check each line of data
                     ' A full line is one block character followed by 50 keypad positions. The
                     ' value at position j is that keypad's key.
                     If sString(i).Length = 51 Then

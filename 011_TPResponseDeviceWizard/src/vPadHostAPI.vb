@@ -224,7 +224,7 @@ Public Class vPadHostAPI
       Return LBytesSent
     End Get
   End Property
-  Default Public Property Connected(ByVal connectionId As Integer) As Boolean
+  Default Public Property Item(ByVal connectionId As Integer) As Boolean
     Get
       Dim ConnectionNumber As Integer = 0
       For ConnectionNumber = 0 To Me.ClientSockets.Count - 1
@@ -376,7 +376,7 @@ Public Class vPadHostAPI
           Return Integer.Parse(remoteEP)
         End If
       Next
-      Return ""
+      Return 0
     End Get
   End Property
   Public Property SingleLineMode() As Boolean
@@ -631,6 +631,8 @@ Public Class vPadHostAPI
   Private Function StopListening() As Boolean
     If m_bIsListening Then
       m_bWork = False
+      ' Closing the socket ends a pending accept, so the listening thread wakes and stops.
+      m_sHost.Close()
       'signal listening thread
       allDone.Set()
       ThreadListener.Join()

@@ -171,12 +171,11 @@ Public Class vPadUDP
         Dim iStream As System.Net.Sockets.NetworkStream
         While bActive
             Try
-                iStream = New System.Net.Sockets.NetworkStream(oUdpClient.Client, False)
-                If iStream.DataAvailable Then
+                If oUdpClient.Available > 0 Then
                     Try
                         ' Holds ReceiveBufferSize + 1 bytes because the bound is the upper index.
                         Dim myBuffer As Byte() = New Byte(oUdpClient.Client.ReceiveBufferSize) {}
-                        Dim iBytesRead As Integer = iStream.Read(myBuffer, 0, oUdpClient.Client.ReceiveBufferSize)
+                        Dim iBytesRead As Integer = oUdpClient.Client.Receive(myBuffer, 0, oUdpClient.Client.ReceiveBufferSize, System.Net.Sockets.SocketFlags.None)
                         If (iBytesRead > 0) Then
                             Dim DatagramIn As String = System.Text.Encoding.ASCII.GetString(myBuffer, 0, iBytesRead)
                             ' When AcceptData is False, received data is discarded, not kept for

@@ -258,6 +258,8 @@ Public Class BlkBrdWiz
         ' The caller's server value is only a default. A saved "ip" in the settings file overrides
         ' it.
         sServer = sServe 'populate default server IP into class-scoped variable
+        sUname = sUN
+        sPW = sPass
 
         ' A missing file, unreadable XML or unexpected layout leaves the defaults in place. bExist
         ' becomes True only when a Blackboard node is found under a tplogin root.
@@ -326,7 +328,7 @@ Public Class BlkBrdWiz
     Private Sub btnNext_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnNext.Click
         'Movement between "pages" of the wizard is done by setting one page to visible
         'and hiding the other page.  In the end, that's just a fancier panel.
-        Form.ActiveForm.Cursor = Cursors.WaitCursor 'waiting type cursor
+        Me.Cursor = Cursors.WaitCursor 'waiting type cursor
         Select Case iCount
             Case 1
                 'show page 2
@@ -346,17 +348,17 @@ Public Class BlkBrdWiz
                 ' empty one is reported.
                 If server.Text = "" Then
                     lblBad.Text = CStr(Language.DISPLAYTEXT("EntServer"))
-                    Form.ActiveForm.Cursor = Cursors.Default
+                    Me.Cursor = Cursors.Default
                     Exit Sub
                 End If
                 If uname.Text = "" Then
                     lblBad.Text = CStr(Language.DISPLAYTEXT("EntUser"))
-                    Form.ActiveForm.Cursor = Cursors.Default
+                    Me.Cursor = Cursors.Default
                     Exit Sub
                 End If
                 If pass.Text = "" Then
                     lblBad.Text = CStr(Language.DISPLAYTEXT("EntPwd"))
-                    Form.ActiveForm.Cursor = Cursors.Default
+                    Me.Cursor = Cursors.Default
                     Exit Sub
                 End If
                 ' The button reads Finish while on page 3. Back restores Next.
@@ -429,13 +431,13 @@ Public Class BlkBrdWiz
                         If colName.Text = "" Then
                             'Need a column name
                             ls10.Text = CStr(Language.DISPLAYTEXT("MustEntCol"))
-                            Form.ActiveForm.Cursor = Cursors.Default
+                            Me.Cursor = Cursors.Default
                             Exit Sub
                         End If
                         If mValue.Text = "" Then
                             'Need a max value
                             ls10.Text = CStr(Language.DISPLAYTEXT("MustEntMaxVal"))
-                            Form.ActiveForm.Cursor = Cursors.Default
+                            Me.Cursor = Cursors.Default
                             Exit Sub
                         End If
                         Try
@@ -445,7 +447,7 @@ Public Class BlkBrdWiz
                         Catch ex As Exception
                             'keep dialog open and flag a message
                             ls10.Text = CStr(Language.DISPLAYTEXT("MustEntMaxVal"))
-                            Form.ActiveForm.Cursor = Cursors.Default
+                            Me.Cursor = Cursors.Default
                             Exit Sub
                         End Try
                         bGood = Export()
@@ -458,7 +460,7 @@ Public Class BlkBrdWiz
                         ls10.Text = CStr(ls10.Text & Language.DISPLAYTEXT("Success"))
                         Application.DoEvents()
                         iCount = 4
-                        Form.ActiveForm.Cursor = Cursors.Default
+                        Me.Cursor = Cursors.Default
                         'Save the info to the XML file
                         WriteToXML()
                         Thread.Sleep(1000)
@@ -607,14 +609,12 @@ Public Class BlkBrdWiz
             coursesV.CourseServiceLevel = BlackboardWiz.CourseWS1.CourseServiceLevel.Full 'retrieve max info
             coursesV.BatchUid = strCourse
             crs = BbSvcC.LoadByCourseTemplate(coursesV)
-            ' crs(0) is read before the length check. An empty result throws here, the outer catch
-            ' returns False, and no roster is produced.
-            course = crs(0)
             'make sure there's only one course
-            If crs.Length > 1 Then
+            If crs.Length <> 1 Then
                 'Error!  You should only send one course!
                 bGood = False
             Else
+                course = crs(0)
                 'Check course members
                 con = New BlackboardWiz.CourseMembershipWS1.Membership
                 'Make an id class of type courseid

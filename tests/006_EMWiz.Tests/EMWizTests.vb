@@ -71,5 +71,3 @@ Public Class EMWizTests
         Assert.Equal("Oz,Cy,0A1B2E,", sList)
     End Sub
 End Class
-
-''' <summary>Starts the SOAP stand-in host on a free loopback port for the tests, and ends it after.</summary>

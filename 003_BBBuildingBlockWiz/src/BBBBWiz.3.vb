@@ -382,9 +382,8 @@ Partial Public Class BBBBWiz
 
     Function getStudentsForCourse(crsBatchUID As String) As Student()
         Dim idx As Integer = 0
-        ' With no matching student, the returned array still has length 1 and holds Nothing,
-        ' so callers must check the element, not just the length.
-        Dim tmpStus(0) As Student
+        ' With no matching student, the returned array is empty.
+        Dim tmpStus() As Student = {}
         For i As Integer = 0 To StudCnt - 1
 
             For j As Integer = 0 To pStuds(i).courses.Count - 1
@@ -449,7 +448,7 @@ Partial Public Class BBBBWiz
         ColumnHeader3.Text = Language.DISPLAYTEXT("WebCTExp-Name")
         ColumnHeader4.Text = Language.DISPLAYTEXT("WebCTExp-Date")
         ToolBarButton11.ToolTipText = Language.DISPLAYTEXT("WebCTExp-TTipImpSess")
-        ToolBarButton12.ToolTipText = Language.DISPLAYTEXT("WebCTExp-TTipDelSess")
+        ToolBarButton12.ToolTipText = Language.DISPLAYTEXT("WebCTExp-DelSess")
         chkReports.Text = Language.DISPLAYTEXT("WebCTExp-EmailReports")
         chkAddGrade.Text = Language.DISPLAYTEXT("WebCTExp-AddGrades")
         WebCTID.Text = Language.DISPLAYTEXT("FieldWebCTID")
@@ -495,15 +494,12 @@ Partial Public Class BBBBWiz
             Try
                 'load current file
                 XMLDoc.Load(fName)
-                'delete any existing Blackboard node
-                If Not XMLDoc.DocumentElement.SelectSingleNode("Blackboard") Is Nothing Then
-                    XMLDoc.DocumentElement.RemoveChild(XMLDoc.DocumentElement.SelectSingleNode("Blackboard"))
-                End If
-                mySMTP = XMLDoc.CreateElement("Blackboard")
-                myServer = XMLDoc.CreateElement("ip")
+                'keep the Blackboard node, whose course list and field 004 writes, and set its ip
+                mySMTP = XMLDoc.DocumentElement.SelectSingleNode("Blackboard")
+                If mySMTP Is Nothing Then mySMTP = XMLDoc.DocumentElement.AppendChild(XMLDoc.CreateElement("Blackboard"))
+                myServer = mySMTP.SelectSingleNode("ip")
+                If myServer Is Nothing Then myServer = mySMTP.AppendChild(XMLDoc.CreateElement("ip"))
                 myServer.InnerText = server.Text
-                mySMTP.AppendChild(myServer)
-                XMLDoc.DocumentElement.AppendChild(mySMTP)
                 XMLDoc.Save(fName)
             Catch ex As Exception
                 xmlStr = ""

@@ -260,7 +260,7 @@ Partial Public Class BBBBWiz
                     course_array(o) = course_items.crsName
                 Next
                 If lstSections.CheckedIndices.Count < 1 Then
-                    lblWarning5.Text = Language.DISPLAYTEXT("WebCTExp-MustChkSectionImp")
+                    lblWarning5.Text = Language.DISPLAYTEXT("WebCTExp-MustCheckSectionImp")
                     lblWarning5.Visible = True
                     btnBack.Enabled = True
                     btnNext.Enabled = True
@@ -544,7 +544,7 @@ Partial Public Class BBBBWiz
                 Cursor.Current = Cursors.WaitCursor
 
                 'Ensure a session is selected
-                If SessionView.SelectedItems.Count = 0 Then
+                If If(SessionView.Visible, SessionView, BackupView).SelectedItems.Count = 0 Then
                     PBar.Visible = False
                     btnBack.Enabled = True
                     btnNext.Enabled = True
@@ -552,7 +552,7 @@ Partial Public Class BBBBWiz
                     Exit Sub
                 End If
                 Dim testS As String
-                If Not SessionView.SelectedItems(0).Text = Language.DISPLAYTEXT("WebCTExp-CurSess") Then
+                If Not If(SessionView.Visible, SessionView, BackupView).SelectedItems(0).Text = Language.DISPLAYTEXT("WebCTExp-CurSess") Then
                     If SessionView.Visible = True Then
                         If SessionView.SelectedIndices.Count = 1 Then
                             testS = m_sMyDocs & "\DraleZa\Sessions\"
@@ -564,7 +564,7 @@ Partial Public Class BBBBWiz
                             PBar.Value = 1
                             'End of code to extract files
                             BreakdownData()
-                            If lblWarning3.Visible = True And Not lblWarning.Text = "" Then Exit Sub
+                            If lblWarning3.Visible = True And Not lblWarning3.Text = "" Then Exit Sub
                         Else
                             lblWarning3.Text = Language.DISPLAYTEXT("WebCTExp-MustSelSessionExp")
                             lblWarning3.Visible = True
@@ -580,13 +580,13 @@ Partial Public Class BBBBWiz
                             Dim sZipLibrary As New Zip
                             Dim sArray As New StringArray
                             sZipLibrary.UnlockComponent("CHILKAT-ZIP-UNLOCK-CODE")
-                            sZipLibrary.OpenZip(testS & SessionView.SelectedItems(0).Text)
+                            sZipLibrary.OpenZip(testS & BackupView.SelectedItems(0).Text)
                             sZipLibrary.Extract(TempSession)
                             PBar.Value = 1
                             'End of code to extract files
 
                             BreakdownData()
-                            If lblWarning3.Visible = True And Not lblWarning.Text = "" Then
+                            If lblWarning3.Visible = True And Not lblWarning3.Text = "" Then
                                 PBar.Visible = False
                                 Cursor.Current = Cursors.Default
                                 Exit Sub
@@ -607,7 +607,7 @@ Partial Public Class BBBBWiz
                         BreakdownData()
                         PBar.Value = 1
                         'End of code to retrieve the needed Files
-                        If lblWarning3.Visible = True And Not lblWarning.Text = "" Then Exit Sub
+                        If lblWarning3.Visible = True And Not lblWarning3.Text = "" Then Exit Sub
                     Catch
                         lblWarning3.Text = Language.DISPLAYTEXT("WebCTExp-ErrRetrievingSess")
                         lblWarning3.Visible = True
@@ -683,8 +683,8 @@ Partial Public Class BBBBWiz
 
                     'Start creating the string to export
                     Dim strStudentsToExport As String = "<DraleZa_BB>" & vbCrLf & _
-                                "<BB_Server>" & sHost & "</BB_Server>" & vbCrLf & _
-                                "<BB_Institution>" & inst & "</BB_Institution>" & vbCrLf & _
+                                "<BB_Server>" & System.Security.SecurityElement.Escape(sHost) & "</BB_Server>" & vbCrLf & _
+                                "<BB_Institution>" & System.Security.SecurityElement.Escape(inst) & "</BB_Institution>" & vbCrLf & _
                                 "<BB_Course batch_uid="""
 
                     'Add batch_uid
@@ -692,10 +692,10 @@ Partial Public Class BBBBWiz
                     For idx As Integer = 0 To course_list.Count - 1
                         Dim crsComp As Course = CType(course_list(idx), Course)
                         If UCase(crsComp.crsName) = UCase(lstCourses.SelectedItem) Then
-                            strStudentsToExport += crsComp.crsBatchUID
+                            strStudentsToExport += System.Security.SecurityElement.Escape(crsComp.crsBatchUID)
                         End If
                     Next
-                    strStudentsToExport = strStudentsToExport & """>" & lstCourses.SelectedItem & "</BB_Course>" & vbCrLf & _
+                    strStudentsToExport = strStudentsToExport & """>" & System.Security.SecurityElement.Escape(CStr(lstCourses.SelectedItem)) & "</BB_Course>" & vbCrLf & _
                                 "<BB_Users>" & vbCrLf
 
                     System.Windows.Forms.Cursor.Current = Cursors.WaitCursor
@@ -728,18 +728,18 @@ Partial Public Class BBBBWiz
                     For i As Integer = 0 To pStuds.Length - 1
                         PBar.Value = i + 1
                         strStudentsToExport += "<BB_User>" & vbCrLf & _
-                                                "<BB_User_Id>" & pStuds(i).BBUID & "</BB_User_Id>" & vbCrLf
+                                                "<BB_User_Id>" & System.Security.SecurityElement.Escape(pStuds(i).BBUID) & "</BB_User_Id>" & vbCrLf
 
                         'Set up the score and email for this grade column
                         If chkAddGrade.Checked = True Then
                             If pStuds(i).Score = "-" Then
                                 strStudentsToExport += "<Score></Score>" & vbCrLf
                             Else
-                                strStudentsToExport += "<Score>" & pStuds(i).Score & "</Score>" & vbCrLf
+                                strStudentsToExport += "<Score>" & System.Security.SecurityElement.Escape(pStuds(i).Score) & "</Score>" & vbCrLf
                             End If
 
-                            strStudentsToExport += "<Gradebook_Header>" & txtCol.Text & "</Gradebook_Header>" & vbCrLf
-                            strStudentsToExport += "<Max_Value>" & txtMax.Text & "</Max_Value>" & vbCrLf
+                            strStudentsToExport += "<Gradebook_Header>" & System.Security.SecurityElement.Escape(txtCol.Text) & "</Gradebook_Header>" & vbCrLf
+                            strStudentsToExport += "<Max_Value>" & System.Security.SecurityElement.Escape(txtMax.Text) & "</Max_Value>" & vbCrLf
 
                         Else
                             strStudentsToExport += "<Score></Score>" & vbCrLf
@@ -758,9 +758,9 @@ Partial Public Class BBBBWiz
                         End If
                         If chkReports.Checked = True Then
                             strStudentsToExport = strStudentsToExport & "<Email>" & vbCrLf & _
-                            "<Subject>DraleZa report for " & pStuds(i).fName & " " & pStuds(i).lName & " in " & lstCourses.SelectedItem & " for " & sessionDate.ToShortDateString() & "</Subject>" & vbCrLf & _
-                            "<From>" & txtYourEmail.Text & "</From>" & vbCrLf & _
-                            "<Content>" & stringTop & sAr(i) & stringBottom & "</Content>" & vbCrLf & _
+                            "<Subject>" & System.Security.SecurityElement.Escape("DraleZa report for " & pStuds(i).fName & " " & pStuds(i).lName & " in " & lstCourses.SelectedItem & " for " & sessionDate.ToShortDateString()) & "</Subject>" & vbCrLf & _
+                            "<From>" & System.Security.SecurityElement.Escape(txtYourEmail.Text) & "</From>" & vbCrLf & _
+                            "<Content>" & System.Security.SecurityElement.Escape(stringTop & sAr(i) & stringBottom) & "</Content>" & vbCrLf & _
                             "</Email>" & vbCrLf
 
                         Else

@@ -257,7 +257,7 @@ Partial Public Class BBBBWiz
                 ' Catch. The comparison is case-sensitive, so only lower-case ".tpz" files are
                 ' listed.
                 If sessList(fileCnt).Substring(sessList(fileCnt).LastIndexOf(".")) = ".tpz" Then
-                    itmX = m_lwSessionView.Items.Add(CStr(sessList(fileCnt).Substring(sessList(fileCnt).LastIndexOf("\") + 1)), 10)
+                    itmX = m_lwSessionView.Items.Add(CStr(sessList(fileCnt).Substring(sessList(fileCnt).LastIndexOfAny({"\"c, "/"c}) + 1)), 10)
                     itmX.SubItems.Add(Convert.ToString(IO.File.GetCreationTime(sessList(fileCnt))))
                 End If
             Catch
@@ -303,7 +303,7 @@ Partial Public Class BBBBWiz
         If UBound(Paths) = 0 Then
             sessionName = OpenFileDialog1.FileName
             fullPath = sessionName
-            sessionName = sessionName.Substring(sessionName.LastIndexOf("\") + 1)
+            sessionName = sessionName.Substring(sessionName.LastIndexOfAny({"\"c, "/"c}) + 1)
             CopySession(Paths(0), sessionName)
             sessionPath = OpenFileDialog1.FileName
         Else
@@ -312,7 +312,7 @@ Partial Public Class BBBBWiz
                     fullPath = Paths(fCnt)
                 End If
                 sessionName = Paths(fCnt)
-                sessionName = sessionName.Substring(sessionName.LastIndexOf("\") + 1)
+                sessionName = sessionName.Substring(sessionName.LastIndexOfAny({"\"c, "/"c}) + 1)
                 CopySession(Paths(fCnt), sessionName)
                 If fCnt = 1 Then
                     sessionPath = Paths(fCnt)
@@ -478,6 +478,8 @@ Partial Public Class BBBBWiz
         End With
         Try
             SHFileOperation(FileOp)
+        Catch ex As DllNotFoundException
+            FileIO.FileSystem.DeleteFile(sPath, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.SendToRecycleBin)
         Catch ex As Exception
             MsgBox(ex.Message)
         End Try
@@ -613,7 +615,7 @@ Partial Public Class BBBBWiz
 
 
                                             Try
-                                                pStuds(StudCnt).Score = repInfo(cnt2).PartResps(partList.Location(cnt2).UnitIDIndex(Cnt1)).PTotal
+                                                pStuds(StudCnt).Score = repInfo(FntID).PartResps(partList.Location(cnt2).UnitIDIndex(Cnt1)).PTotal
 
                                                 ' A total of "0" with no real answer left is shown
                                                 ' as "-". Dashes, tabs and spaces are removed first.
@@ -622,7 +624,7 @@ Partial Public Class BBBBWiz
                                                 If pStuds(StudCnt).Score = "0" Then
                                                     Dim strTemp As String
 
-                                                    strTemp = repInfo(cnt2).PartResps(partList.Location(cnt2).UnitIDIndex(Cnt1)).Responses
+                                                    strTemp = repInfo(FntID).PartResps(partList.Location(cnt2).UnitIDIndex(Cnt1)).Responses
                                                     strTemp = strTemp.Replace("-", "")
                                                     strTemp = strTemp.Replace(vbTab, "")
                                                     strTemp = strTemp.Replace(" ", "")

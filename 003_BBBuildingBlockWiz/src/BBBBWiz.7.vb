@@ -281,7 +281,7 @@ Partial Public Class BBBBWiz
                     ' "/" and ":" are not allowed in Windows file names, so the date and time
                     ' separators become dots.
                     saveTPPDia.FileName = crsName & " " & Now.ToShortDateString.Replace("/", ".") & " " & Now.ToShortTimeString.Replace(":", ".") & ".tpp"
-                    saveTPPDia.Filter = Language.DISPLAYTEXT("Data-Save") & " (*.TPP)|*.TPP|" & Language.DISPLAYTEXT("Data-AllFiles") & " (*.*)|*.*"
+                    saveTPPDia.Filter = Language.DISPLAYTEXT("WebCTExp-PList") & " (*.TPP)|*.TPP|" & Language.DISPLAYTEXT("WebCTExp-AllFiles") & " (*.*)|*.*"
                     saveTPPDia.FilterIndex = 1
                     saveTPPDia.RestoreDirectory = True
 
@@ -438,7 +438,7 @@ Partial Public Class BBBBWiz
                     Dim saveTPPDia As New SaveFileDialog
                     saveTPPDia.InitialDirectory = Environment.GetFolderPath(Environment.SpecialFolder.Personal) + "\DraleZa\Participants"
                     saveTPPDia.FileName = crsName & " " & Now.ToShortDateString.Replace("/", ".") & " " & Now.ToShortTimeString.Replace(":", ".") & ".tpp"
-                    saveTPPDia.Filter = Language.DISPLAYTEXT("WebCTExp-Plist") & " (*.TPP)|*.TPP|" & Language.DISPLAYTEXT("WebCTExp-AllFiles") & " (*.*)|*.*"
+                    saveTPPDia.Filter = Language.DISPLAYTEXT("WebCTExp-PList") & " (*.TPP)|*.TPP|" & Language.DISPLAYTEXT("WebCTExp-AllFiles") & " (*.*)|*.*"
                     saveTPPDia.FilterIndex = 1
                     saveTPPDia.RestoreDirectory = True
 

@@ -30,7 +30,9 @@ Namespace SoapHost
                     Dim oBody As New MemoryStream()
                     ctx.Request.InputStream.CopyTo(oBody)
                     Dim iStatus As Integer = 200, sType As String = ""
-                    Dim bOut() As Byte = oHost.Process(ctx.Request.Url.AbsolutePath, ctx.Request.Url.Query.TrimStart("?"c), ctx.Request.HttpMethod, ctx.Request.ContentType, ctx.Request.Headers("SOAPAction"), oBody.ToArray(), iStatus, sType)
+                    ' The building-block service is reached at any path that ends in /bbtp.
+                    Dim sPath As String = If(ctx.Request.Url.AbsolutePath.EndsWith("/bbtp"), "/bbtp.asmx", ctx.Request.Url.AbsolutePath)
+                    Dim bOut() As Byte = oHost.Process(sPath, ctx.Request.Url.Query.TrimStart("?"c), ctx.Request.HttpMethod, ctx.Request.ContentType, ctx.Request.Headers("SOAPAction"), oBody.ToArray(), iStatus, sType)
                     ctx.Response.StatusCode = iStatus
                     If sType <> "" Then ctx.Response.ContentType = sType
                     ctx.Response.OutputStream.Write(bOut, 0, bOut.Length)

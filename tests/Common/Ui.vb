@@ -51,10 +51,12 @@ Public Module Ui
     Public Function Answering(ByVal work As Action, ParamArray answers() As String) As List(Of String)
         Dim lSeen As New List(Of String)
         Dim iNext As Integer = 0
+        ' Forms open before the work (the caller's own modal wizard) are not among the dialogs answered.
+        Dim lBefore As List(Of Form) = Application.OpenForms.Cast(Of Form).ToList()
         Dim oTimer As New System.Windows.Forms.Timer With {.Interval = 150}
         AddHandler oTimer.Tick, Sub()
                                     For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
-                                        If Not f.Modal OrElse iNext >= answers.Length Then Continue For
+                                        If Not f.Modal OrElse iNext >= answers.Length OrElse lBefore.Contains(f) Then Continue For
                                         Dim lButtons As List(Of Button) = AllControls(f).OfType(Of Button).ToList()
                                         Dim oCombo As ComboBox = AllControls(f).OfType(Of ComboBox).FirstOrDefault(Function(c) c.Name = "fileNameComboBox" OrElse c.DropDownStyle = ComboBoxStyle.DropDown)
                                         If f.GetType().Name.Contains("MessageBox") Then

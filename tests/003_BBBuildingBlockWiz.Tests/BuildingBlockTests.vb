@@ -1,0 +1,173 @@
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+''' <summary>
+''' The building-block wizard through showWizard, against the stand-in services of the SOAP host
+''' (its data files web/bbtp-data.xml and web/bb-data.xml).
+''' </summary>
+Public Class BuildingBlockTests
+    Implements IClassFixture(Of HostFixture)
+
+    Private ReadOnly m_sServer As String
+    Private Shared ReadOnly MyDocs As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Personal), "DraleZa")
+
+    Public Sub New(ByVal oHost As HostFixture)
+        m_sServer = oHost.Server
+        Directory.CreateDirectory(Path.Combine(MyDocs, "Sessions", "Backup"))
+        Directory.CreateDirectory(Path.Combine(MyDocs, "Participants"))
+    End Sub
+
+    ''' <summary>Shows the wizard and runs the steps on it once it is shown; a failing step closes it.</summary>
+    Private Sub Run(ByVal w As BBBuildingBlockWiz.BBBBWiz, ByVal oSteps As Action)
+        Dim oError As Exception = Nothing
+        OnUi(Sub()
+                 Dim oTimer As New Timer With {.Interval = 150}
+                 Dim bStarted As Boolean
+                 AddHandler oTimer.Tick, Sub()
+                                             ' The single sign-on page has no browser engine here: it is closed as a user would.
+                                             For Each f As Form In Application.OpenForms.Cast(Of Form).Where(Function(x) TypeOf x Is BBBuildingBlockWiz.frmValidUser).ToList()
+                                                 f.Close()
+                                             Next
+                                             If Not w.Visible OrElse bStarted Then Return
+                                             bStarted = True
+                                             w.BeginInvoke(New Action(Sub()
+                                                                          Try
+                                                                              oSteps()
+                                                                          Catch ex As Exception
+                                                                              oError = ex
+                                                                              w.Close()
+                                                                          End Try
+                                                                      End Sub))
+                                         End Sub
+                 oTimer.Start()
+                 w.showWizard()
+                 oTimer.Dispose()
+             End Sub)
+        If oError IsNot Nothing Then Throw New Exception("Step failed", oError)
+    End Sub
+
+    Private Sub LogIn(ByVal w As BBBuildingBlockWiz.BBBBWiz, ByVal sPass As String)
+        w.btnNext.PerformClick()
+        w.server.Text = m_sServer : w.uname.Text = "teacher" : w.pass.Text = sPass
+        w.btnNext.PerformClick()
+        w.lstBox.SelectedIndex = 0
+        w.btnNext.PerformClick()
+    End Sub
+
+    <Fact>
+    Public Sub ImportRosters_WritesOneListPerCheckedCourse()
+        Dim sFiles() As String = {Path.Combine(MyDocs, "Participants", "algebra.tpp"), Path.Combine(MyDocs, "Participants", "geography.tpp")}
+        For Each f As String In sFiles
+            If File.Exists(f) Then File.Delete(f)
+        Next
+        Dim sRefused As String = Nothing
+        Dim w As New BBBuildingBlockWiz.BBBBWiz(False)
+        Run(w, Sub()
+                   w.rdImp.Checked = True
+                   LogIn(w, "wrong")
+                   sRefused = If(w.lblWarning1.Visible, w.lblWarning1.Text, "")
+                   w.pass.Text = "secret"
+                   w.btnBack.PerformClick()
+                   w.btnNext.PerformClick()
+                   w.lstBox.SelectedIndex = 0
+                   w.btnNext.PerformClick()
+                   Answering(Sub() w.btnNext.PerformClick(), sFiles(0), sFiles(1), "OK")
+               End Sub)
+        Assert.NotEmpty(sRefused)
+        Dim doc As Xml.XmlDocument = LoadXml(sFiles(0))
+        Assert.Equal({"Location", "Device #", "Last Name", "First Name", "Device ID", "Blackboard User ID", "Course Role"}, doc.SelectNodes("//headeritems/item").Cast(Of Xml.XmlNode).Select(Function(n) n.InnerText))
+        Assert.Equal(" Teacher Tess teacher Instructor|0A1B2C Able & <Co> Ann s2 Student| Baker Bob s3 Student", String.Join("|", doc.SelectNodes("//participant").Cast(Of Xml.XmlElement).Select(Function(p) p.GetAttribute("id") & " " & String.Join(" ", p.ChildNodes.Cast(Of Xml.XmlNode).Select(Function(n) n.InnerText)))))
+        Assert.Equal(1, LoadXml(sFiles(1)).SelectNodes("//participant").Count - 1)
+    End Sub
+
+    <Fact>
+    Public Sub FallbackImport_RunsTheRosterWizard_WhenTheBuildingBlockCannotBeReached()
+        Dim sFile As String = Path.Combine(MyDocs, "Participants", "fallback.tpp")
+        If File.Exists(sFile) Then File.Delete(sFile)
+        Dim lMessages As New List(Of String)
+        Dim w As New BBBuildingBlockWiz.BBBBWiz(False)
+        Dim bRoster As Boolean
+        ' The message boxes, the 004 wizard and the save dialog are answered as a user would.
+        Dim oDriver As New Timer With {.Interval = 150}
+        AddHandler oDriver.Tick, Sub()
+                                     For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
+                                         If f.GetType().Name.Contains("MessageBox") Then
+                                             lMessages.Add(MessageText(f))
+                                             AllControls(f).OfType(Of Button).First(Function(b) {"Yes", "OK"}.Contains(b.Text.Replace("&", ""))).PerformClick()
+                                         ElseIf TypeOf f Is BlackboardWiz.BlkBrdWiz AndAlso Not bRoster Then
+                                             bRoster = True
+                                             Dim r As BlackboardWiz.BlkBrdWiz = CType(f, BlackboardWiz.BlkBrdWiz)
+                                             r.BeginInvoke(New Action(Sub()
+                                                                          r.server.Text = m_sServer : r.uname.Text = "teacher" : r.pass.Text = "secret"
+                                                                          r.btnNext.PerformClick()
+                                                                          r.txtCourse.Text = "MATH101"
+                                                                          r.cbxFields.SelectedIndex = 8
+                                                                          r.btnNext.PerformClick()
+                                                                      End Sub))
+                                         ElseIf f.Text = "Save As" Then
+                                             AllControls(f).OfType(Of ComboBox).First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = sFile
+                                             AllControls(f).OfType(Of Button).First(Function(b) b.Text.Replace("&", "") = "Save").PerformClick()
+                                         End If
+                                     Next
+                                 End Sub
+        OnUi(Sub() oDriver.Start())
+        Run(w, Sub()
+                   w.rdImp.Checked = True
+                   w.btnNext.PerformClick()
+                   w.server.Text = "127.0.0.1:1" : w.uname.Text = "teacher" : w.pass.Text = "secret"
+                   w.btnNext.PerformClick()
+               End Sub)
+        OnUi(Sub() oDriver.Dispose())
+        Assert.Equal(2, lMessages.Count)
+        Assert.Equal("Able Ann 555-0102|Baker Bob 555-0103", String.Join("|", LoadXml(sFile).SelectNodes("//participant").Cast(Of Xml.XmlElement).Select(Function(p) p.SelectSingleNode("lastname").InnerText & " " & p.SelectSingleNode("firstname").InnerText & " " & p.GetAttribute("id"))))
+    End Sub
+
+    <Fact>
+    Public Sub SessionFiles_AreImportedDeletedAndListedWithTheirBackups()
+        Dim sSessions As String = Path.Combine(MyDocs, "Sessions")
+        For Each f As String In Directory.GetFiles(sSessions)
+            File.Delete(f)
+        Next
+        File.WriteAllText(Path.Combine(sSessions, "Backup", "old.tpz"), "")
+        Dim sSource As String = Path.Combine(Path.GetTempPath(), "week1.tpz")
+        File.WriteAllText(sSource, "")
+        Dim lNames As New List(Of String)
+        OnUi(Sub()
+                 Dim w As New BBBuildingBlockWiz.BBBBWiz(False)
+                 w.Show()
+                 w.pnlSessions.Visible = True
+                 w.pnlSessions.BringToFront()
+                 Dim Click = Sub(i As Integer) CallPrivate(w, "ToolBar5_ButtonClick", w.ToolBar5, New ToolBarButtonClickEventArgs(w.ToolBar5.Buttons(i)))
+                 Answering(Sub() Click(0), sSource)
+                 Answering(Sub() Click(0), sSource)
+                 lNames.Add(String.Join(";", w.SessionView.Items.Cast(Of ListViewItem).Select(Function(i) i.Text).OrderBy(Function(t) t)))
+                 w.SessionView.Focus()
+                 w.SessionView.Items(0).Selected = True
+                 Pump(200)
+                 Answering(Sub() Click(1), "Yes")
+                 lNames.Add(String.Join(";", w.SessionView.Items.Cast(Of ListViewItem).Select(Function(i) i.Text)))
+                 w.optBackup.Checked = True
+                 CallPrivate(w, "optBackup_Click", w.optBackup, EventArgs.Empty)
+                 lNames.Add(String.Join(";", w.BackupView.Items.Cast(Of ListViewItem).Select(Function(i) i.Text)))
+                 w.Dispose()
+             End Sub)
+        Assert.Equal("Copy of week1.tpz;week1.tpz", lNames(0))
+        Assert.Equal(1, lNames(1).Split(";"c).Length)
+        Assert.Equal("old.tpz", lNames(2))
+        Assert.Single(Directory.GetFiles(sSessions))
+    End Sub
+
+    <Fact>
+    Public Sub Server_IsKeptInLogInfo_BesideTheRosterWizardsCourses()
+        Dim sLogInfo As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), "AlvaTra", "DraleZa", "loginfo.xml")
+        File.WriteAllText(sLogInfo, "<tplogin><Blackboard><ip>old</ip><courselist>GEO202</courselist><fieldID>2</fieldID></Blackboard></tplogin>")
+        Dim w As New BBBuildingBlockWiz.BBBBWiz(False)
+        Run(w, Sub()
+                   w.btnNext.PerformClick()
+                   w.server.Text = m_sServer
+                   w.btnCancel.PerformClick()
+               End Sub)
+        Dim doc As Xml.XmlDocument = LoadXml(sLogInfo)
+        Assert.Equal(m_sServer & " GEO202 2", doc.SelectSingleNode("//Blackboard/ip").InnerText & " " & doc.SelectSingleNode("//Blackboard/courselist").InnerText & " " & doc.SelectSingleNode("//Blackboard/fieldID").InnerText)
+        OnUi(Sub() Assert.Equal(m_sServer, New BBBuildingBlockWiz.BBBBWiz(False).server.Text))
+    End Sub
+End Class

@@ -22,6 +22,8 @@ Partial Public Class BBBBWiz
             'We're using WebCT.
             Dim strContent As String = ""
             Dim intContent As Integer = 0
+            ' The reports are gathered here: CreateContentStrings(i) would call the function again.
+            Dim sContents() As String = Nothing
             Dim xmlDom As New System.Xml.XmlDocument
             Dim qnode As XmlElement
             Dim newChildNode As XmlElement
@@ -207,8 +209,8 @@ Partial Public Class BBBBWiz
                             If strContent <> "" Then
                                 ' Each participant with content adds one element, and strContent
                                 ' is reset so the next participant starts empty.
-                                ReDim Preserve CreateContentStrings(intContent)
-                                CreateContentStrings(intContent) = strContent
+                                ReDim Preserve sContents(intContent)
+                                sContents(intContent) = strContent
                                 strContent = ""
                                 intContent += 1
                             End If
@@ -225,7 +227,7 @@ Partial Public Class BBBBWiz
             System.Windows.Forms.Cursor.Current = Cursors.Default
             ' If no participant produced content this returns Nothing, unlike the missing-file
             ' path, which returns one empty string; callers must handle both.
-            Return CreateContentStrings
+            Return sContents
         Else
             'The WebCT session file is not there. Warn the user.
             lblWarning4.Text = Language.DISPLAYTEXT("WebCTExp-ErrRetrievingSess")

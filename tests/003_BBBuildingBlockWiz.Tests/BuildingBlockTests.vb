@@ -170,4 +170,39 @@ Public Class BuildingBlockTests
         Assert.Equal(m_sServer & " GEO202 2", doc.SelectSingleNode("//Blackboard/ip").InnerText & " " & doc.SelectSingleNode("//Blackboard/courselist").InnerText & " " & doc.SelectSingleNode("//Blackboard/fieldID").InnerText)
         OnUi(Sub() Assert.Equal(m_sServer, New BBBuildingBlockWiz.BBBBWiz(False).server.Text))
     End Sub
+
+    <Fact>
+    Public Sub ExportGrades_SendsEachStudentsScoreAndReport_WithNamesIntact()
+        Dim sSessions As String = Path.Combine(MyDocs, "Sessions")
+        Dim sZip As String = Path.Combine(sSessions, "quiz.tpz")
+        If File.Exists(sZip) Then File.Delete(sZip)
+        Using oZip As IO.Compression.ZipArchive = IO.Compression.ZipFile.Open(sZip, IO.Compression.ZipArchiveMode.Create)
+            IO.Compression.ZipFileExtensions.CreateEntryFromFile(oZip, Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Data", "TPSession.xml"), "TPSession.xml")
+        End Using
+        Dim sExports As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "..", "..", "stubs", "SoapHost", "bin", "Debug", "net48", "web", "exports"))
+        Dim tStart As Date = Now
+        Dim w As New BBBuildingBlockWiz.BBBBWiz(False)
+        Dim lPreview As New List(Of String)
+        Run(w, Sub()
+                   w.rdExp.Checked = True
+                   LogIn(w, "secret")
+                   w.lstCourses.SelectedIndex = w.lstCourses.Items.IndexOf("Algebra")
+                   w.btnNext.PerformClick()
+                   w.SessionView.Items.Cast(Of ListViewItem).First(Function(i) i.Text = "quiz.tpz").Selected = True
+                   w.btnNext.PerformClick()
+                   lPreview.AddRange(AllControls(w.pnlPreview).OfType(Of ListView).SelectMany(Function(v) v.Items.Cast(Of ListViewItem)).Select(Function(i) String.Join(" ", i.SubItems.Cast(Of ListViewItem.ListViewSubItem).Select(Function(x) x.Text))))
+                   w.chkAddGrade.Checked = True : w.txtCol.Text = "Quiz 1" : w.txtMax.Text = "15"
+                   w.chkReports.Checked = True : w.txtYourEmail.Text = "tess@north.example"
+                   Answering(Sub() w.btnNext.PerformClick(), "OK")
+               End Sub)
+        Dim sFile As String = Directory.GetFiles(sExports).Where(Function(f) File.GetLastWriteTime(f) >= tStart.AddSeconds(-1)).Single()
+        Dim doc As New Xml.XmlDocument()
+        doc.Load(sFile)
+        Assert.Equal("MATH101", doc.SelectSingleNode("//BB_Course").Attributes(0).Value)
+        Assert.Equal("s2 15 Quiz 1|s3 0 Quiz 1|s4  Quiz 1", String.Join("|", doc.SelectNodes("//BB_User").Cast(Of Xml.XmlElement).Select(Function(u) u("BB_User_Id").InnerText & " " & u("Score").InnerText & " " & u("Gradebook_Header").InnerText)))
+        Assert.StartsWith("DraleZa report for Ann Able & <Co> in Algebra", doc.SelectSingleNode("//BB_User/Email/Subject").InnerText)
+        Assert.Equal("tess@north.example", doc.SelectSingleNode("//BB_User/Email/From").InnerText)
+        Assert.Contains("2+2?", doc.SelectSingleNode("//BB_User/Email/Content").InnerText)
+        Assert.NotEmpty(lPreview)
+    End Sub
 End Class

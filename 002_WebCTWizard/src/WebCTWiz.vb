@@ -339,7 +339,7 @@ Public Class WebCTWiz
             'log in
             Dim loginReturn As String
             Label11.Text = ""
-            Form.ActiveForm.Cursor = Cursors.WaitCursor
+            Me.Cursor = Cursors.WaitCursor
             If RadioButton1.Checked = True Then
                 loginReturn = wct.LogIn(checkSSL.Checked, server.Text, port.Text, uname.Text, pass.Text)
                 classD.Text = Language.DISPLAYTEXT.Item("wctwiz-ChkClassImport")
@@ -355,7 +355,7 @@ Public Class WebCTWiz
                 'Loads session file
                 Dim sess As New OpenFileDialog()
                 sess.Multiselect = False
-                sess.Filter = "DraleZa " & Language.DISPLAYTEXT.Item("wctwiz-") & " (*.tpz)|*.tpz"
+                sess.Filter = "DraleZa " & Language.DISPLAYTEXT.Item("wctwiz-SessFileFilter") & " (*.tpz)|*.tpz"
                 sess.Title = Language.DISPLAYTEXT.Item("wctwiz-SelectSession")
 
                 Dim Documents As String = System.Environment.GetFolderPath(Environment.SpecialFolder.Personal)
@@ -438,7 +438,7 @@ Public Class WebCTWiz
             Try
                 ' Form.ActiveForm is Nothing when another application has focus. The cursor reset
                 ' is wrapped so that case does not throw.
-                Form.ActiveForm.Cursor = Cursors.Default
+                Me.Cursor = Cursors.Default
             Catch ex As Exception
 
             End Try
@@ -448,7 +448,7 @@ Public Class WebCTWiz
                 Try
                     Try
                         ' get participants from selected class
-                        Form.ActiveForm.Cursor = Cursors.WaitCursor
+                        Me.Cursor = Cursors.WaitCursor
                     Catch ex As Exception
 
                     End Try
@@ -477,7 +477,7 @@ Public Class WebCTWiz
                         Panel1.BringToFront()
                         Panel1.Visible = True
                         panel3.Visible = False
-                        Form.ActiveForm.Cursor = Cursors.Default
+                        Me.Cursor = Cursors.Default
                         btnNext.Text = Language.DISPLAYTEXT.Item("Next")
                         btnBack.Enabled = False
                         counter = 1
@@ -500,7 +500,7 @@ Public Class WebCTWiz
             ElseIf RadioButton2.Checked = True Then
                 Dim summaryStatus As String
                 Try
-                    Form.ActiveForm.Cursor = Cursors.WaitCursor
+                    Me.Cursor = Cursors.WaitCursor
                     Dim asss As String
                     If classList.CheckedItems.Count > 1 Then
                         MsgBox(Language.DISPLAYTEXT.Item("wctwiz-MsgTooManyExportItems"), MsgBoxStyle.Information, "DraleZa")
@@ -513,7 +513,7 @@ Public Class WebCTWiz
                     ' mValue must hold an integer. Empty or non-numeric text throws here and leads
                     ' to the retry prompt.
                     summaryStatus = wctEx.ExportData(list, asss, colName.Text, Convert.ToInt32(mValue.Text))
-                    Form.ActiveForm.Cursor = Cursors.Default
+                    Me.Cursor = Cursors.Default
                 Catch ex As Exception
                     MsgBox(ex.ToString, , Nothing)
                     If MessageBox.Show(Language.DISPLAYTEXT.Item("wctwiz-MsgWizardExpFailed"), "DraleZa", MessageBoxButtons.RetryCancel) = System.Windows.Forms.DialogResult.Retry Then
@@ -522,7 +522,7 @@ Public Class WebCTWiz
                         Panel1.BringToFront()
                         Panel1.Visible = True
                         panel3.Visible = False
-                        Form.ActiveForm.Cursor = Cursors.Default
+                        Me.Cursor = Cursors.Default
                         btnNext.Text = Language.DISPLAYTEXT.Item("Next")
                         btnBack.Enabled = False
                         counter = 1
@@ -565,7 +565,7 @@ Public Class WebCTWiz
                         ' prompt.
                         list = list.Substring(0, list.Length - 1)
 
-                        Form.ActiveForm.Cursor = Cursors.WaitCursor
+                        Me.Cursor = Cursors.WaitCursor
                         Dim summaryStatus As String
                         Dim UploadClass As String
                         If classList.CheckedItems.Count > 1 Then
@@ -576,7 +576,7 @@ Public Class WebCTWiz
                             UploadClass = classList.CheckedItems(0).Text
                         End If
                         summaryStatus = wctEx.UploadList(list, UploadClass)
-                        Form.ActiveForm.Cursor = Cursors.Default
+                        Me.Cursor = Cursors.Default
                     Else
                         MsgBox(Language.DISPLAYTEXT.Item("wctwiz-MsgSelFileUpload"), MsgBoxStyle.Information, "DraleZa")
                     End If
@@ -593,7 +593,7 @@ Public Class WebCTWiz
                         Panel1.BringToFront()
                         Panel1.Visible = True
                         panel3.Visible = False
-                        Form.ActiveForm.Cursor = Cursors.Default
+                        Me.Cursor = Cursors.Default
                         btnNext.Text = Language.DISPLAYTEXT.Item("Next")
                         btnBack.Enabled = False
                         counter = 1
@@ -885,7 +885,7 @@ Public Class WebCTWiz
             XMLDoc = Nothing
             System.GC.Collect()
         Else
-            MsgBox(Language.DISPLAYTEXT.Item("MsgErrLoad"), MsgBoxStyle.Exclamation, "DraleZa")
+            MsgBox(Language.DISPLAYTEXT.Item("wctwiz-MsgErrLoad"), MsgBoxStyle.Exclamation, "DraleZa")
             Me.Close()
         End If
     End Sub

@@ -28,6 +28,7 @@ Public Class WCTExports
         hst = host
         prt = port
         useSSL = CBool(usingSSL)
+        accessRights = False
 
         If host.Equals("") Then
             Return "@&%InvalidSrv"

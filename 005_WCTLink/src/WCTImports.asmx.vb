@@ -28,6 +28,7 @@ Public Class WCTImports
         hst = host
         prt = port
         useSSL = usingSSL
+        accessRights = False
 
         If host.Equals("") Then
             Return "@&%InvalidSrv"
@@ -116,12 +117,14 @@ Public Class WCTImports
         colmId = ""
 
         For j = 0 To checkColumns.Length - 1
-            If checkColumns(j).getLabel().Equals("KeyPadID") Then
+            If checkColumns(j).getLabel() = "KeyPadID" Then
                 colmId = checkColumns(j).getColumnId()
                 Exit For
             End If
         Next
 
+        ' Without a KeyPadID column there are no device IDs to read.
+        If colmId = "" Then Return particList
         resultList = gradeSvc.getMemberAttrValues(userSession, courseId, sectionId, colmId)
         j = 0
         For j = 0 To resultList.Length - 1

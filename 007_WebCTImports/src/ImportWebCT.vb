@@ -78,7 +78,9 @@ Public Class ImportWebCT
         ' A reply starting with '@&%' is an error message; the text after those three characters
         ' is shown in the list. The reply must be at least three characters long.
         If (line.Substring(0, 3).Equals("@&%")) Then
-            line = line.Substring(3)
+            ' The key is shown in the words of the WebCT wizard's language table.
+            WebCT_Wizard.Language.InitLanguage()
+            line = CStr(WebCT_Wizard.Language.DISPLAYTEXT.Item(line.Substring(3)))
             classList.Items.Add(line)
 
             ' If the login failed, we don't want to allow the user to try to import.

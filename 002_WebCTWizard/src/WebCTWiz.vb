@@ -513,6 +513,7 @@ Public Class WebCTWiz
                     ' mValue must hold an integer. Empty or non-numeric text throws here and leads
                     ' to the retry prompt.
                     summaryStatus = wctEx.ExportData(list, asss, colName.Text, Convert.ToInt32(mValue.Text))
+                    If summaryStatus.StartsWith("@&%") Then Throw New Exception(Language.DISPLAYTEXT.Item(summaryStatus.Substring(3)))
                     Me.Cursor = Cursors.Default
                 Catch ex As Exception
                     MsgBox(ex.ToString, , Nothing)
@@ -576,6 +577,7 @@ Public Class WebCTWiz
                             UploadClass = classList.CheckedItems(0).Text
                         End If
                         summaryStatus = wctEx.UploadList(list, UploadClass)
+                        If summaryStatus.StartsWith("@&%") Then Throw New Exception(Language.DISPLAYTEXT.Item(summaryStatus.Substring(3)))
                         Me.Cursor = Cursors.Default
                     Else
                         MsgBox(Language.DISPLAYTEXT.Item("wctwiz-MsgSelFileUpload"), MsgBoxStyle.Information, "DraleZa")
@@ -852,12 +854,12 @@ Public Class WebCTWiz
                                             pStuds(StudCnt).WCTiD = CurParts.Location(ii).Participant(i).Pfields(CurParts.HeaderNameHash(Language.DISPLAYTEXT.Item("FieldWebCTID")))
                                             pStuds(StudCnt).KPID = CurParts.Location(ii).Participant(i).Pfields(CurParts.HeaderNameHash(Language.DISPLAYTEXT.Item("FieldDevID")))
                                             Try
-                                                pStuds(StudCnt).Score = CurInfo(ii).PartResps(CurParts.Location(ii).UnitIDIndex(i)).PTotal
+                                                pStuds(StudCnt).Score = CurInfo(index).PartResps(CurParts.Location(ii).UnitIDIndex(i)).PTotal
                                                 ' A total of "0" whose responses are only dashes,
                                                 ' tabs or spaces means no answers. Example: "-\t-\t"
                                                 ' strips to "" and shows as "-", not 0.
                                                 If pStuds(StudCnt).Score = "0" Then
-                                                    multkeyVal = CurInfo(ii).PartResps(CurParts.Location(ii).UnitIDIndex(i)).Responses
+                                                    multkeyVal = CurInfo(index).PartResps(CurParts.Location(ii).UnitIDIndex(i)).Responses
                                                     multkeyVal = multkeyVal.Replace("-", "")
                                                     multkeyVal = multkeyVal.Replace(vbTab, "")
                                                     multkeyVal = multkeyVal.Replace(" ", "")

@@ -180,7 +180,7 @@ Public Class WCTExports
                     memVal += charVal.Current
                 End While
 
-                If Not memVal = "-1" Then
+                If Not memVal = "-" Then
                     ReDim Preserve result(memArray)
                     place = Convert.ToInt32(memVal)
 
@@ -314,6 +314,8 @@ EndDeal:
                     studentWebCTId = ""
                     IdValue = ""
                 Next
+                ' Students not found in the course are left out.
+                result = result.Where(Function(r) r IsNot Nothing).ToArray()
                 gradeSvc.setMemberValues(userSession, courseId, result)
                 retVal = "ExportSuccess"
             Else

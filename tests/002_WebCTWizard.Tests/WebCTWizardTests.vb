@@ -48,4 +48,51 @@ Public Class WebCTWizardTests
                                                        End Sub)
         Assert.Equal({"BIO101", "Stone,Sam,0A1B2C,Able,Ann,0B2C3D,Baker,Bob,0C3D4E,", "CHEM1", "Cole,Cy,0D4E5F,"}, sRows.Cast(Of String))
     End Sub
+    Private Shared ReadOnly CourseData As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "..", "..", "stubs", "SoapHost", "bin", "Debug", "net48", "web", "webct-data.xml"))
+
+    ''' <summary>The values of a column of BIO101 in the stand-in's data, "member=value;...".</summary>
+    Private Function Values(ByVal sColumnLabel As String) As String
+        Dim oCourse As Xml.XmlElement = CType(LoadXml(CourseData).SelectSingleNode("//course[@id='BIO101']"), Xml.XmlElement)
+        Dim sColumn As String = CType(oCourse.SelectSingleNode("column[@label='" & sColumnLabel & "']"), Xml.XmlElement).GetAttribute("id")
+        Return String.Join(";", oCourse.SelectNodes("value[@column='" & sColumn & "']").Cast(Of Xml.XmlElement).Select(Function(v) v.GetAttribute("member") & "=" & v.InnerText))
+    End Function
+
+    <Fact>
+    Public Sub ExportGrades_WritesANewColumnWithTheScoredStudents()
+        Dim sZip As String = Path.Combine(Path.GetTempPath(), "webct-quiz.tpz")
+        If File.Exists(sZip) Then File.Delete(sZip)
+        Using oZip As IO.Compression.ZipArchive = IO.Compression.ZipFile.Open(sZip, IO.Compression.ZipArchiveMode.Create)
+            IO.Compression.ZipFileExtensions.CreateEntryFromFile(oZip, Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Data", "TPSession.xml"), "TPSession.xml")
+        End Using
+        Dim sColumn As String = "Quiz " & Now.Ticks
+        Dim w As New WebCT_Wizard.WebCTWiz()
+        Run(w, w.RadioButton2, Sub()
+                                   Answering(Sub() w.btnNext.PerformClick(), sZip)
+                                   w.classList.Items.Cast(Of ListViewItem).First(Function(i) i.Text = "BIO101").Checked = True
+                                   w.colName.Text = sColumn : w.mValue.Text = "15"
+                                   w.btnNext.PerformClick()
+                               End Sub)
+        ' Ann answered both right (100 a correct choice), Bob both wrong; Sam gave no answer and is left out.
+        Assert.Equal("ann=200;bob=0", Values(sColumn))
+    End Sub
+
+    <Fact>
+    Public Sub UploadDeviceIDs_WritesTheKeyPadIDsOfKnownStudents()
+        Dim sFile As String = Path.Combine(Path.GetTempPath(), "webct-devices.txt")
+        File.WriteAllLines(sFile, {"Able,Ann,0FFF01", "Nobody,No,0FFF02", "Baker,Bob,0FFF03"})
+        ' The stand-in keeps what is written: its data goes back as it was for the other tests.
+        Dim bData() As Byte = File.ReadAllBytes(CourseData)
+        Try
+            Dim w As New WebCT_Wizard.WebCTWiz()
+            Run(w, w.RadioButton3, Sub()
+                                       w.btnNext.PerformClick()
+                                       w.classList.Items.Cast(Of ListViewItem).First(Function(i) i.Text = "BIO101").Checked = True
+                                       w.txtFN.Text = sFile
+                                       w.btnNext.PerformClick()
+                                   End Sub)
+            Assert.Equal("sam=0A1B2C;ann=0FFF01;bob=0FFF03", Values("KeyPadID"))
+        Finally
+            File.WriteAllBytes(CourseData, bData)
+        End Try
+    End Sub
 End Class

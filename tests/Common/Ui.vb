@@ -51,8 +51,8 @@ Public Module Ui
     Public Function Answering(ByVal work As Action, ParamArray answers() As String) As List(Of String)
         Dim lSeen As New List(Of String)
         Dim iNext As Integer = 0
-        ' Forms open before the work (the caller's own modal wizard) are not among the dialogs answered.
-        Dim lBefore As List(Of Form) = Application.OpenForms.Cast(Of Form).ToList()
+        ' Dialogs already shown before the work (the caller's own modal wizard) are not answered.
+        Dim lBefore As List(Of Form) = Application.OpenForms.Cast(Of Form).Where(Function(f) f.Visible AndAlso f.Modal).ToList()
         Dim oTimer As New System.Windows.Forms.Timer With {.Interval = 150}
         AddHandler oTimer.Tick, Sub()
                                     For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()

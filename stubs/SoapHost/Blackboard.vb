@@ -14,11 +14,7 @@ Imports BlackboardWiz
 Namespace SoapHost
     Friend Module BlackboardData
         Function Data() As XmlDocument
-            Dim sFile As String = Environment.GetEnvironmentVariable("BB_DATA_FILE")
-            If String.IsNullOrEmpty(sFile) Then sFile = Web.HttpContext.Current.Server.MapPath("~/bb-data.xml")
-            Dim doc As New XmlDocument()
-            doc.Load(sFile)
-            Return doc
+            Return SiteXml("BB_DATA_FILE", "bb-data.xml")
         End Function
 
         Function MD5Hash(ByVal sText As String) As String
@@ -27,12 +23,14 @@ Namespace SoapHost
             End Using
         End Function
 
-        Sub CheckLogin(ByVal sUser As String, ByVal sHash As String)
-            For Each oUser As XmlElement In Data().DocumentElement.SelectNodes("user")
-                If sUser IsNot Nothing AndAlso oUser.GetAttribute("BatchUid") = sUser AndAlso oUser.HasAttribute("password") AndAlso MD5Hash(oUser.GetAttribute("password")) = sHash Then Return
+        ' The data, once the login is checked against it.
+        Function CheckLogin(ByVal sUser As String, ByVal sHash As String) As XmlElement
+            Dim oData As XmlElement = Data().DocumentElement
+            For Each oUser As XmlElement In oData.SelectNodes("user")
+                If sUser IsNot Nothing AndAlso oUser.GetAttribute("BatchUid") = sUser AndAlso oUser.HasAttribute("password") AndAlso MD5Hash(oUser.GetAttribute("password")) = sHash Then Return oData
             Next
             Throw New SoapException("Authentication failed.", SoapException.ClientFaultCode)
-        End Sub
+        End Function
 
         Function NewUser(ByVal oUser As XmlElement) As UserWS2.User
             Dim u As New UserWS2.User With {.Id = New UserWS2.BbId With {.Key = CInt(oUser.GetAttribute("id"))}}
@@ -58,15 +56,15 @@ Namespace SoapHost
 
         <WebMethod(), SoapHeader("BbAuthenticationValue")>
         Public Function LoadByExternalUserKey(ByVal batch_uid As String) As UserWS2.User
-            CheckLogin(BbAuthenticationValue?.bbUser, BbAuthenticationValue?.bbPassword)
-            Dim oUser As XmlElement = Data().DocumentElement.SelectNodes("user").Cast(Of XmlElement).FirstOrDefault(Function(x) x.GetAttribute("BatchUid") = batch_uid)
+            Dim oData As XmlElement = CheckLogin(BbAuthenticationValue?.bbUser, BbAuthenticationValue?.bbPassword)
+            Dim oUser As XmlElement = oData.SelectNodes("user").Cast(Of XmlElement).FirstOrDefault(Function(x) x.GetAttribute("BatchUid") = batch_uid)
             Return If(oUser Is Nothing, Nothing, NewUser(oUser))
         End Function
 
         <WebMethod(), SoapHeader("BbAuthenticationValue")>
         Public Function LoadById(ByVal id As Integer) As UserWS2.User
-            CheckLogin(BbAuthenticationValue?.bbUser, BbAuthenticationValue?.bbPassword)
-            Dim oUser As XmlElement = Data().DocumentElement.SelectNodes("user").Cast(Of XmlElement).FirstOrDefault(Function(x) x.GetAttribute("id") = id.ToString())
+            Dim oData As XmlElement = CheckLogin(BbAuthenticationValue?.bbUser, BbAuthenticationValue?.bbPassword)
+            Dim oUser As XmlElement = oData.SelectNodes("user").Cast(Of XmlElement).FirstOrDefault(Function(x) x.GetAttribute("id") = id.ToString())
             Return If(oUser Is Nothing, Nothing, NewUser(oUser))
         End Function
     End Class
@@ -79,8 +77,8 @@ Namespace SoapHost
         ' The courses whose batch UID is the template's.
         <WebMethod(), SoapHeader("BbAuthenticationValue")>
         Public Function LoadByCourseTemplate(ByVal c As CourseWS1.AdminCourse) As CourseWS1.Course()
-            CheckLogin(BbAuthenticationValue?.bbUser, BbAuthenticationValue?.bbPassword)
-            Return Data().DocumentElement.SelectNodes("course").Cast(Of XmlElement).Where(Function(x) x.GetAttribute("BatchUid") = c.BatchUid).Select(Function(x) New CourseWS1.Course With {.BatchUid = x.GetAttribute("BatchUid"), .CourseId = x.GetAttribute("BatchUid"), .Id = New CourseWS1.BbId With {.Key = CInt(x.GetAttribute("id"))}}).ToArray()
+            Dim oData As XmlElement = CheckLogin(BbAuthenticationValue?.bbUser, BbAuthenticationValue?.bbPassword)
+            Return oData.SelectNodes("course").Cast(Of XmlElement).Where(Function(x) x.GetAttribute("BatchUid") = c.BatchUid).Select(Function(x) New CourseWS1.Course With {.BatchUid = x.GetAttribute("BatchUid"), .CourseId = x.GetAttribute("BatchUid"), .Id = New CourseWS1.BbId With {.Key = CInt(x.GetAttribute("id"))}}).ToArray()
         End Function
     End Class
 
@@ -92,8 +90,8 @@ Namespace SoapHost
         ' The members of the template's course (by its key).
         <WebMethod(), SoapHeader("BbAuthenticationValue")>
         Public Function LoadByTemplate(ByVal cm As CourseMembershipWS1.Membership) As CourseMembershipWS1.CourseMembership()
-            CheckLogin(BbAuthenticationValue?.bbUser, BbAuthenticationValue?.bbPassword)
-            Dim oCourse As XmlElement = Data().DocumentElement.SelectNodes("course").Cast(Of XmlElement).FirstOrDefault(Function(x) x.GetAttribute("id") = cm.CourseId.Key.ToString())
+            Dim oData As XmlElement = CheckLogin(BbAuthenticationValue?.bbUser, BbAuthenticationValue?.bbPassword)
+            Dim oCourse As XmlElement = oData.SelectNodes("course").Cast(Of XmlElement).FirstOrDefault(Function(x) x.GetAttribute("id") = cm.CourseId.Key.ToString())
             If oCourse Is Nothing Then Return New CourseMembershipWS1.CourseMembership() {}
             Return oCourse.SelectNodes("member").Cast(Of XmlElement).Select(Function(x) New CourseMembershipWS1.CourseMembership With {.CourseId = cm.CourseId, .UserId = New CourseMembershipWS1.BbId With {.Key = CInt(x.GetAttribute("user"))}}).ToArray()
         End Function

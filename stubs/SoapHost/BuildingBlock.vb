@@ -15,10 +15,7 @@ Namespace SoapHost
         Inherits WebService
 
         Private Function Institution(ByVal sName As String) As XmlElement
-            Dim sFile As String = Environment.GetEnvironmentVariable("BBTP_DATA_FILE")
-            If String.IsNullOrEmpty(sFile) Then sFile = Server.MapPath("~/bbtp-data.xml")
-            Dim doc As New XmlDocument()
-            doc.Load(sFile)
+            Dim doc As XmlDocument = SiteXml("BBTP_DATA_FILE", "bbtp-data.xml")
             If sName Is Nothing Then Return doc.DocumentElement
             Return doc.DocumentElement.SelectNodes("institution").Cast(Of XmlElement).FirstOrDefault(Function(x) x.GetAttribute("name") = sName)
         End Function
@@ -75,8 +72,7 @@ Namespace SoapHost
 
         <WebMethod(), SoapRpcMethod("", RequestNamespace:="urn:bbtp", ResponseNamespace:="urn:bbtp")>
         Public Function exportGrades(ByVal in0 As String) As <SoapElement("exportGradesReturn")> String
-            Dim sFolder As String = Environment.GetEnvironmentVariable("BBTP_EXPORT_DIR")
-            If String.IsNullOrEmpty(sFolder) Then sFolder = Server.MapPath("~/exports")
+            Dim sFolder As String = SitePath("BBTP_EXPORT_DIR", "exports")
             IO.Directory.CreateDirectory(sFolder)
             IO.File.WriteAllText(IO.Path.Combine(sFolder, "export-" & DateTime.Now.Ticks & ".xml"), in0)
             Return "OK"

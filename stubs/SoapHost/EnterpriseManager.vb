@@ -26,10 +26,7 @@ Namespace SoapHost
 
         ' The classes of the teacher in the credentials; a wrong user or password is a fault.
         Private Function Teacher() As XmlElement
-            Dim sFile As String = Environment.GetEnvironmentVariable("EM_DATA_FILE")
-            If String.IsNullOrEmpty(sFile) Then sFile = Server.MapPath("~/em-data.xml")
-            Dim doc As New XmlDocument()
-            doc.Load(sFile)
+            Dim doc As XmlDocument = SiteXml("EM_DATA_FILE", "em-data.xml")
             For Each oFaculty As XmlElement In doc.DocumentElement.SelectNodes("faculty")
                 If Credentials IsNot Nothing AndAlso oFaculty.GetAttribute("user") = Credentials.UserName AndAlso oFaculty.GetAttribute("password") = Credentials.Password Then Return oFaculty
             Next

@@ -47,6 +47,20 @@ Namespace SoapHost
         End Sub
     End Module
 
+    ''' <summary>The stand-ins' data: the file or folder a setting names, else the one of that name in the site.</summary>
+    Friend Module SiteData
+        Function SitePath(ByVal sVariable As String, ByVal sName As String) As String
+            Dim sPath As String = Environment.GetEnvironmentVariable(sVariable)
+            Return If(String.IsNullOrEmpty(sPath), HttpContext.Current.Server.MapPath("~/" & sName), sPath)
+        End Function
+
+        Function SiteXml(ByVal sVariable As String, ByVal sName As String) As Xml.XmlDocument
+            Dim doc As New Xml.XmlDocument()
+            doc.Load(SitePath(sVariable, sName))
+            Return doc
+        End Function
+    End Module
+
     ''' <summary>Runs one request in the site's application domain.</summary>
     Public Class AsmxHost
         Inherits MarshalByRefObject

@@ -15,14 +15,11 @@ Imports WCTLink
 Namespace SoapHost
     Friend Module WebCTData
         Function CourseDataFile() As String
-            Dim sFile As String = Environment.GetEnvironmentVariable("WEBCT_DATA_FILE")
-            Return If(String.IsNullOrEmpty(sFile), Web.HttpContext.Current.Server.MapPath("~/webct-data.xml"), sFile)
+            Return SitePath("WEBCT_DATA_FILE", "webct-data.xml")
         End Function
 
         Function CourseData() As XmlDocument
-            Dim doc As New XmlDocument()
-            doc.Load(CourseDataFile())
-            Return doc
+            Return SiteXml("WEBCT_DATA_FILE", "webct-data.xml")
         End Function
 
         Function User(ByVal doc As XmlDocument, ByVal session As Session) As XmlElement

@@ -16,23 +16,13 @@ Public Class WebCTWizardTests
     ''' <summary>Shows the wizard, logs in with the task chosen, then runs the steps; returns its result.</summary>
     Private Function Run(ByVal w As WebCT_Wizard.WebCTWiz, ByVal oTask As RadioButton, ByVal oSteps As Action) As String(,)
         Dim sResult(,) As String = Nothing
-        OnUi(Sub()
-                 Dim oTimer As New Timer With {.Interval = 150}
-                 AddHandler oTimer.Tick, Sub()
-                                             If Not w.Visible Then Return
-                                             oTimer.Stop()
-                                             w.BeginInvoke(New Action(Sub()
-                                                                          oTask.Checked = True
-                                                                          w.btnNext.PerformClick()
-                                                                          w.server.Text = m_oServer.Host : w.port.Text = m_oServer.Port.ToString()
-                                                                          w.uname.Text = "dana" : w.pass.Text = "secret"
-                                                                          oSteps()
-                                                                      End Sub))
-                                         End Sub
-                 oTimer.Start()
-                 sResult = w.ShowWizard()
-                 oTimer.Dispose()
-             End Sub)
+        WhenShown(w, Sub() sResult = w.ShowWizard(), Sub()
+                                                         oTask.Checked = True
+                                                         w.btnNext.PerformClick()
+                                                         w.server.Text = m_oServer.Host : w.port.Text = m_oServer.Port.ToString()
+                                                         w.uname.Text = "dana" : w.pass.Text = "secret"
+                                                         oSteps()
+                                                     End Sub)
         Return sResult
     End Function
 

@@ -18,31 +18,22 @@ Public Class BuildingBlockTests
 
     ''' <summary>Shows the wizard and runs the steps on it once it is shown; a failing step closes it.</summary>
     Private Sub Run(ByVal w As BBBuildingBlockWiz.BBBBWiz, ByVal oSteps As Action)
-        Dim oError As Exception = Nothing
+        ' The single sign-on page has no browser engine here: it is closed as a user would.
+        Dim oCloser As Timer = Nothing
         OnUi(Sub()
-                 Dim oTimer As New Timer With {.Interval = 150}
-                 Dim bStarted As Boolean
-                 AddHandler oTimer.Tick, Sub()
-                                             ' The single sign-on page has no browser engine here: it is closed as a user would.
-                                             For Each f As Form In Application.OpenForms.Cast(Of Form).Where(Function(x) TypeOf x Is BBBuildingBlockWiz.frmValidUser).ToList()
-                                                 f.Close()
-                                             Next
-                                             If Not w.Visible OrElse bStarted Then Return
-                                             bStarted = True
-                                             w.BeginInvoke(New Action(Sub()
-                                                                          Try
-                                                                              oSteps()
-                                                                          Catch ex As Exception
-                                                                              oError = ex
-                                                                              w.Close()
-                                                                          End Try
-                                                                      End Sub))
-                                         End Sub
-                 oTimer.Start()
-                 w.showWizard()
-                 oTimer.Dispose()
+                 oCloser = New Timer With {.Interval = 150}
+                 AddHandler oCloser.Tick, Sub()
+                                              For Each f As Form In Application.OpenForms.Cast(Of Form).Where(Function(x) TypeOf x Is BBBuildingBlockWiz.frmValidUser).ToList()
+                                                  f.Close()
+                                              Next
+                                          End Sub
+                 oCloser.Start()
              End Sub)
-        If oError IsNot Nothing Then Throw New Exception("Step failed", oError)
+        Try
+            WhenShown(w, AddressOf w.showWizard, oSteps)
+        Finally
+            OnUi(Sub() oCloser.Dispose())
+        End Try
     End Sub
 
     Private Sub LogIn(ByVal w As BBBuildingBlockWiz.BBBBWiz, ByVal sPass As String)

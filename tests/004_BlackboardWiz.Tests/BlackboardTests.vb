@@ -17,17 +17,7 @@ Public Class BlackboardTests
     ''' <summary>Shows the wizard and runs the steps on it once it is shown; returns its result.</summary>
     Private Function Run(ByVal w As BlackboardWiz.BlkBrdWiz, ByVal sServer As String, ByVal oSteps As Action) As String(,)
         Dim sResult(,) As String = Nothing
-        OnUi(Sub()
-                 Dim oTimer As New Timer With {.Interval = 150}
-                 AddHandler oTimer.Tick, Sub()
-                                             If Not w.Visible Then Return
-                                             oTimer.Stop()
-                                             w.BeginInvoke(oSteps)
-                                         End Sub
-                 oTimer.Start()
-                 sResult = w.ShowWizard(Nothing, sServer, "teacher", "wrong")
-                 oTimer.Dispose()
-             End Sub)
+        WhenShown(w, Sub() sResult = w.ShowWizard(Nothing, sServer, "teacher", "wrong"), oSteps)
         Return sResult
     End Function
 

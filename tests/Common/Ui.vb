@@ -91,6 +91,34 @@ Public Module Ui
         Return lSeen
     End Function
 
+    ''' <summary>
+    ''' Runs show (which shows the form modally) on the UI thread and, once the form is shown, the
+    ''' steps on it; a failing step closes the form and is thrown here.
+    ''' </summary>
+    Public Sub WhenShown(ByVal f As Form, ByVal show As Action, ByVal steps As Action)
+        Dim oError As Exception = Nothing
+        OnUi(Sub()
+                 Dim bStarted As Boolean
+                 Dim oTimer As New System.Windows.Forms.Timer With {.Interval = 150}
+                 AddHandler oTimer.Tick, Sub()
+                                             If Not f.Visible OrElse bStarted Then Return
+                                             bStarted = True
+                                             f.BeginInvoke(New Action(Sub()
+                                                                          Try
+                                                                              steps()
+                                                                          Catch ex As Exception
+                                                                              oError = ex
+                                                                              f.Close()
+                                                                          End Try
+                                                                      End Sub))
+                                         End Sub
+                 oTimer.Start()
+                 show()
+                 oTimer.Dispose()
+             End Sub)
+        If oError IsNot Nothing Then Throw New Exception("Step failed", oError)
+    End Sub
+
     ''' <summary>The text of a message box (Mono's form keeps it in a private field).</summary>
     Public Function MessageText(ByVal f As Form) As String
         Dim fld As FieldInfo = f.GetType().GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic)

@@ -8,7 +8,7 @@ Imports System.IO
 Partial Public Class WebCTExp
     Inherits System.Windows.Forms.Form
 
-    Private Sub btnNext_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnNext_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnNext.Click
         Dim MAVs() As MemberAttrValueVO = Nothing
         Dim lc As LearningCtxtVO = Nothing
         ' Both buttons stay disabled while a step runs. Every early exit turns them back on so the
@@ -463,7 +463,7 @@ Partial Public Class WebCTExp
                 System.Windows.Forms.Cursor.Current = Cursors.WaitCursor
                 ' The special current-session entry is read from the live session file in APPDATA
                 ' instead of a zipped session archive.
-                If Not SessionView.SelectedItems(0).Text = Language.DISPLAYTEXT("WebCTExp-CurSess") Then
+                If Not (SessionView.Visible AndAlso SessionView.SelectedIndices.Count = 1 AndAlso SessionView.SelectedItems(0).Text = Language.DISPLAYTEXT("WebCTExp-CurSess")) Then
                     If SessionView.Visible Then
                         If SessionView.SelectedIndices.Count = 1 Then
                             Dim n2 As String = m_sMyDocs & "\DraleZa\Sessions\"
@@ -477,7 +477,7 @@ Partial Public Class WebCTExp
                             success = zip.Extract(TempSession)
                             PBar.Value = 1
                             BreakdownData()
-                            If lblWarning3.Visible = True And Not lblWarning.Text = "" Then
+                            If lblWarning3.Visible = True And Not lblWarning3.Text = "" Then
                                 Exit Sub
                             End If
                         Else
@@ -496,11 +496,11 @@ Partial Public Class WebCTExp
                             Dim saStr As New Chilkat.StringArray()
                             'unlock the ChilkatZip
                             Dim success As Boolean = zip.UnlockComponent("CHILKAT_UNLOCK_CODE")
-                            success = zip.OpenZip(n2 & SessionView.SelectedItems(0).Text)
+                            success = zip.OpenZip(n2 & BackupView.SelectedItems(0).Text)
                             success = zip.Extract(TempSession)
                             PBar.Value = 1
                             BreakdownData()
-                            If lblWarning3.Visible = True And Not lblWarning.Text = "" Then
+                            If lblWarning3.Visible = True And Not lblWarning3.Text = "" Then
 
                                 PBar.Visible = False
                                 System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
@@ -523,7 +523,7 @@ Partial Public Class WebCTExp
                         File.Copy(APPDATA & "\Current Session\TPSession.xml", TempSession & "\TPSession.xml")
                         BreakdownData()
                         PBar.Value = 1
-                        If lblWarning3.Visible = True And Not lblWarning.Text = "" Then
+                        If lblWarning3.Visible = True And Not lblWarning3.Text = "" Then
                             Exit Sub
                         End If
                     Catch ex As Exception

@@ -35,7 +35,7 @@ Partial Public Class WebCTExp
     ''' The import path has pages up to 4 (pnlSectionImp) and the export path has pages up to 6
     ''' (pnlPreview).
     ''' </summary>
-    Private Sub btnBack_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnBack_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnBack.Click
         btnNext.Text = DISPLAYTEXT("Next")
         If curStep = 2 Then
             btnBack.Enabled = False
@@ -101,7 +101,7 @@ Partial Public Class WebCTExp
         curStep = curStep - 1
     End Sub
 
-    Private Sub WebCTExp_Load(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub WebCTExp_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         StudCnt = 0
 
 
@@ -205,7 +205,7 @@ Partial Public Class WebCTExp
         Me.ShowDialog()
         WriteToXML()
     End Sub
-    Private Sub optSessions_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub optSessions_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles optSessions.CheckedChanged
 
         If optSessions.Checked = True Then
             SessionView.Visible = True
@@ -265,9 +265,9 @@ Partial Public Class WebCTExp
                 ' A name with no "." makes Substring throw, and the empty Catch skips that file.
                 ' The comparison is case-sensitive, so a file ending ".TPZ" is not listed.
                 If strFile(loopx).Substring(strFile(loopx).LastIndexOf(".")) = ".tpz" Then
-                    ' Only the name after the last backslash is shown, with image index 10.
+                    ' Only the name after the last backslash or slash is shown, with image index 10.
                     ' DeleteSession rebuilds the full path from this text.
-                    mlitm = LVx.Items.Add(strFile(loopx).Substring(strFile(loopx).LastIndexOf("\") + 1), 10)
+                    mlitm = LVx.Items.Add(strFile(loopx).Substring(strFile(loopx).LastIndexOfAny({"\"c, "/"c}) + 1), 10)
                     mlitm.SubItems.Add(Convert.ToString(File.GetCreationTime(strFile(loopx))))
                 End If
             Catch
@@ -316,7 +316,7 @@ Partial Public Class WebCTExp
         If UBound(tFNs) = 0 Then
             MySession = OpenFileDialog1.FileName
             FullPath = MySession
-            MySession = MySession.Substring(MySession.LastIndexOf("\") + 1)
+            MySession = MySession.Substring(MySession.LastIndexOfAny({"\"c, "/"c}) + 1)
             CopySession(tFNs(0), MySession)
 
             SelPath = OpenFileDialog1.FileName
@@ -324,7 +324,7 @@ Partial Public Class WebCTExp
             For loopx = 0 To UBound(tFNs)
                 If loopx = 0 Then FullPath = tFNs(loopx)
                 MySession = tFNs(loopx)
-                MySession = MySession.Substring(MySession.LastIndexOf("\") + 1)
+                MySession = MySession.Substring(MySession.LastIndexOfAny({"\"c, "/"c}) + 1)
                 CopySession(tFNs(loopx), MySession)
                 If loopx = 1 Then SelPath = tFNs(loopx)
             Next loopx
@@ -337,7 +337,7 @@ Partial Public Class WebCTExp
         For loopx = 0 To SessionView.Items.Count - 1
             ' The match uses the original file name. If CopySession renamed the copy with a
             ' prefix, the row selected is the file that already had that name.
-            If SessionView.Items(loopx).Text = FullPath.Substring(FullPath.LastIndexOf("\") + 1) Then
+            If SessionView.Items(loopx).Text = FullPath.Substring(FullPath.LastIndexOfAny({"\"c, "/"c}) + 1) Then
                 SessionView.Items(loopx).Selected = True
                 ndx = loopx
             Else
@@ -377,7 +377,7 @@ Partial Public Class WebCTExp
 
     End Sub
 
-    Private Sub ToolBar5_ButtonClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.ToolBarButtonClickEventArgs)
+    Private Sub ToolBar5_ButtonClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.ToolBarButtonClickEventArgs) Handles ToolBar5.ButtonClick
         ' Buttons are told apart by position: 0 imports and 1 deletes. Reordering the toolbar
         ' buttons changes which action runs.
         Select Case ToolBar5.Buttons.IndexOf(e.Button)
@@ -487,6 +487,8 @@ Partial Public Class WebCTExp
             SHFileOperation(oFileOp)
 
 
+        Catch ex As DllNotFoundException
+            FileIO.FileSystem.DeleteFile(sPath, FileIO.UIOption.OnlyErrorDialogs, FileIO.RecycleOption.SendToRecycleBin)
         Catch oEx
             MsgBox(oEx.Message)
 
@@ -496,7 +498,7 @@ Partial Public Class WebCTExp
 
     End Function
 
-    Private Sub optBackup_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub optBackup_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles optBackup.Click
 
         If optBackup.Checked = True Then
             BackupView.Visible = True
@@ -623,12 +625,12 @@ Partial Public Class WebCTExp
                                 pStuds(StudCnt).WCTiD = pList.Location(tqcnt).Participant(partcnt).Pfields(CInt(pList.HeaderNameHash("WebCT ID")))
                                 pStuds(StudCnt).KPID = pList.Location(tqcnt).Participant(partcnt).Pfields(CInt(pList.HeaderNameHash("Device ID")))
                                 Try
-                                    pStuds(StudCnt).Score = CStr(rReps(tqcnt).PartResps(pList.Location(tqcnt).UnitIDIndex(partcnt)).PTotal)
+                                    pStuds(StudCnt).Score = CStr(rReps(ppartcnt).PartResps(pList.Location(tqcnt).UnitIDIndex(partcnt)).PTotal)
                                     ' A score of "0" whose response has nothing but dashes, tabs
                                     ' and spaces means no answer, so "-" is shown instead of a
                                     ' zero grade. Any error reading the score also gives "-".
                                     If pStuds(StudCnt).Score = "0" Then
-                                        Dim tmp As String = rReps(tqcnt).PartResps(pList.Location(tqcnt).UnitIDIndex(partcnt)).Responses
+                                        Dim tmp As String = rReps(ppartcnt).PartResps(pList.Location(tqcnt).UnitIDIndex(partcnt)).Responses
                                         tmp = tmp.Replace("-", "")
                                         tmp = tmp.Replace(Chr(9), "")
                                         tmp = tmp.Replace(" ", "")

@@ -241,7 +241,7 @@ Partial Public Class WebCTExp
         End If
     End Function
 
-    Private Sub WebCTExp_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs)
+    Private Sub WebCTExp_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles Me.Closing
         ' Delete the temp session files
         Dim sFiles() As String
         Dim q As Integer
@@ -449,7 +449,7 @@ Partial Public Class WebCTExp
     ''' CheckedListBox has no check-all call here, so items are copied out and re-added checked in
     ''' their original order. BeginUpdate avoids a redraw for each item.
     ''' </summary>
-    Private Sub btnSelAll_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub btnSelAll_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnSelAll.Click
         Dim ldb As System.Collections.ArrayList, iIdx As Integer
 
         ldb = New System.Collections.ArrayList
@@ -468,7 +468,7 @@ Partial Public Class WebCTExp
     ''' <summary>
     ''' This matches the select-all handler but re-adds every item unchecked.
     ''' </summary>
-    Private Sub btnDSelAll_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub btnDSelAll_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnDSelAll.Click
         Dim ldb As System.Collections.ArrayList, iIdx As Integer
 
         ldb = New System.Collections.ArrayList

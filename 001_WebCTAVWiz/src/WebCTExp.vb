@@ -31,9 +31,72 @@ Partial Public Class WebCTExp
     Friend WithEvents ToolBarButton11 As System.Windows.Forms.ToolBarButton
     Friend WithEvents ToolBarButton12 As System.Windows.Forms.ToolBarButton
     Friend WithEvents Label10 As System.Windows.Forms.Label
+    Friend WithEvents pass As System.Windows.Forms.TextBox
+    Friend WithEvents uname As System.Windows.Forms.TextBox
+    Friend WithEvents lblWarning As System.Windows.Forms.Label
+    Friend WithEvents lstBox As System.Windows.Forms.ListBox
+    Friend WithEvents lblWarning1 As System.Windows.Forms.Label
+    Friend WithEvents lblWarning2 As System.Windows.Forms.Label
+    Friend WithEvents lstCourses As System.Windows.Forms.ListBox
+    Friend WithEvents lblStepChoice As System.Windows.Forms.Label
+    Friend WithEvents ImageList1 As System.Windows.Forms.ImageList
+    Private components As System.ComponentModel.IContainer
+
+    Dim APPDATA As String = System.Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\AlvaTra\DraleZa"
+    Public sHost As String
+    Public sPort As String
+    Public sSSL As String
+    Public sUser As String
+    Public sPass As String
+    Public students() As Student
+    Public plists(,) As Object
+    Private GIDs() As Long
+    Private sections() As String
+    Private IDs() As Long
+    Private ctxt As ContextWebService
+    Private lcs() As LearningCtxtVO
+    Private session As SessionVO
+    Private subject As SubjectVO
+
+    Private Declare Function SHFileOperation Lib "shell32.dll" Alias "SHFileOperationA" (ByRef lpFileOp As SHFILEOPSTRUCT) As Int32
+
+    Public Sub New(Optional ByVal curSession As Boolean = False)
+        ' Set before InitializeComponent, whose check of optSessions already lists the sessions.
+        curSess = curSession
+        TempSession = APPDATA & "\Temp\TempExport"
+        m_sMyDocs = System.Environment.GetFolderPath(Environment.SpecialFolder.Personal)
+        Language.InitLanguage()
+        InitializeComponent()
+        SetFormText()
+        curStep = 1
+        m_oHeaderDefs = New Hashtable
+        m_oHeaderFieldDefs = New Hashtable
+        ' The server and port saved by WriteToXML; a missing or unreadable file keeps the designer's.
+        Try
+            Dim XmlDoc As New XmlDocument
+            XmlDoc.XmlResolver = Nothing
+            XmlDoc.Load(APPDATA & "\loginfo.xml")
+            Dim Elem As XmlNode = XmlDoc.DocumentElement.SelectSingleNode("WebCTAV")
+            If Not Elem Is Nothing Then
+                server.Text = Elem.SelectSingleNode("ip").InnerText
+                port.Text = Elem.SelectSingleNode("port").InnerText
+            End If
+        Catch ex As Exception
+        End Try
+    End Sub
+
+    'Form overrides dispose to clean up the component list.
+    Protected Overloads Overrides Sub Dispose(ByVal disposing As Boolean)
+        If disposing Then
+            If Not (components Is Nothing) Then
+                components.Dispose()
+            End If
+        End If
+        MyBase.Dispose(disposing)
+    End Sub
 
 #Region "Custom Paint Code for Border of Form"
-    Private Sub frmPList_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs)
+    Private Sub frmPList_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Me.Paint
         Dim MyColorArray(0) As Color
         Dim MyBrush As Brush
         Dim MyLargeRec As System.Drawing.RectangleF
@@ -311,7 +374,7 @@ Partial Public Class WebCTExp
         End Try
     End Sub
 
-    Private Sub btnCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub btnCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCancel.Click
         Me.Close()
     End Sub
 End Class

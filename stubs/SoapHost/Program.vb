@@ -33,7 +33,7 @@ Namespace SoapHost
                     ' The building-block service is reached at any path that ends in /bbtp.
                     Dim sPath As String = If(ctx.Request.Url.AbsolutePath.EndsWith("/bbtp"), "/bbtp.asmx", ctx.Request.Url.AbsolutePath)
                     ' The course server's services have no extension either.
-                    If sPath.StartsWith("/webct/axis/services/") AndAlso Not sPath.EndsWith(".asmx") Then sPath &= ".asmx"
+                    If sPath.StartsWith("/webct/axis/") AndAlso Not sPath.EndsWith(".asmx") Then sPath &= ".asmx"
                     Dim bOut() As Byte = oHost.Process(sPath, ctx.Request.Url.Query.TrimStart("?"c), ctx.Request.HttpMethod, ctx.Request.ContentType, ctx.Request.Headers("SOAPAction"), oBody.ToArray(), iStatus, sType)
                     ctx.Response.StatusCode = iStatus
                     If sType <> "" Then ctx.Response.ContentType = sType

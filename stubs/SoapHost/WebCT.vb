@@ -34,6 +34,16 @@ Namespace SoapHost
             If oCourse Is Nothing Then Throw New SoapException("No course " & courseId, SoapException.ClientFaultCode)
             Return oCourse
         End Function
+
+        ' Replaces the member's value in the column of the course (a new value when it has none).
+        Sub SetValue(ByVal oCourse As XmlNode, ByVal sMember As String, ByVal sColumn As String, ByVal sValue As String)
+            Dim x As XmlElement = oCourse.SelectNodes("value").Cast(Of XmlElement).FirstOrDefault(Function(e) e.GetAttribute("member") = sMember AndAlso e.GetAttribute("column") = sColumn)
+            If x Is Nothing Then
+                x = CType(oCourse.AppendChild(oCourse.OwnerDocument.CreateElement("value")), XmlElement)
+                x.SetAttribute("member", sMember) : x.SetAttribute("column", sColumn)
+            End If
+            x.InnerText = sValue
+        End Sub
     End Module
 
     <WebService(Namespace:="http://gen.context.pdk.cms.webct.com"), SoapRpcService(RoutingStyle:=SoapServiceRoutingStyle.RequestElement)>
@@ -114,12 +124,7 @@ Namespace SoapHost
             Dim oCourse As XmlElement = Course(doc, session, courseId)
             For Each v As MemberAttrValue In values
                 If oCourse.SelectNodes("member").Cast(Of XmlElement).All(Function(m) m.GetAttribute("id") <> v.webctID) Then Throw New SoapException("No member " & v.webctID, SoapException.ClientFaultCode)
-                Dim x As XmlElement = oCourse.SelectNodes("value").Cast(Of XmlElement).FirstOrDefault(Function(e) e.GetAttribute("member") = v.webctID AndAlso e.GetAttribute("column") = v.columnID)
-                If x Is Nothing Then
-                    x = CType(oCourse.AppendChild(doc.CreateElement("value")), XmlElement)
-                    x.SetAttribute("member", v.webctID) : x.SetAttribute("column", v.columnID)
-                End If
-                x.InnerText = v.value
+                SetValue(oCourse, v.webctID, v.columnID, v.value)
             Next
             doc.Save(CourseDataFile())
         End Sub

@@ -35,6 +35,15 @@ Namespace SoapHost
             Return oCourse
         End Function
 
+        ' Adds a gradebook column to the course and saves the data.
+        Sub AddColumn(ByVal oCourse As XmlNode, ByVal sId As String, ByVal sLabel As String, ByVal sType As String, ByVal sMaxValue As String, ByVal sAlignment As String)
+            Dim c As XmlElement = oCourse.OwnerDocument.CreateElement("column")
+            c.SetAttribute("id", sId) : c.SetAttribute("label", sLabel) : c.SetAttribute("type", sType)
+            c.SetAttribute("maxValue", sMaxValue) : c.SetAttribute("alignment", sAlignment)
+            oCourse.AppendChild(c)
+            oCourse.OwnerDocument.Save(CourseDataFile())
+        End Sub
+
         ' Replaces the member's value in the column of the course (a new value when it has none).
         Sub SetValue(ByVal oCourse As XmlNode, ByVal sMember As String, ByVal sColumn As String, ByVal sValue As String)
             Dim x As XmlElement = oCourse.SelectNodes("value").Cast(Of XmlElement).FirstOrDefault(Function(e) e.GetAttribute("member") = sMember AndAlso e.GetAttribute("column") = sColumn)
@@ -108,12 +117,8 @@ Namespace SoapHost
         Public Function createColumn(ByVal session As Session, ByVal courseId As String, ByVal column As Column) As <SoapElement("createColumnReturn")> Column
             Dim doc As XmlDocument = CourseData()
             Dim oCourse As XmlElement = Course(doc, session, courseId)
-            Dim c As XmlElement = doc.CreateElement("column")
             column.columnId = courseId & "-" & (oCourse.SelectNodes("column").Count + 1)
-            c.SetAttribute("id", column.columnId) : c.SetAttribute("label", column.label) : c.SetAttribute("type", column.type)
-            c.SetAttribute("maxValue", column.maxValue.ToString()) : c.SetAttribute("alignment", column.alignment)
-            oCourse.AppendChild(c)
-            doc.Save(CourseDataFile())
+            AddColumn(oCourse, column.columnId, column.label, column.type, column.maxValue.ToString(), column.alignment)
             Return column
         End Function
 

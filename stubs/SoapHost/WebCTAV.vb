@@ -66,7 +66,7 @@ Namespace SoapHost
         <WebMethod(), SoapRpcMethod("", RequestNamespace:=Ns, ResponseNamespace:=Ns)>
         Public Function login(ByVal user As String, ByVal password As String, ByVal glcID As Long) As <SoapElement("loginReturn")> SessionVO
             Dim doc As XmlDocument = CourseData()
-            Dim oUser As XmlElement = WebCTData.User(doc, New WCTLink.Session With {.user = user, .password = password})
+            WebCTData.User(doc, New WCTLink.Session With {.user = user, .password = password})
             If doc.DocumentElement.SelectSingleNode("institution[@lc='" & glcID & "']") Is Nothing Then Throw New SoapException("No institution " & glcID, SoapException.ClientFaultCode)
             Return New SessionVO With {.ticket = NewTicket(user), .subject = New SubjectVO With {.webctID = user}}
         End Function
@@ -114,12 +114,8 @@ Namespace SoapHost
         Public Function createColumn(ByVal session As SessionVO, ByVal sectionId As Long, ByVal column As SectionColumnVO) As <SoapElement("createColumnReturn")> SectionColumnVO
             Dim doc As XmlDocument = CourseData()
             Dim oCourse As XmlNode = Section(doc, session, sectionId).ParentNode
-            Dim c As XmlElement = doc.CreateElement("column")
             column.id = sectionId * 100 + oCourse.SelectNodes("column").Count + 1
-            c.SetAttribute("id", column.id.ToString()) : c.SetAttribute("label", column.label) : c.SetAttribute("type", column.type)
-            c.SetAttribute("maxValue", column.maxValue.ToString(CultureInfo.InvariantCulture)) : c.SetAttribute("alignment", column.alignment.ToString())
-            oCourse.AppendChild(c)
-            doc.Save(CourseDataFile())
+            AddColumn(oCourse, column.id.ToString(), column.label, column.type, column.maxValue.ToString(CultureInfo.InvariantCulture), column.alignment.ToString())
             Return column
         End Function
 

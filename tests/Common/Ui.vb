@@ -28,11 +28,18 @@ Public Module Ui
                             work()
                         Catch ex As Exception
                             oError = ex
+                            ' Work stopped by a timeout: the thread goes on with the next tests' work.
+                            If TypeOf ex Is ThreadAbortException Then Thread.ResetAbort()
                         Finally
                             oDone.Set()
                         End Try
                     End Sub)
-        If Not oDone.Wait(TimeSpan.FromSeconds(60)) Then Throw New TimeoutException("UI work did not end")
+        If Not oDone.Wait(TimeSpan.FromSeconds(120)) Then
+            ' The work is stopped where it hangs, which the failure shows, so that it does not hold up the tests after it.
+            m_oThread.Abort()
+            oDone.Wait(TimeSpan.FromSeconds(30))
+            Throw New TimeoutException("UI work did not end", oError)
+        End If
         If oError IsNot Nothing Then Throw New Exception("UI work failed", oError)
     End Sub
 

@@ -6,14 +6,27 @@ Imports System.Threading
 ''' show (shared by the test projects).
 ''' </summary>
 Public Module Ui
-    Private ReadOnly m_oWork As New Concurrent.BlockingCollection(Of Action)
+    Private m_oWork As Concurrent.BlockingCollection(Of Action)
     Private m_oThread As Thread
 
-    ''' <summary>Runs work on the UI thread and waits for it; its exception is thrown here.</summary>
+    ''' <summary>
+    ''' Runs work on the UI thread and waits for it; its exception is thrown here. Work that hangs
+    ''' is stopped where it hangs after two minutes and run once more, so that it does not hold up
+    ''' the tests after it; hanging again, it fails with the place where it hung.
+    ''' </summary>
     Public Sub OnUi(ByVal work As Action)
+        Dim oError As Exception = Nothing
+        If Not RunOnUi(work, oError) AndAlso Not RunOnUi(work, oError) Then Throw New TimeoutException("UI work did not end", oError)
+        If oError IsNot Nothing Then Throw New Exception("UI work failed", oError)
+    End Sub
+
+    ''' <summary>Runs work on the UI thread; False when it is stopped after two minutes (oError then tells where it was).</summary>
+    Private Function RunOnUi(ByVal work As Action, ByRef oError As Exception) As Boolean
         If m_oThread Is Nothing Then
+            Dim oWork As New Concurrent.BlockingCollection(Of Action)
+            m_oWork = oWork
             m_oThread = New Thread(Sub()
-                                       For Each a As Action In m_oWork.GetConsumingEnumerable()
+                                       For Each a As Action In oWork.GetConsumingEnumerable()
                                            a()
                                        Next
                                    End Sub)
@@ -21,27 +34,28 @@ Public Module Ui
             m_oThread.IsBackground = True
             m_oThread.Start()
         End If
-        Dim oError As Exception = Nothing
+        Dim oCaught As Exception = Nothing
         Dim oDone As New ManualResetEventSlim()
         m_oWork.Add(Sub()
                         Try
                             work()
                         Catch ex As Exception
-                            oError = ex
-                            ' Work stopped by a timeout: the thread goes on with the next tests' work.
+                            oCaught = ex
+                            ' Stopped work: the thread goes on with the work after it.
                             If TypeOf ex Is ThreadAbortException Then Thread.ResetAbort()
                         Finally
                             oDone.Set()
                         End Try
                     End Sub)
-        If Not oDone.Wait(TimeSpan.FromSeconds(120)) Then
-            ' The work is stopped where it hangs, which the failure shows, so that it does not hold up the tests after it.
+        Dim bEnded As Boolean = oDone.Wait(TimeSpan.FromSeconds(120))
+        If Not bEnded Then
             m_oThread.Abort()
-            oDone.Wait(TimeSpan.FromSeconds(30))
-            Throw New TimeoutException("UI work did not end", oError)
+            ' A thread that cannot be stopped (in native code) is left, and the work after it gets a new one.
+            If Not oDone.Wait(TimeSpan.FromSeconds(30)) Then m_oThread = Nothing
         End If
-        If oError IsNot Nothing Then Throw New Exception("UI work failed", oError)
-    End Sub
+        oError = oCaught
+        Return bEnded
+    End Function
 
     Public Sub Pump(ByVal ms As Integer)
         Dim tEnd As Date = Now.AddMilliseconds(ms)

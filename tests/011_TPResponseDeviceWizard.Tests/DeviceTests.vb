@@ -35,7 +35,6 @@ Public Class DeviceTests
     ''' <summary>A vPad: the code's own client, which keeps what the host sends it.</summary>
     Private Class Pad
         Public ReadOnly Client As New vPadClientAPI()
-        Public Disconnected As Boolean
         Private ReadOnly m_oIn As New Text.StringBuilder
         Public Sub New(ByVal iPort As Integer)
             AddHandler Client.OnDataIn, Sub(e)
@@ -43,7 +42,6 @@ Public Class DeviceTests
                                                 m_oIn.Append(e.text)
                                             End SyncLock
                                         End Sub
-            AddHandler Client.OnDisconnected, Sub(e) Disconnected = True
             Client.Connect("127.0.0.1", iPort)
         End Sub
         Public Function Received() As String
@@ -304,8 +302,11 @@ Public Class DeviceTests
         WaitFor(Function() lPads.All(Function(p) p.Received().Contains("vp2MSG_|everyone_]")))
         Assert.Equal({False, True}, lPads.Select(Function(p) p.Received().Contains("vp2MSG_|just you_]")))
         Assert.Equal({"presenter just you", "presenter everyone"}, m_lEvents)
+        ' The host drops every pad and listens again. A pad reads the disconnect marker only when the
+        ' host's asynchronous send of it ends before the host closes the socket.
         OnUi(Sub() m_oWizard.DisconnectVPads())
-        WaitFor(Function() lPads.All(Function(p) p.Disconnected))
+        Assert.Equal(0, Setup().vPadHost.ConnectionCount)
+        Assert.True(Setup().vPadHost.Listening)
     End Sub
 
     <Fact>

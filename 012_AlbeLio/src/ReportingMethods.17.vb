@@ -478,6 +478,7 @@ Partial Public Module ReportingMethods
                                                                 End If
                                                             End With
                                                         End If
+                                                        bScored = True
                                                         InfoRow = InfoRow + 1
 
                                                         ' The keyword list is written under the response in
@@ -688,10 +689,11 @@ Partial Public Module ReportingMethods
                                                         Next
                                                 End Select
                                                 ' bScored is set True by every red cross in the
-                                                ' matching and choice branches, and by a "-" answer
-                                                ' from an attendee. If it is still False here and
-                                                ' the participant attended, the question counts as
-                                                ' right.
+                                                ' matching and choice branches, by a "-" answer
+                                                ' from an attendee, and by the fill-in branch,
+                                                ' which counts its own point. If it is still False
+                                                ' here and the participant attended, the question
+                                                ' counts as right.
                                                 If bScored = False Then
                                                     If PartInfo.Location(iLoc).Participant(i).Attended <> "False" Then
                                                         respval = respval + 1

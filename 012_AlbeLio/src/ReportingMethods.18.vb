@@ -199,7 +199,7 @@ Partial Public Module ReportingMethods
             'Loop on children of participant (headeritem)
             For Each oXmlSubElem In oXmlAtt.ChildNodes
                 If oXmlSubElem.Name = "group" Then
-                    If Array.IndexOf(struGroup.GroupIndex, oXmlSubElem.GetAttribute("name")) >= 0 Then
+                    If Array.IndexOf(struGroup.GroupIndex, oXmlSubElem.GetAttribute("name")) >= 0 AndAlso oXmlSubElem.InnerText Then
                         k = Array.IndexOf(struGroup.GroupIndex, oXmlSubElem.GetAttribute("name"))
                         ' The key is the location with all line breaks removed, a colon, then the
                         ' unit id, as in "Room 1:5". Responses build the same form from location

@@ -126,9 +126,10 @@ Partial Public Module ReportingMethods
 
         For Each xmlSess As XmlElement In xmlResponses.ChildNodes
             For Each xmlElem In xmlSess.ChildNodes
-                ' Only groups declared in headeritems are collected. blnGroups becomes True only
-                ' when at least one participant belongs to such a group.
-                If xmlElem.Name = "group" AndAlso Array.IndexOf(GroupList.GroupIndex, xmlElem.GetAttribute("name")) <> -1 Then
+                ' Only groups declared in headeritems are collected, and only where the element
+                ' reads True. blnGroups becomes True only when at least one participant belongs
+                ' to such a group.
+                If xmlElem.Name = "group" AndAlso Array.IndexOf(GroupList.GroupIndex, xmlElem.GetAttribute("name")) <> -1 AndAlso xmlElem.InnerText Then
                     blnGroups = True
 
                     Dim strLocDevice As String

@@ -38,8 +38,10 @@ Partial Public Module ReportingMethods
             .InsertAfter(DISPLAYTEXT("SessName") & ": " & m_sSessionName & vbNewLine)
             .InsertAfter(DISPLAYTEXT("Created") & ": " & Now.ToShortDateString() & " " & Now.ToShortTimeString() & vbNewLine & vbNewLine)
             Dim sLine As String = DISPLAYTEXT("Dev#") & vbTab & DISPLAYTEXT("Loc") & vbTab & DISPLAYTEXT("DevID")
+            ' The list's own Location, Device # and Device ID items are the three columns above.
+            Dim sOwnCols() As String = {DISPLAYTEXT("Loc"), DISPLAYTEXT("Dev#"), DISPLAYTEXT("DevID")}
             For z = 0 To Parti.HeaderIndex.Count - 1
-                sLine &= vbTab & Parti.HeaderIndex(z)
+                If Array.IndexOf(sOwnCols, Parti.HeaderIndex(z)) = -1 Then sLine &= vbTab & Parti.HeaderIndex(z)
             Next
             .InsertAfter(sLine & vbNewLine)
             m_frmMain.PBar.Visible = True
@@ -50,7 +52,7 @@ Partial Public Module ReportingMethods
                 For y = 0 To UBound(Parti.Location(x).Participant)
                     sLine = Parti.Location(x).Participant(y).UnitID & vbTab & Parti.LocIndex(x) & vbTab & Parti.Location(x).Participant(y).ID
                     For z = 0 To Parti.HeaderIndex.Count - 1
-                        sLine &= vbTab & Parti.Location(x).Participant(y).Pfields(z)
+                        If Array.IndexOf(sOwnCols, Parti.HeaderIndex(z)) = -1 Then sLine &= vbTab & Parti.Location(x).Participant(y).Pfields(z)
                     Next
                     .InsertAfter(sLine & vbNewLine)
                 Next

@@ -2208,9 +2208,9 @@ Partial Class frmMain
         'lblDescription
         '
         Me.lblDescription.Font = New System.Drawing.Font("Tahoma", 8.25!)
-        Me.lblDescription.Location = New System.Drawing.Point(3, 31)
+        Me.lblDescription.Location = New System.Drawing.Point(3, 28)
         Me.lblDescription.Name = "lblDescription"
-        Me.lblDescription.Size = New System.Drawing.Size(389, 13)
+        Me.lblDescription.Size = New System.Drawing.Size(389, 28)
         Me.lblDescription.TabIndex = 1
         Me.lblDescription.Text = "The description of the currently selected report will be displayed here."
         '

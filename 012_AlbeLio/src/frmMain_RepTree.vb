@@ -177,14 +177,20 @@ Finished:
     End Sub
 
     Private Sub mnuItemChkAll_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuItemChkAll.Click
-        ' Only the top-level group nodes are set here; this loop does not touch child nodes.
+        ' The report nodes are set too: Mono raises no AfterCheck for a group already in that state.
         For Each act As TreeNode In ReportTree.Nodes
             act.Checked = True
+            For Each nChild As TreeNode In act.Nodes
+                nChild.Checked = True
+            Next
         Next
     End Sub
     Private Sub mnuItemClrChks_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuItemClrChks.Click
         For Each act As TreeNode In ReportTree.Nodes
             act.Checked = False
+            For Each nChild As TreeNode In act.Nodes
+                nChild.Checked = False
+            Next
         Next
     End Sub
 

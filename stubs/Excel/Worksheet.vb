@@ -148,8 +148,8 @@ Namespace Microsoft.Office.Interop.Excel
         Public Sub Paste(Optional ByVal Destination As Object = Nothing, Optional ByVal Link As Object = Nothing)
             Dim start As Range = If(CType(Destination, Range), If(SelectedRange, New Range(Me, 1, 1, 1, 1)))
             Dim data As IDataObject = Clipboard.GetDataObject()
-            If data Is Nothing OrElse Not data.GetDataPresent(DataFormats.Text) Then Exit Sub
-            Dim sText As String = CStr(data.GetData(DataFormats.Text))
+            If data Is Nothing OrElse Not data.GetDataPresent(DataFormats.UnicodeText) Then Exit Sub
+            Dim sText As String = CStr(data.GetData(DataFormats.UnicodeText))
             Dim lines() As String = sText.Replace(vbCrLf, vbLf).Split(CChar(vbLf))
             Dim nLines As Integer = lines.Length
             If nLines > 0 AndAlso lines(nLines - 1) = "" Then nLines -= 1

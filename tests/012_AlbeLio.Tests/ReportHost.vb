@@ -9,14 +9,10 @@ Public Module ReportHost
     Public ReadOnly Property Shown As String() = {Path.Combine(Path.GetTempPath(), "Excel stand-in"), Path.Combine(Path.GetTempPath(), "Word stand-in")}
 
     ''' <summary>
-    ''' Puts the session file in Sessions, opens it on step 2, goes on to the report tree, ticks
-    ''' the reports by tag and clicks Generate. Returns the files shown since, oldest first.
+    ''' Opens the session's report tree, ticks the reports by tag and clicks Generate. Returns the files shown since, oldest first.
     ''' </summary>
     Public Function Generate(ByVal f As frmMain, ByVal sData As String, ParamArray tags() As String) As List(Of String)
-        MakeSession(Path.Combine(Sessions, "Reports.tpz"), sData)
-        GoNext(f)
-        f.SessionView.Items(0).Selected = True
-        GoNext(f)
+        OpenReportTree(f, sData)
         Dim lBefore As List(Of String) = ShownFiles()
         For Each n As TreeNode In f.ReportTree.Nodes.Cast(Of TreeNode).SelectMany(Function(t) t.Nodes.Cast(Of TreeNode))
             n.Checked = tags.Contains(CStr(n.Tag))
@@ -26,6 +22,14 @@ Public Module ReportHost
         If seen.Count > 0 Then Throw New Exception("The report showed: " & String.Join(" // ", seen))
         Return ShownFiles().Except(lBefore).ToList()
     End Function
+
+    ''' <summary>Puts the session file in Sessions, opens it on step 2 and goes on to the report tree.</summary>
+    Public Sub OpenReportTree(ByVal f As frmMain, ByVal sData As String)
+        MakeSession(Path.Combine(Sessions, "Reports.tpz"), sData)
+        GoNext(f)
+        f.SessionView.Items(0).Selected = True
+        GoNext(f)
+    End Sub
 
     Private Function ShownFiles() As List(Of String)
         Return Shown.Where(AddressOf Directory.Exists).SelectMany(AddressOf Directory.GetFiles).OrderBy(Function(s) File.GetLastWriteTimeUtc(s)).ThenBy(Function(s) s).ToList()

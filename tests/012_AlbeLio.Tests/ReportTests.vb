@@ -17,7 +17,7 @@ Public Class ReportTests
     <InlineData("nDemoComp", "|Paris;paris|Response Other|Total" & vbLf & "Team A|1|0|1" & vbLf & "Team B|0|2|2" & vbLf & "First|1|0|1" & vbLf & "Second|0|2|2")>
     <InlineData("nGraphComp", "Team A|100.00%|0.00%|0.00%" & vbLf & "Team B|0.00%|100.00%|0.00%")>
     <InlineData("nPListXL", "1|Room2|0A1B2F||||Di|Po|555-0104|False|True")>
-    <InlineData("nPListWord", "Turning Participant List", "3|Room1|0A1B2E||||Cy|Oz|555-0103|True|False")>
+    <InlineData("nPListWord", "Turning Participant List", "Device #|Location|Device ID|First Name|Last Name|Phone|Team A|Team B", "3|Room1|0A1B2E|Cy|Oz|555-0103|True|False")>
     <InlineData("nPartRes", "3|Room1|0A1B2E||Cy|Oz|555-0103|True|False|1|1|paris|-|3")>
     <InlineData("nPartResC-I", "2|Room1|0A1B2D||Bo|Ng|555-0102|False|True|2 i|2|Rome i|-|2 c|33.33%")>
     <InlineData("nPartResPts", "1|Room1|0A1B2C||Ann|Lee|555-0101|True|False|1 c|1|Paris c|-|2 c|30")>
@@ -27,12 +27,12 @@ Public Class ReportTests
     <InlineData("nResPart", "5) Largest planet?|||||||3 i" & vbLf & "|Jupiter" & vbLf & "|||||||66.67%")>
     <InlineData("nOutline", "1) 2+2?" & vbLf & "|correct - 4" & vbLf & "|incorrect - 5")>
     <InlineData("nPartQC", "Bo Ng Says  (10:01): ||||Too fast", "Presenter Says (10:02): ||||Slowing down")>
-    <InlineData("nResGrp", "|3.) Venus", "|Team B = 100%")>
+    <InlineData("nResGrp", "|3.) Venus", "|Team B = 50%", "|Team B = 100%")>
     <InlineData("nOAllStds", "Math.1 = 75%", "Geo.1 = 50%", "|Keywords: Paris;paris||||||50%|2")>
-    <InlineData("nIndStds", " Bo Ng" & vbLf & vbLf & "|Math.1 = 50%", "û|Response: Rome")>
-    <InlineData("nGrpStds", "Math.1" & vbLf & vbLf & "|Team A = ", "Geo.1")>
+    <InlineData("nIndStds", " Bo Ng" & vbLf & vbLf & "|Math.1 = 50%", "|Geo.1 = 100%" & vbLf & "|3.)  Capital of France? (fill in the blank)" & vbLf & "ü|Response: Paris", "|Geo.1 = 0%" & vbLf & "|3.)  Capital of France? (fill in the blank)" & vbLf & "û|Response: Rome")>
+    <InlineData("nGrpStds", "Math.1" & vbLf & vbLf & "|Team A = ", "|Team B = 75%", "Geo.1", "|Team B = 0%")>
     <InlineData("nIndScor", "5||88.89%|||33.33%||-55.56%", "3||Rome i|||Paris;paris||66.67%")>
-    <InlineData("nAttend", "Room1|2|Bo|Ng|", "Room1|3|Cy|Oz" & vbLf & "Room2|1|Di|Po|")>
+    <InlineData("nAttend", "Room1|2|Bo|Ng|ü", "Room1|3|Cy|Oz" & vbLf & "Room2|1|Di|Po|ü")>
     Public Sub EachReport_ShowsWhatItComputesFromTheSession(ByVal sTag As String, ParamArray expected() As String)
         WithMain(Sub(f)
                      Dim files As List(Of String) = Generate(f, "Reports.xml", sTag)
@@ -41,6 +41,17 @@ Public Class ReportTests
                      For Each s As String In expected
                          Assert.Contains(s, sText)
                      Next
+                 End Sub)
+    End Sub
+
+    ''' <summary>Clear All Checks unticks a report that was ticked alone, whose group was never ticked.</summary>
+    <Fact>
+    Public Sub ClearAllChecks_UnticksAReportTickedAlone()
+        WithMain(Sub(f)
+                     OpenReportTree(f, "Reports.xml")
+                     f.ReportTree.Nodes(0).Nodes(0).Checked = True
+                     CallPrivate(f, "mnuItemClrChks_Click", f.mnuItemClrChks, EventArgs.Empty)
+                     Assert.DoesNotContain(f.ReportTree.Nodes.Cast(Of TreeNode).SelectMany(Function(t) t.Nodes.Cast(Of TreeNode)), Function(n) n.Checked)
                  End Sub)
     End Sub
 

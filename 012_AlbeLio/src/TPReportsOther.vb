@@ -456,7 +456,9 @@ Public Module TPReportsOther
 
 
         Try
-            ' Made inside the Try: where OLE DB is missing (Mono) they throw, and the Catch shows it.
+            ' Made inside the Try. Mono has no OLE DB: no object is made there (a connection throws,
+            ' and again when it is finalized), and the Catch shows why.
+            If Type.GetType("Mono.Runtime") IsNot Nothing Then Throw New PlatformNotSupportedException()
             VFPCnt = New System.Data.OleDb.OleDbConnection(sConString)
             VFPCnt2 = New System.Data.OleDb.OleDbConnection(sConString)
             VFPCmd = New System.Data.OleDb.OleDbCommand

@@ -352,6 +352,7 @@ Partial Public Class frmMain
             Next
             If Not bFound Then oParts.AppendChild(oMaster.ImportNode(oPart, True))
         Next
+        oParts.SetAttribute("count", CStr(oParts.SelectNodes("participant").Count))
     End Sub
 
     ''' <summary>

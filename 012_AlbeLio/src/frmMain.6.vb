@@ -368,15 +368,16 @@ Partial Public Class frmMain
                     lCnt = lCnt + 1
                 End If
             Next
-            ' One blank or join column is appended for each B or J entry before positions are
-            ' applied, so the position pass can move them too.
+            ' One blank or join column is added for each B or J entry before positions are
+            ' applied, so the position pass can move them too. A join goes first: MoveItem drops a
+            ' join that is the last row, and the columns placed above it push it down into place.
             For A = 0 To UBound(m_sItemOrder)
                 If m_sItemOrder(A).Name = "B" Then
                     liToFIndex = DataView.Items.Add(LanguageInitialization.DISPLAYTEXT("ColDataBlank"), 14)
                     liToFIndex.ForeColor = System.Drawing.Color.Red
                     liToFIndex.Tag = "B"
                 ElseIf m_sItemOrder(A).Name = "J" Then
-                    liToFIndex = DataView.Items.Add("  +", 14)
+                    liToFIndex = DataView.Items.Insert(0, "  +", 14)
                     liToFIndex.Tag = "J"
                     liToFIndex.ForeColor = System.Drawing.Color.Gray
                 End If
@@ -393,7 +394,8 @@ Partial Public Class frmMain
                     Case "B"
                         sHeader = LanguageInitialization.DISPLAYTEXT("ColDataBlank")
                     Case "J"
-                        sHeader = LanguageInitialization.DISPLAYTEXT("ColDataJoin")
+                        ' The join column is looked up by the text it was added with above.
+                        sHeader = "  +"
                     Case "Sp"
                         sHeader = LanguageInitialization.DISPLAYTEXT("ColDataScore%")
                     Case "Sl"

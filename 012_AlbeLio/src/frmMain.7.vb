@@ -138,6 +138,11 @@ Partial Public Class frmMain
                         'Now that we have the proper section/student
                         'run through the parts of the response
                         For k = 0 To UBound(sData) - 1
+                            ' Entry i - 1 of a device is question i's: an earlier question the
+                            ' device has no entry for gets the no-response entry "-;".
+                            Do While UBound(Split(m_tResponses(lCurLoc).PartResps(lResponse).Responses, ";")) < i - 1
+                                m_tResponses(lCurLoc).PartResps(lResponse).Responses &= "-;"
+                            Loop
                             Select Case m_tQnA(i).SlideType
                                 Case "E", "F"
                                     'Question type is essay

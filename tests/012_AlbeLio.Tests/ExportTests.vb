@@ -3,9 +3,9 @@
 ''' session (Data/Reports.xml), the saved export and the export schemes.
 ''' </summary>
 Public Class ExportTests
-    ''' <summary>Chooses Export Session Data, opens the reports session and goes on to export step 1 (the data groups).</summary>
-    Private Shared Sub ToGroups(ByVal f As frmMain)
-        MakeSession(Path.Combine(Sessions, "Reports.tpz"), "Reports.xml")
+    ''' <summary>Chooses Export Session Data, opens the session (the reports session by default) and goes on to export step 1 (the data groups).</summary>
+    Friend Shared Sub ToGroups(ByVal f As frmMain, Optional ByVal sData As String = "Reports.xml")
+        MakeSession(Path.Combine(Sessions, "Reports.tpz"), sData)
         f.optExport.PerformClick()
         GoNext(f)
         f.SessionView.Items(0).Selected = True
@@ -13,8 +13,8 @@ Public Class ExportTests
     End Sub
 
     ''' <summary>Ticks the four data groups, every participant field and the three score formats, and goes on to export step 3.</summary>
-    Private Shared Sub ToColumns(ByVal f As frmMain, Optional ByVal setScores As Action = Nothing)
-        ToGroups(f)
+    Friend Shared Sub ToColumns(ByVal f As frmMain, Optional ByVal setScores As Action = Nothing, Optional ByVal sData As String = "Reports.xml")
+        ToGroups(f, sData)
         For Each i As ListViewItem In f.QnAView.Items : i.Checked = True : Next
         GoNext(f)
         For Each i As ListViewItem In f.Partview.Items : i.Checked = True : Next
@@ -107,7 +107,7 @@ Public Class ExportTests
                      Assert.StartsWith("""Room1"",""1"",""0A1B2C Ann"",""Lee"",", f.txtExample.Text)
                  End Sub)
     End Sub
-    ''' <summary>A saved scheme (.tpx) brings back the groups, fields, column order, delimiter and score format in a later export with "Use export schemes".</summary>
+    ''' <summary>A saved scheme (.tpx) brings back the groups, fields, column order, joined columns, delimiter and score format in a later export with "Use export schemes", also of another session.</summary>
     <Fact>
     Public Sub Scheme_SavedThenUsed_GivesTheSameExport()
         Dim sScheme As String = Path.Combine(Path.GetTempPath(), "draleza-scheme.tpx")
@@ -117,6 +117,9 @@ Public Class ExportTests
                      ToColumns(f, Sub() f.optPVALS.Checked = True)
                      f.DataView.Items(0).Selected = True
                      ClickToolBar(f, f.ToolBar1, 3, "ToolBar1_ButtonClick")
+                     f.DataView.SelectedItems.Clear()
+                     f.DataView.Items.Cast(Of ListViewItem).First(Function(i) CStr(i.Tag) = "3").Selected = True
+                     ClickToolBar(f, f.ToolBar2, 1, "ToolBar2_ButtonClick")
                      f.optDelimiter2.Checked = True
                      GoNext(f)
                      sExport = f.txtExport.Text
@@ -136,6 +139,15 @@ Public Class ExportTests
                      Assert.Equal("Q", CStr(f.DataView.Items(f.DataView.Items.Count - 1).Tag))
                      GoNext(f)
                      Assert.Equal(sExport, f.txtExport.Text)
+                 End Sub)
+        WithMain(Sub(f)
+                     File.Copy(sScheme, Path.Combine(Docs, "Export Schemes", "Mine.tpx"))
+                     ToGroups(f, "QuizA.xml")
+                     f.ChkUseSchemes.Checked = True
+                     Pump(200)
+                     f.SchemeView.Items.Cast(Of ListViewItem).First(Function(i) i.Text = "Mine.tpx").Selected = True
+                     GoNext(f) : GoNext(f) : GoNext(f)
+                     Assert.Contains(String.Join(vbTab, """1""", """2""", """0A1B2D""", """Bo Ng""", """50"""), f.txtExport.Text)
                  End Sub)
     End Sub
 

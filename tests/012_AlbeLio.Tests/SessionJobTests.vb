@@ -47,6 +47,45 @@ Public Class SessionJobTests
                  End Sub)
     End Sub
 
+    ''' <summary>Merges QuizA (devices 1-3) and QuizB (devices 4-6; device 6 answers only its second question) through the window; returns the merged session's TPSession.xml.</summary>
+    Private Shared Function MergedQuizzes() As String
+        Dim sXml As String = Path.Combine(Path.GetTempPath(), "draleza-merged.xml")
+        WithMain(Sub(f)
+                     MakeSession(Path.Combine(Sessions, "QuizA.tpz"), "QuizA.xml")
+                     MakeSession(Path.Combine(Sessions, "QuizB.tpz"), "QuizB.xml")
+                     ToSessions(f, f.optMerge, "QuizA.tpz", "QuizB.tpz")
+                     Dim sMerged As String = Path.Combine(Sessions, "Merged.tpz")
+                     Answering(Sub() f.BtnMerge.PerformClick(), sMerged, "OK")
+                     SessionOf(sMerged).Save(sXml)
+                 End Sub)
+        Return sXml
+    End Function
+
+    ''' <summary>The export of a merged session, whose later devices have no entries for the first session's questions, shows each answer under its own question.</summary>
+    <Fact>
+    Public Sub Merge_ExportShowsEachDevicesAnswersUnderItsOwnQuestion()
+        Dim sXml As String = MergedQuizzes()
+        WithMain(Sub(f)
+                     ExportTests.ToColumns(f, sData:=sXml)
+                     GoNext(f)
+                     Dim sLines() As String = f.txtExport.Text.Split({vbCrLf, vbLf}, StringSplitOptions.RemoveEmptyEntries)
+                     Assert.Contains("""2+2?"",""4"",""5"",""1"",""2"",""1"","""","""",""""", sLines)
+                     Assert.Contains("""Red + blue?"",""Purple"",""Green"","""","""","""",""1"",""2"",""""", sLines)
+                     Assert.Contains("""Days in a week?"",""7"",""8"","""","""","""",""1"",""2"",""1""", sLines)
+                 End Sub)
+    End Sub
+
+    ''' <summary>Participant Results of a merged session report the participants of both sessions.</summary>
+    <Fact>
+    Public Sub Merge_ParticipantResultsReportsBothSessionsParticipants()
+        Dim sXml As String = MergedQuizzes()
+        WithMain(Sub(f)
+                     Dim sText As String = String.Join(vbLf, Content(Assert.Single(Generate(f, sXml, "nPartRes"))))
+                     Assert.Contains("1|1|0A1B2C||Ann|Lee|1|2|-|-", sText)
+                     Assert.Contains("6|1|0A1B3E||Fay|Nye|-|-|-|1", sText)
+                 End Sub)
+    End Sub
+
     <Fact>
     Public Sub ExtractPowerPoint_CopiesThePresentationOfTheSession()
         WithMain(Sub(f)
@@ -162,7 +201,7 @@ Public Class SessionJobTests
                      Assert.Equal(5, SessionOf(Path.Combine(Backup, "Reports.tpz")).SelectNodes("//question").Count)
                  End Sub)
     End Sub
-    ''' <summary>A legacy session (database tables) goes to the converter, whose provider is Windows-only here: each job that converts ends in the converter's error message, not a hang.</summary>
+    ''' <summary>A legacy session (database tables) goes to the converter, whose provider is Windows-only here: each job that converts ends in the converter's error message, not a hang, and the program keeps running.</summary>
     <Fact>
     Public Sub LegacySession_ReachesTheConverterAndEndsInItsErrorMessage()
         Dim sLegacy As String = Path.Combine(Path.GetTempPath(), "draleza-legacy.tpz")
@@ -188,8 +227,14 @@ Public Class SessionJobTests
                          Else
                              seen = Answering(Sub() GoNext(f), "OK", "OK", "OK", "OK")
                          End If
-                         Assert.Contains(seen, Function(s) s.Contains("OleDb"))
+                         Assert.Contains(seen, Function(s) s.Contains("at AlbeLio.TPReportsOther.tpzConvert"))
+                         ' No OLE DB object was made: a half-made one ends the program when it is
+                         ' finalized (the test host, set to ignore that, keeps running).
+                         Assert.DoesNotContain(seen, Function(s) s.Contains("System.Data.OleDb"))
                      End Sub)
         Next
+        GC.Collect()
+        GC.WaitForPendingFinalizers()
+        WithMain(Sub(f) Assert.True(f.Visible))
     End Sub
 End Class

@@ -1,22 +1,21 @@
 ''' <summary>
-''' DES encryption of strings with the key and initialisation vector given. The string format of
-''' the licence records is not known here, so this build handles no DES strings: Encrypt and
-''' Decrypt raise a NotSupportedException, and the callers' own error paths run.
+''' DES encryption of strings with the key and initialisation vector given. This build decodes
+''' nothing: it holds no DES, no decoder and no key, and no plain text of the strings the code
+''' hides. Encrypt and Decrypt answer an empty string, so that the callers' own code runs,
+''' unchanged: web activation goes on to GetPage with no address, whose Try ends in the code's
+''' own messages (Activate-MsgServerConnectFailed, then Activate-MsgActFailed) and no licence;
+''' Done in the proxy settings keeps the proxy's address and port and stores no credentials; a
+''' licence record reads as none (evaluation) and is written empty.
 ''' </summary>
 Public Class DESEncryption
-    Private ReadOnly m_bKey() As Byte
-    Private ReadOnly m_bIV() As Byte
-
     Public Sub New(ByVal Key() As Byte, ByVal IV() As Byte)
-        m_bKey = Key
-        m_bIV = IV
     End Sub
 
     Public Function Encrypt(ByVal Value As String) As String
-        Throw New NotSupportedException("DES strings are not handled in this build.")
+        Return ""
     End Function
 
     Public Function Decrypt(ByVal Value As String) As String
-        Throw New NotSupportedException("DES strings are not handled in this build.")
+        Return ""
     End Function
 End Class

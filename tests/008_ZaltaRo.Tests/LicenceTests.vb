@@ -30,12 +30,12 @@ Public Class LicenceTests
     ''' <summary>
     ''' The activation wizard: its information dialogs show their texts; the field checks name the
     ''' wrong code, the blank name and the bad e-mail; phone activation refuses a wrong code and web
-    ''' activation ends in the DES message; nothing is written as a licence.
+    ''' activation ends in the code's messages that the server can't be reached and activation failed;
+    ''' nothing is written as a licence.
     ''' </summary>
     <Fact>
     Public Sub Activation_ChecksTheFields_AndRefusesPhoneAndWebActivation()
         Dim lSeen As New List(Of String)
-        Dim oWebError As Exception = Nothing
         Dim bStarted As Boolean
         Dim sStore As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData), "AlvaTra", "DraleZa", "Common", "appdata.dat")
         If File.Exists(sStore) Then File.Delete(sStore)
@@ -72,7 +72,7 @@ Public Class LicenceTests
                                                                                   a.btnBack.PerformClick()
                                                                                   a.optOnline.Checked = True
                                                                                   a.btnNext.PerformClick()
-                                                                                  oWebError = Record.Exception(Sub() a.btnNext.PerformClick())
+                                                                                  a.btnNext.PerformClick()
                                                                                   a.btnCancel.PerformClick()
                                                                               End Sub))
                                                  End If
@@ -91,14 +91,15 @@ Public Class LicenceTests
         Assert.Contains(D("Activate-ErrNameBlank"), sChecks)
         Assert.Contains(D("Activate-ErrEmailInvalid"), sChecks)
         Assert.Contains(D("Activate-MsgInvalidActCode"), lSeen)
-        Assert.IsType(Of NotSupportedException)(oWebError)
+        Assert.Contains(D("Activate-MsgServerConnectFailed"), lSeen)
+        Assert.Equal(D("Activate-MsgActFailed"), lSeen.Last())
         Assert.False(bResult)
         Assert.False(oLicence.LicenseActivated)
         Assert.True(Not File.Exists(sStore) OrElse New FileInfo(sStore).Length = 0, "no licence record in the computer store")
     End Sub
-    ''' <summary>Proxy settings: a manual address and port are kept and shown again; credentials take the DES path, which ends in its message.</summary>
+    ''' <summary>Proxy settings: a manual address and port are kept and shown again, also after Done with credentials, which are not stored.</summary>
     <Fact>
-    Public Sub ProxySettings_ManualAddressIsKept_CredentialsEndInTheDesMessage()
+    Public Sub ProxySettings_ManualAddressIsKept_CredentialsAreNotStored()
         OnUi(Sub()
                  Dim f As New Global.ZaltaRo.frmProxySettings()
                  f.Show()
@@ -112,10 +113,15 @@ Public Class LicenceTests
                  Assert.Equal("8080", g.txtPort.Text)
                  Assert.True(g.radManual.Checked)
                  g.chkAuth.Checked = True
-                 g.txtuser.Text = "ann"
-                 Dim ex As Exception = Record.Exception(Sub() g.btnDone.PerformClick())
-                 Assert.IsType(Of NotSupportedException)(ex)
-                 Assert.Contains("DES strings are not handled", ex.Message)
+                 g.txtuser.Text = "ann" : g.txtpass.Text = "pw" : g.txtdomain.Text = "school"
+                 g.btnDone.PerformClick()
+                 Dim h As New Global.ZaltaRo.frmProxySettings()
+                 h.Show()
+                 Assert.Equal("proxy.invalid", h.txtAddress.Text)
+                 Assert.Equal("8080", h.txtPort.Text)
+                 Assert.False(h.chkAuth.Checked)
+                 Assert.Equal("", h.txtuser.Text)
+                 h.Dispose()
                  g.Dispose()
                  f.Dispose()
              End Sub)

@@ -511,7 +511,7 @@ Public Class TPPartInfoDialog
     'Use the CellMouseDown Event to track the row and
     'column of the cell that is clicked down on
     '// </summary>
-    Private Sub pl_CellMouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellMouseEventArgs) Handles PLGridView.CellMouseDown
+    Private Sub pl_CellMouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewCellMouseEventArgs) Handles PLGridView.CellMouseDown, PLGridView.ColumnHeaderMouseClick
         m_iRow = e.RowIndex
         m_iCol = e.ColumnIndex
         ' If user clicks on lefmost corner, left click will select all cells

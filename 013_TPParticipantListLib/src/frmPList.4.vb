@@ -351,7 +351,7 @@ Partial Friend Class frmPList
                     GroupsView.ContextMenu = CmnuListBox
                 End If
                 ' Shows only the file name part of the full path.
-                lblCName.Text = m_sPListName.Substring(m_sPListName.LastIndexOf("\") + 1)
+                lblCName.Text = m_sPListName.Substring(m_sPListName.LastIndexOfAny({"\"c, "/"c}) + 1)
                 lblCPartNum.Text = m_iRows
                 lblCFieldNum.Text = lstFieldsAdded.Items.Count
                 lblCGroupNum.Text = GroupsView.Items.Count
@@ -537,7 +537,7 @@ Partial Friend Class frmPList
             ' Only .tpc files are listed. The shown name drops the folder and the 4-character
             ' extension.
             If arrFiles(lCtr).Substring(arrFiles(lCtr).LastIndexOf(".")) = ".tpc" Then
-                sHeader = arrFiles(lCtr).Substring(arrFiles(lCtr).LastIndexOf("\") + 1)
+                sHeader = arrFiles(lCtr).Substring(arrFiles(lCtr).LastIndexOfAny({"\"c, "/"c}) + 1)
                 TempView.Items.Add(sHeader.Substring(0, sHeader.Length - 4), 11)
             End If
         Next

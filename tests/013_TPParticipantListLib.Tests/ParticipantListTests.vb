@@ -82,6 +82,118 @@ Public Class ParticipantListTests
         Assert.Equal({"Location", "Device #", "Last Name", "First Name", "Device ID", "Student ID"}, doc.SelectNodes("//headeritems/item").Cast(Of XmlElement).Select(Function(i) i.InnerText).ToArray())
     End Sub
 
+    ''' <summary>Answers an input box (a form of the runtime with a text box) with the text; False for any other form.</summary>
+    Private Shared Function AnswerInput(ByVal f As Form, ByVal sText As String) As Boolean
+        If TypeOf f Is frmPList OrElse TypeOf f Is TPPartInfoDialog OrElse Not AllControls(f).OfType(Of TextBox).Any() Then Return False
+        AllControls(f).OfType(Of TextBox).First().Text = sText
+        Dim oOK As Button = AllControls(f).OfType(Of Button).First(Function(b) b.Text.Replace("&", "") = "OK")
+        f.BeginInvoke(New Action(Sub() oOK.PerformClick()))
+        Return True
+    End Function
+
+    ''' <summary>
+    ''' A custom template: named on step 1 and saved with its field on Finish; listed by its name in
+    ''' the next run, where choosing it loads its field; Delete removes its file.
+    ''' </summary>
+    <Fact>
+    Public Sub Wizard_CustomTemplateIsSavedChosenAndDeleted()
+        Dim sTemplate As String = Path.Combine(Participants, "Templates", "Mine.tpc")
+        If File.Exists(sTemplate) Then File.Delete(sTemplate)
+        Dim Locations(0, 2) As String
+        Locations(0, 0) = "COM3" : Locations(0, 1) = "1" : Locations(0, 2) = "2"
+        Dim iStage As Integer = 0
+        Driving(Sub() Call New TPParticipantListWizard().ShowWizard(Locations),
+                Sub(f)
+                    If AnswerMessage(f) IsNot Nothing Then Return
+                    If iStage = 1 AndAlso AnswerInput(f, "Mine") Then
+                        iStage = 2
+                    ElseIf TypeOf f Is TPPartInfoDialog Then
+                        f.BeginInvoke(New Action(AddressOf f.Close))
+                    ElseIf TypeOf f Is frmPList AndAlso iStage <> 1 AndAlso iStage < 3 AndAlso Application.OpenForms.Count = 1 Then
+                        Dim w As frmPList = CType(f, frmPList)
+                        If iStage = 0 Then
+                            w.txtNamePlist.Text = "Class T"
+                            w.optCurrent.Checked = True
+                            w.btnNext.PerformClick() : Pump(100)
+                            w.btnCustom.Checked = True
+                            f.BeginInvoke(New Action(Sub() w.btnNext.PerformClick()))
+                        ElseIf iStage = 2 Then
+                            w.txtMyField.Text = "Shoe"
+                            w.btnAddField.PerformClick()
+                            w.btnNext.PerformClick() : Pump(100)
+                            w.btnNext.PerformClick() : Pump(100)
+                            f.BeginInvoke(New Action(Sub() w.btnNext.PerformClick()))
+                        End If
+                        iStage += 1
+                    End If
+                End Sub)
+        Assert.Equal("<template><field>Shoe</field></template>", LoadXml(sTemplate).DocumentElement.OuterXml)
+        Dim lFields As New List(Of String)
+        Dim lShown As New List(Of String)
+        iStage = 0
+        Driving(Sub() Call New TPParticipantListWizard().ShowWizard(Locations),
+                Sub(f)
+                    If iStage = 1 AndAlso f.GetType().Name.Contains("MessageBox") Then
+                        Dim oYes As Button = AllControls(f).OfType(Of Button).First(Function(b) b.Text.Replace("&", "") = "Yes")
+                        f.BeginInvoke(New Action(Sub() oYes.PerformClick()))
+                    ElseIf TypeOf f Is frmPList AndAlso iStage = 0 Then
+                        iStage = 1
+                        Dim w As frmPList = CType(f, frmPList)
+                        w.btnNext.PerformClick() : Pump(100)
+                        w.btnCustom.Checked = True
+                        lShown.AddRange(w.TempView.Items.Cast(Of ListViewItem).Skip(1).Select(Function(i) i.Text))
+                        w.TempView.Items(1).Selected = True
+                        lFields.AddRange(w.lstFieldsAdded.Items.Cast(Of String))
+                        f.BeginInvoke(New Action(Sub() w.btnDelete.PerformClick()))
+                    ElseIf TypeOf f Is frmPList AndAlso iStage = 1 AndAlso Application.OpenForms.Count = 1 Then
+                        iStage = 2
+                        f.BeginInvoke(New Action(AddressOf f.Close))
+                    End If
+                End Sub)
+        Assert.Equal({"Mine"}, lShown)
+        Assert.Equal({"Shoe"}, lFields)
+        Assert.False(File.Exists(sTemplate))
+    End Sub
+
+    ''' <summary>A click on a column header selects the column for the column commands: a field is removed, another renamed, and the list saved so.</summary>
+    <Fact>
+    Public Sub Dialog_HeaderClick_RemovesAndRenamesAField()
+        Dim sFile As String = ListCopy()
+        Dim iStage As Integer = 0
+        ' A click on a header as the grid gets it: down, up, then click.
+        Dim ClickHeader As Action(Of DataGridView, String) = Sub(g, sName)
+                                                                 Dim r As Drawing.Rectangle = g.GetCellDisplayRectangle(g.Columns(sName).Index, -1, False)
+                                                                 Dim e As New MouseEventArgs(MouseButtons.Left, 1, r.X + r.Width \ 2, r.Y + r.Height \ 2, 0)
+                                                                 CallPrivate(g, "OnMouseDown", e)
+                                                                 CallPrivate(g, "OnMouseUp", e)
+                                                                 CallPrivate(g, "OnMouseClick", e)
+                                                             End Sub
+        Driving(Sub() Call New TPPartInfoDialog().ShowPartInfoDialog(sFile),
+                Sub(f)
+                    If AnswerMessage(f) IsNot Nothing OrElse AnswerInput(f, "Size") Then Return
+                    If Not TypeOf f Is TPPartInfoDialog OrElse Application.OpenForms.Count > 1 Then Return
+                    Dim d As TPPartInfoDialog = CType(f, TPPartInfoDialog)
+                    If d.PLGridView.Rows.Count < 2 Then Return
+                    Select Case iStage
+                        Case 0
+                            ClickHeader(d.PLGridView, "fld-Voting Weight")
+                            CallPrivate(d, "MenuConfigurations", d.MenuStrip1, EventArgs.Empty)
+                            d.mnuRemoveField.PerformClick()
+                            ClickHeader(d.PLGridView, "fld-Shoe")
+                            CallPrivate(d, "MenuConfigurations", d.MenuStrip1, EventArgs.Empty)
+                            d.BeginInvoke(New Action(Sub() d.mnuRenameField.PerformClick()))
+                        Case 1
+                            d.BeginInvoke(New Action(Sub() d.mnuSave.PerformClick()))
+                        Case 2
+                            d.BeginInvoke(New Action(Sub() d.btnDone.PerformClick()))
+                    End Select
+                    iStage += 1
+                End Sub)
+        Dim doc As XmlDocument = LoadXml(sFile)
+        Assert.Equal({"Location", "Device #", "Last Name", "Device ID", "Size", "Team A"}, doc.SelectNodes("//headeritems/item").Cast(Of XmlElement).Select(Function(i) i.InnerText).ToArray())
+        Assert.Equal("40", doc.SelectSingleNode("//participant[@unitid='2']/custom[@name='Size']").InnerText)
+    End Sub
+
     ''' <summary>A caption shown in another language (Language.xml, section partlist) turns back into its English key.</summary>
     <Fact>
     Public Sub GetKeyFromValueShared_TurnsATranslatedCaptionBackIntoItsKey()

@@ -261,6 +261,8 @@ Public Class TPRespDeviceWiz
             ' multi-answer mode.
             If m_lRespAllowedPerDevice < 1 Then m_lRespAllowedPerDevice = 1
             If m_lRespAllowedPerDevice > 10 Then m_lRespAllowedPerDevice = 10
+            ' Only a StandardZero slide is zero-based; every other slide type polls one-based.
+            m_bZeroBased = False
             Select Case SlideType
                 Case TPRespDeviceWiz.SlideTypes.Standard, TPRespDeviceWiz.SlideTypes.StandardZero
                     If SlideType = TPRespDeviceWiz.SlideTypes.StandardZero Then

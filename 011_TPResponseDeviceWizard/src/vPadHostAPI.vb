@@ -76,16 +76,18 @@ Public Class vPadHostAPI
     Public Sub Process()
       Dim newLine As Byte()
       Dim LineIn As String = ""
-      Dim NS As NetworkStream = New NetworkStream(ClientSocket, False)
+      Dim NS As NetworkStream = Nothing
       If Not ClientSocket Is Nothing Then
         ClientSocket.ReceiveTimeout = 100
         While ContinueProcess
-          NS = New NetworkStream(ClientSocket, False)
           newLine = New [Byte](ClientSocket.ReceiveBufferSize) {}
-          If NS.DataAvailable Then
-            dtLastRead = Now
-            bWaitingForPing = False
-            Try
+          ' The stream is made inside the Try: on a socket that is no longer connected it throws,
+          ' and the IOException branch ends the connection.
+          Try
+            NS = New NetworkStream(ClientSocket, False)
+            If NS.DataAvailable Then
+              dtLastRead = Now
+              bWaitingForPing = False
               Dim iread As Integer = NS.Read(newLine, 0, ClientSocket.ReceiveBufferSize)
               If (iread > 0) Then
                 LineIn = Encoding.ASCII.GetString(newLine, 0, iread)
@@ -121,68 +123,67 @@ Public Class vPadHostAPI
                 DataInE.textB = newLine
                 sClass.FireOnDataInEvent(DataInE)
               End If
-            Catch ex As System.IO.IOException
-              Me.disCon = True
-              Dim errorEA As vPadHostAPI.ErrorEventArgs = New vPadHostAPI.ErrorEventArgs
-              errorEA.connectionId = Me.iConnID
-              errorEA.description = "Abrupt disconnection"
-              errorEA.errorCode = -1
-              sClass.FireOnErrorEvent(errorEA)
-              sClass.oFreedConnIds.Add(Me.iConnID)
-              Exit While
-            Catch excpt As SocketException
-              Me.disCon = True
-              Dim errorEA As vPadHostAPI.ErrorEventArgs = New vPadHostAPI.ErrorEventArgs
-              errorEA.connectionId = Me.iConnID
-              errorEA.description = "Abrupt disconnection"
-              errorEA.errorCode = -1
-              sClass.FireOnErrorEvent(errorEA)
-              Dim disconnected As vPadHostAPI.DisconnectedEventArgs = New vPadHostAPI.DisconnectedEventArgs
-              disconnected.connectionId = Me.iConnID
-              disconnected.description = "OK"
-              disconnected.statusCode = 0
-              sClass.FireOnDisconnectedEvent(disconnected)
-              sClass.oFreedConnIds.Add(Me.iConnID)
-              Exit While
-            End Try
-
-          Else
-            Try
-              NS.Write(Encoding.ASCII.GetBytes(""), 0, Encoding.ASCII.GetBytes("").Length)
-              If bDoPrivatePing Then
-                If dtLastRead + tsAliveTimeOut < Now Then
-                  Throw New Exception("TimeOut")
-                Else
-                  If dtLastRead + tsAliveTimer < Now And Not bWaitingForPing Then
-                    bWaitingForPing = True
-                    ClientSocket.Send(Encoding.ASCII.GetBytes(PingText), PingText.Length, SocketFlags.None)
+            Else
+              Try
+                NS.Write(Encoding.ASCII.GetBytes(""), 0, Encoding.ASCII.GetBytes("").Length)
+                If bDoPrivatePing Then
+                  If dtLastRead + tsAliveTimeOut < Now Then
+                    Throw New Exception("TimeOut")
+                  Else
+                    If dtLastRead + tsAliveTimer < Now And Not bWaitingForPing Then
+                      bWaitingForPing = True
+                      ClientSocket.Send(Encoding.ASCII.GetBytes(PingText), PingText.Length, SocketFlags.None)
+                    End If
                   End If
                 End If
-              End If
-            Catch E As Exception
-              Try
-                vPadHostAPI.Send(ClientSocket, "#?$%Command:Disconnect%$?#")
-              Catch
+              Catch E As Exception
+                Try
+                  vPadHostAPI.Send(ClientSocket, "#?$%Command:Disconnect%$?#")
+                Catch
+                End Try
+                Me.disCon = True
+                Dim errorEA As vPadHostAPI.ErrorEventArgs = New vPadHostAPI.ErrorEventArgs
+                errorEA.connectionId = Me.iConnID
+                errorEA.description = "Abrupt disconnection"
+                errorEA.errorCode = -1
+                sClass.FireOnErrorEvent(errorEA)
+                Dim disconnected As vPadHostAPI.DisconnectedEventArgs = New vPadHostAPI.DisconnectedEventArgs
+                disconnected.connectionId = Me.iConnID
+                disconnected.description = "OK"
+                disconnected.statusCode = 0
+                sClass.FireOnDisconnectedEvent(disconnected)
+                sClass.oFreedConnIds.Add(Me.iConnID)
+                Exit While
               End Try
-              Me.disCon = True
-              Dim errorEA As vPadHostAPI.ErrorEventArgs = New vPadHostAPI.ErrorEventArgs
-              errorEA.connectionId = Me.iConnID
-              errorEA.description = "Abrupt disconnection"
-              errorEA.errorCode = -1
-              sClass.FireOnErrorEvent(errorEA)
-              Dim disconnected As vPadHostAPI.DisconnectedEventArgs = New vPadHostAPI.DisconnectedEventArgs
-              disconnected.connectionId = Me.iConnID
-              disconnected.description = "OK"
-              disconnected.statusCode = 0
-              sClass.FireOnDisconnectedEvent(disconnected)
-              sClass.oFreedConnIds.Add(Me.iConnID)
-              Exit While
-            End Try
-          End If
+            End If
+          Catch ex As System.IO.IOException
+            Me.disCon = True
+            Dim errorEA As vPadHostAPI.ErrorEventArgs = New vPadHostAPI.ErrorEventArgs
+            errorEA.connectionId = Me.iConnID
+            errorEA.description = "Abrupt disconnection"
+            errorEA.errorCode = -1
+            sClass.FireOnErrorEvent(errorEA)
+            sClass.oFreedConnIds.Add(Me.iConnID)
+            Exit While
+          Catch excpt As SocketException
+            Me.disCon = True
+            Dim errorEA As vPadHostAPI.ErrorEventArgs = New vPadHostAPI.ErrorEventArgs
+            errorEA.connectionId = Me.iConnID
+            errorEA.description = "Abrupt disconnection"
+            errorEA.errorCode = -1
+            sClass.FireOnErrorEvent(errorEA)
+            Dim disconnected As vPadHostAPI.DisconnectedEventArgs = New vPadHostAPI.DisconnectedEventArgs
+            disconnected.connectionId = Me.iConnID
+            disconnected.description = "OK"
+            disconnected.statusCode = 0
+            sClass.FireOnDisconnectedEvent(disconnected)
+            sClass.oFreedConnIds.Add(Me.iConnID)
+            Exit While
+          End Try
 
           Thread.Sleep(50)
         End While
-        NS.Close()
+        If Not NS Is Nothing Then NS.Close()
         ClientSocket.Close()
       End If
     End Sub

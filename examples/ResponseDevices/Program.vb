@@ -1,7 +1,7 @@
 ' Example host of 011_TPResponseDeviceWizard: does the presenting program's part. It creates the
 ' device stand-in and the wizard (no Enterprise Manager), shows the setup, polls one standard
 ' slide, hands the keypad presses it reads from standard input ("keypadID key" lines) to the
-' first receiver of the stand-in, ends polling at an empty line and prints GetResponses().
+' first receiver of the stand-in, ends polling at an empty line, prints GetResponses() and ends.
 ' An optional argument sets the vPad listening port (<localport> of responsedevices.xml).
 Imports System.IO
 Imports System.Windows.Forms
@@ -29,6 +29,9 @@ Module Program
         oWizard.EndPolling()
         Console.WriteLine(String.Join(Environment.NewLine, oWizard.GetResponses()))
         oWizard.DisconnectVPads()
+        ' The vPad host listens again after the disconnect and its threads keep the process alive:
+        ' End it as a host program's End does.
+        End
     End Sub
 
     Sub SetvPadPort(ByVal iPort As Integer)

@@ -247,7 +247,12 @@ Public Class DeviceTests
         Assert.Equal({"response " & m_iPort & " 4 a|cma|b|smicln|c ABC", "question 4 why", "flag 4 x"}, m_lEvents)
         Assert.EndsWith(m_iPort & ",4,5,a|cma|b|smicln|c;-;", m_oWizard.GetResponses()(0))
 
-        ' Moment to moment: 5, 4, 4 give a mean of 1.33 on the -2..+2 scale.
+        ' A zero-based slide takes 0 as its first answer; the moment-to-moment slide after it is
+        ' one-based again: 5, 4, 4 give a mean of 1.33 on the -2..+2 scale.
+        OnUi(Sub() m_oWizard.StartPolling(TPRespDeviceWiz.SlideTypes.StandardZero, 1, False, 1, 4))
+        Press("1", "0")
+        OnUi(Sub() m_oWizard.EndPolling())
+        Assert.StartsWith(USB & ",1,3,0;", m_oWizard.GetResponses()(0))
         OnUi(Sub() m_oWizard.StartPolling(TPRespDeviceWiz.SlideTypes.Moment2Moment))
         Press("1", "5") : Press("2", "4") : Press("3", "4")
         OnUi(Sub() m_oWizard.EndPolling())
@@ -307,6 +312,35 @@ Public Class DeviceTests
         OnUi(Sub() m_oWizard.DisconnectVPads())
         Assert.Equal(0, Setup().vPadHost.ConnectionCount)
         Assert.True(Setup().vPadHost.Listening)
+    End Sub
+
+    ''' <summary>
+    ''' A pad that closes its socket without the disconnect marker: once the poll-mode sends of the
+    ''' next slides fail, the host ends that connection as an abrupt disconnection and frees its id
+    ''' for the next pad.
+    ''' </summary>
+    <Fact>
+    Public Sub VPadThatGoesAway_IsAnAbruptDisconnection_ItsIdFreed()
+        NewPollingWizard()
+        Dim lEvents As New List(Of String)
+        AddHandler Setup().vPadHost.OnError, Sub(e) lEvents.Add("error " & e.connectionId & " " & e.description)
+        AddHandler Setup().vPadHost.OnConnected, Sub(e) lEvents.Add("connected " & e.connectionId)
+        OnUi(Sub() m_oWizard.StartPolling(TPRespDeviceWiz.SlideTypes.Standard))
+        Dim oGone As New TcpClient("127.0.0.1", m_iPort)
+        WaitFor(Function() oGone.Available > 0)
+        oGone.Client.LingerState = New LingerOption(True, 0)
+        oGone.Close()
+        WaitFor(Function()
+                    OnUi(Sub()
+                             m_oWizard.EndPolling()
+                             m_oWizard.StartPolling(TPRespDeviceWiz.SlideTypes.Standard)
+                         End Sub)
+                    Return lEvents.Count > 1
+                End Function)
+        ' The host drops the ended connection within its reclaim interval; the next pad takes its id.
+        WaitFor(Function() Setup().vPadHost.ConnectionCount = 0)
+        ConnectPad("P2")
+        Assert.Equal({"connected 1", "error 1 Abrupt disconnection", "connected 1"}, lEvents)
     End Sub
 
     <Fact>

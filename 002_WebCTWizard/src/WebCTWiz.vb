@@ -765,6 +765,9 @@ Public Class WebCTWiz
 
     'Breakdown session file to receive participant and grades data
     Public Sub BreakdownData()
+        ' Each session read starts a new list of students.
+        pStuds = Nothing
+        StudCnt = 0
         ' The session zip must already be extracted into TempSession. Without TPSession.xml the
         ' user is told and the form closes.
         If File.Exists(TempSession & "\TPSession.xml") Then

@@ -665,7 +665,7 @@ Partial Public Class BBBBWiz
             ElseIf curStep = 6 Then
                 'Email Defaults are entered here in case the user clicked Next and Back one or more times
                 'If email is checked make sure that My Email contains the correct characters
-                If chkReports.Checked = True AndAlso (txtYourEmail.Text = "" Or txtYourEmail.Text.IndexOf("@") < 1 Or txtYourEmail.Text.IndexOf(".") < txtYourEmail.Text.IndexOf("@")) Then
+                If chkReports.Checked = True AndAlso (txtYourEmail.Text = "" Or txtYourEmail.Text.IndexOf("@") < 1 Or txtYourEmail.Text.LastIndexOf(".") < txtYourEmail.Text.IndexOf("@")) Then
                     lblWarning4.Text = Language.DISPLAYTEXT("WebCTExp-EmWarn")
                     lblWarning4.Visible = True
                     PBar.Visible = False

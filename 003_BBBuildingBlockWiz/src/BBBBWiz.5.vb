@@ -325,7 +325,7 @@ Partial Public Class BBBBWiz
         For fCnt = 0 To SessionView.Items.Count - 1
             ' Items are matched by file name only. When the copy was renamed, the item selected is
             ' the existing file with that name.
-            If SessionView.Items(fCnt).Text = fullPath.Substring(fullPath.LastIndexOf("\") + 1) Then
+            If SessionView.Items(fCnt).Text = fullPath.Substring(fullPath.LastIndexOfAny({"\"c, "/"c}) + 1) Then
                 SessionView.Items(fCnt).Selected = True
                 selCnt = fCnt
             Else

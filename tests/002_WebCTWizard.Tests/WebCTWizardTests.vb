@@ -47,23 +47,38 @@ Public Class WebCTWizardTests
         Return String.Join(";", oCourse.SelectNodes("value[@column='" & sColumn & "']").Cast(Of Xml.XmlElement).Select(Function(v) v.GetAttribute("member") & "=" & v.InnerText))
     End Function
 
+    ''' <summary>
+    ''' Grade export: a first try with no maximum value fails and is retried with another session;
+    ''' the new column holds the scored students of that session only.
+    ''' </summary>
     <Fact>
     Public Sub ExportGrades_WritesANewColumnWithTheScoredStudents()
-        Dim sZip As String = Path.Combine(Path.GetTempPath(), "webct-quiz.tpz")
-        If File.Exists(sZip) Then File.Delete(sZip)
-        Using oZip As IO.Compression.ZipArchive = IO.Compression.ZipFile.Open(sZip, IO.Compression.ZipArchiveMode.Create)
-            IO.Compression.ZipFileExtensions.CreateEntryFromFile(oZip, Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Data", "TPSession.xml"), "TPSession.xml")
-        End Using
+        Dim sZips As New List(Of String)
+        For Each sData As String In {"TPSession.xml", "Makeup.xml"}
+            Dim sZip As String = Path.Combine(Path.GetTempPath(), "webct-" & Path.GetFileNameWithoutExtension(sData) & ".tpz")
+            If File.Exists(sZip) Then File.Delete(sZip)
+            Using oZip As IO.Compression.ZipArchive = IO.Compression.ZipFile.Open(sZip, IO.Compression.ZipArchiveMode.Create)
+                IO.Compression.ZipFileExtensions.CreateEntryFromFile(oZip, Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Data", sData), "TPSession.xml")
+            End Using
+            sZips.Add(sZip)
+        Next
         Dim sColumn As String = "Quiz " & Now.Ticks
         Dim w As New WebCT_Wizard.WebCTWiz()
         Run(w, w.RadioButton2, Sub()
-                                   Answering(Sub() w.btnNext.PerformClick(), sZip)
+                                   Answering(Sub() w.btnNext.PerformClick(), sZips(0))
+                                   w.classList.Items.Cast(Of ListViewItem).First(Function(i) i.Text = "BIO101").Checked = True
+                                   w.colName.Text = sColumn : w.mValue.Text = ""
+                                   Answering(Sub() w.btnNext.PerformClick(), "OK", "Retry")
+                                   w.btnNext.PerformClick()
+                                   w.server.Text = m_oServer.Host : w.port.Text = m_oServer.Port.ToString()
+                                   w.uname.Text = "dana" : w.pass.Text = "secret"
+                                   Answering(Sub() w.btnNext.PerformClick(), sZips(1))
                                    w.classList.Items.Cast(Of ListViewItem).First(Function(i) i.Text = "BIO101").Checked = True
                                    w.colName.Text = sColumn : w.mValue.Text = "15"
                                    w.btnNext.PerformClick()
                                End Sub)
-        ' Ann answered both right (100 a correct choice), Bob both wrong; Sam gave no answer and is left out.
-        Assert.Equal("ann=200;bob=0", Values(sColumn))
+        ' Sam answered both right in the makeup session (100 a correct choice); Ann and Bob gave no answer there and are left out.
+        Assert.Equal("sam=200", Values(sColumn))
     End Sub
 
     <Fact>

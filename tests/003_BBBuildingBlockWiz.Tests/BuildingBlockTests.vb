@@ -183,7 +183,7 @@ Public Class BuildingBlockTests
                    w.btnNext.PerformClick()
                    lPreview.AddRange(AllControls(w.pnlPreview).OfType(Of ListView).SelectMany(Function(v) v.Items.Cast(Of ListViewItem)).Select(Function(i) String.Join(" ", i.SubItems.Cast(Of ListViewItem.ListViewSubItem).Select(Function(x) x.Text))))
                    w.chkAddGrade.Checked = True : w.txtCol.Text = "Quiz 1" : w.txtMax.Text = "15"
-                   w.chkReports.Checked = True : w.txtYourEmail.Text = "tess@north.example"
+                   w.chkReports.Checked = True : w.txtYourEmail.Text = "tess.hall@north.example"
                    Answering(Sub() w.btnNext.PerformClick(), "OK")
                End Sub)
         Dim sFile As String = Directory.GetFiles(sExports).Where(Function(f) File.GetLastWriteTime(f) >= tStart.AddSeconds(-1)).Single()
@@ -192,7 +192,7 @@ Public Class BuildingBlockTests
         Assert.Equal("MATH101", doc.SelectSingleNode("//BB_Course").Attributes(0).Value)
         Assert.Equal("s2 15 Quiz 1|s3 0 Quiz 1|s4  Quiz 1", String.Join("|", doc.SelectNodes("//BB_User").Cast(Of Xml.XmlElement).Select(Function(u) u("BB_User_Id").InnerText & " " & u("Score").InnerText & " " & u("Gradebook_Header").InnerText)))
         Assert.StartsWith("DraleZa report for Ann Able & <Co> in Algebra", doc.SelectSingleNode("//BB_User/Email/Subject").InnerText)
-        Assert.Equal("tess@north.example", doc.SelectSingleNode("//BB_User/Email/From").InnerText)
+        Assert.Equal("tess.hall@north.example", doc.SelectSingleNode("//BB_User/Email/From").InnerText)
         Assert.Contains("2+2?", doc.SelectSingleNode("//BB_User/Email/Content").InnerText)
         Assert.NotEmpty(lPreview)
     End Sub

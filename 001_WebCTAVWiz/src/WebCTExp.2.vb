@@ -211,7 +211,7 @@ Partial Public Class WebCTExp
                     Exit Sub
                 End Try
                 If lstSections.CheckedIndices.Count < 1 Then
-                    lblWarning5.Text = Language.DISPLAYTEXT("WebCTExp-MustChkSectionImp")
+                    lblWarning5.Text = Language.DISPLAYTEXT("WebCTExp-MustCheckSectionImp")
                     lblWarning5.Visible = True
                     btnBack.Enabled = True
                     btnNext.Enabled = True

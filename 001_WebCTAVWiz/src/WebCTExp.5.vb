@@ -289,7 +289,7 @@ Partial Public Class WebCTExp
                     ' Slashes and colons from the date and time are replaced with dots because
                     ' they are not allowed in file names.
                     saveDialog.FileName = section & " " & Now.ToShortDateString.Replace("/", ".") & " " & Now.ToShortTimeString.Replace(":", ".") & ".tpp"
-                    saveDialog.Filter = CType(Language.DISPLAYTEXT("WebCTExp-Plist"), String) & " (*.TPP)|*.TPP|" & CType(Language.DISPLAYTEXT("WebCTExp-AllFiles"), String) & " (*.*)|*.*"
+                    saveDialog.Filter = CType(Language.DISPLAYTEXT("WebCTExp-PList"), String) & " (*.TPP)|*.TPP|" & CType(Language.DISPLAYTEXT("WebCTExp-AllFiles"), String) & " (*.*)|*.*"
                     saveDialog.FilterIndex = 1
                     saveDialog.RestoreDirectory = True
 

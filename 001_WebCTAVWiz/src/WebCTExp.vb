@@ -296,7 +296,7 @@ Partial Public Class WebCTExp
         ColumnHeader3.Text = DISPLAYTEXT("WebCTExp-Name")
         ColumnHeader4.Text = DISPLAYTEXT("WebCTExp-Date")
         ToolBarButton11.ToolTipText = DISPLAYTEXT("WebCTExp-TTipImpSess")
-        ToolBarButton12.ToolTipText = DISPLAYTEXT("WebCTExp-TTipDelSess")
+        ToolBarButton12.ToolTipText = DISPLAYTEXT("WebCTExp-DelSess")
         chkReports.Text = DISPLAYTEXT("WebCTExp-EmailReports")
         chkAddGrade.Text = DISPLAYTEXT("WebCTExp-AddGrades")
         WebCTID.Text = DISPLAYTEXT("FieldWebCTID")

@@ -436,8 +436,6 @@ Public Class WebCTWiz
             End If
 
             Try
-                ' Form.ActiveForm is Nothing when another application has focus. The cursor reset
-                ' is wrapped so that case does not throw.
                 Me.Cursor = Cursors.Default
             Catch ex As Exception
 

@@ -544,7 +544,7 @@ Partial Public Class BBBBWiz
                 Cursor.Current = Cursors.WaitCursor
 
                 'Ensure a session is selected
-                If If(SessionView.Visible, SessionView, BackupView).SelectedItems.Count = 0 Then
+                If IIf(SessionView.Visible, SessionView, BackupView).SelectedItems.Count = 0 Then
                     PBar.Visible = False
                     btnBack.Enabled = True
                     btnNext.Enabled = True
@@ -552,7 +552,7 @@ Partial Public Class BBBBWiz
                     Exit Sub
                 End If
                 Dim testS As String
-                If Not If(SessionView.Visible, SessionView, BackupView).SelectedItems(0).Text = Language.DISPLAYTEXT("WebCTExp-CurSess") Then
+                If Not IIf(SessionView.Visible, SessionView, BackupView).SelectedItems(0).Text = Language.DISPLAYTEXT("WebCTExp-CurSess") Then
                     If SessionView.Visible = True Then
                         If SessionView.SelectedIndices.Count = 1 Then
                             testS = m_sMyDocs & "\DraleZa\Sessions\"

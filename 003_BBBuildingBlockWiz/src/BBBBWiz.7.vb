@@ -395,9 +395,9 @@ Partial Public Class BBBBWiz
                 Next Count
                 ' Reached even when a course's inner Catch fired, since that Catch only shows the
                 ' exception and the loop goes on.
-                MessageBox.Show(Language.DISPLAYTEXT("Data-ImpSuccess1") + vbCrLf + Language.DISPLAYTEXT("Data-ImpSuccess2"), "DraleZa", MessageBoxButtons.OK, MessageBoxIcon.None)
+                MessageBox.Show(Language.DISPLAYTEXT("WebCTExp-MsgImpClassSuccess1") + vbCrLf + Language.DISPLAYTEXT("WebCTExp-MsgImpClassSuccess2"), "DraleZa", MessageBoxButtons.OK, MessageBoxIcon.None)
             Catch
-                MessageBox.Show(Language.DISPLAYTEXT("Data-ImpError1") + vbCrLf + Language.DISPLAYTEXT("Data-ImpError2"), "DraleZa", MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                MessageBox.Show(Language.DISPLAYTEXT("WebCTExp-MsgImpClassFailed1") + vbCrLf + Language.DISPLAYTEXT("WebCTExp-MsgImpClassFailed2"), "DraleZa", MessageBoxButtons.OK, MessageBoxIcon.Warning)
             End Try
         End If
     End Sub

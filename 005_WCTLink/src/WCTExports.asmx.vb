@@ -315,7 +315,14 @@ EndDeal:
                     IdValue = ""
                 Next
                 ' Students not found in the course are left out.
-                result = result.Where(Function(r) r IsNot Nothing).ToArray()
+                i = 0
+                For lstIndex = 0 To result.Length - 1
+                    If Not result(lstIndex) Is Nothing Then
+                        result(i) = result(lstIndex)
+                        i = i + 1
+                    End If
+                Next
+                ReDim Preserve result(i - 1)
                 gradeSvc.setMemberValues(userSession, courseId, result)
                 retVal = "ExportSuccess"
             Else

@@ -26,14 +26,18 @@ Namespace Global.LicenseManager
 
         Private m_oLogin As LMCredentials
         ' The credentials header of the calls: sent once the client credentials are switched on.
-        Public Credentials As LMCredentials
+        Public LoginHeader As LMCredentials
 
         Public Property UseClientCredentials As Boolean
             Get
-                Return Credentials IsNot Nothing
+                Return Not LoginHeader Is Nothing
             End Get
             Set(ByVal value As Boolean)
-                Credentials = If(value, m_oLogin, Nothing)
+                If value Then
+                    LoginHeader = m_oLogin
+                Else
+                    LoginHeader = Nothing
+                End If
             End Set
         End Property
 
@@ -41,35 +45,37 @@ Namespace Global.LicenseManager
         ' the user or password or can't be reached.
         Public Function ConnectionSettings(ByVal UserName As String, ByVal Password As String, ByVal ServerUrl As String) As Boolean
             Url = ServerUrl
-            m_oLogin = New LMCredentials With {.UserName = UserName, .Password = Password}
-            Dim oBefore As LMCredentials = Credentials
-            Credentials = m_oLogin
+            m_oLogin = New LMCredentials
+            m_oLogin.UserName = UserName
+            m_oLogin.Password = Password
+            Dim oBefore As LMCredentials = LoginHeader
+            LoginHeader = m_oLogin
             Try
                 GetFacultyClasses()
                 Return True
             Catch ex As Exception
                 Return False
             Finally
-                Credentials = oBefore
+                LoginHeader = oBefore
             End Try
         End Function
 
-        <SoapHeader("Credentials"), SoapDocumentMethod("urn:tplicman/GetFacultyClasses", RequestNamespace:="urn:tplicman", ResponseNamespace:="urn:tplicman")>
+        <SoapHeader("LoginHeader"), SoapDocumentMethod("urn:tplicman/GetFacultyClasses", RequestNamespace:="urn:tplicman", ResponseNamespace:="urn:tplicman")>
         Public Function GetFacultyClasses() As FacultyClass()
             Return CType(Invoke("GetFacultyClasses", New Object() {})(0), FacultyClass())
         End Function
 
-        <SoapHeader("Credentials"), SoapDocumentMethod("urn:tplicman/GetRoster", RequestNamespace:="urn:tplicman", ResponseNamespace:="urn:tplicman")>
+        <SoapHeader("LoginHeader"), SoapDocumentMethod("urn:tplicman/GetRoster", RequestNamespace:="urn:tplicman", ResponseNamespace:="urn:tplicman")>
         Public Function GetRoster(ByVal classCode As String) As String
             Return CStr(Invoke("GetRoster", New Object() {classCode})(0))
         End Function
 
-        <SoapHeader("Credentials"), SoapDocumentMethod("urn:tplicman/SendDeviceIDs", RequestNamespace:="urn:tplicman", ResponseNamespace:="urn:tplicman")>
+        <SoapHeader("LoginHeader"), SoapDocumentMethod("urn:tplicman/SendDeviceIDs", RequestNamespace:="urn:tplicman", ResponseNamespace:="urn:tplicman")>
         Public Function SendDeviceIDs(ByVal ids() As String, ByVal classCode As String) As Boolean
             Return CBool(Invoke("SendDeviceIDs", New Object() {ids, classCode})(0))
         End Function
 
-        <SoapHeader("Credentials"), SoapDocumentMethod("urn:tplicman/VerifyDeviceIDs", RequestNamespace:="urn:tplicman", ResponseNamespace:="urn:tplicman")>
+        <SoapHeader("LoginHeader"), SoapDocumentMethod("urn:tplicman/VerifyDeviceIDs", RequestNamespace:="urn:tplicman", ResponseNamespace:="urn:tplicman")>
         Public Function VerifyDeviceIDs(ByVal ids() As String) As String()
             Return CType(Invoke("VerifyDeviceIDs", New Object() {ids})(0), String())
         End Function

@@ -6,15 +6,27 @@ Public Class frmInformation
     Inherits System.Windows.Forms.Form
 
     Public Sub New(ByVal TitleKey As String, ParamArray Keys() As String)
-        Dim txtInfo As New TextBox With {.Multiline = True, .ReadOnly = True, .ScrollBars = ScrollBars.Vertical, .Dock = DockStyle.Fill}
-        Dim btnOK As New Button With {.Text = CStr(DISPLAYTEXT("OK")), .DialogResult = DialogResult.OK, .Dock = DockStyle.Bottom}
+        Dim txtInfo As New TextBox
+        Dim btnOK As New Button
+        Dim i As Integer
+        txtInfo.Multiline = True
+        txtInfo.ReadOnly = True
+        txtInfo.ScrollBars = ScrollBars.Vertical
+        txtInfo.Dock = DockStyle.Fill
+        btnOK.Text = CStr(DISPLAYTEXT("OK"))
+        btnOK.DialogResult = DialogResult.OK
+        btnOK.Dock = DockStyle.Bottom
         If btnOK.Text = "" Then btnOK.Text = "OK"
         Text = CStr(DISPLAYTEXT(TitleKey))
-        txtInfo.Text = String.Join(vbCrLf & vbCrLf, Keys.Select(Function(k) CStr(DISPLAYTEXT(k))))
+        For i = 0 To Keys.Length - 1
+            If i > 0 Then txtInfo.Text = txtInfo.Text & vbCrLf & vbCrLf
+            txtInfo.Text = txtInfo.Text & CStr(DISPLAYTEXT(Keys(i)))
+        Next
         ClientSize = New Size(420, 260)
         FormBorderStyle = FormBorderStyle.FixedDialog
         StartPosition = FormStartPosition.CenterParent
-        MaximizeBox = False : MinimizeBox = False
+        MaximizeBox = False
+        MinimizeBox = False
         Controls.Add(txtInfo)
         Controls.Add(btnOK)
         AcceptButton = btnOK

@@ -277,7 +277,7 @@ Partial Public Module ReportingMethods
                         ' A single-criterion question labels its score column as plain values
                         ' rather than as the X column.
                         If (RankInfo(myrow).AxisTitles(3) = "" And RankInfo(myrow).AxisTitles(2) = "") Then
-                            .FormulaR1C1 = DISPLAYTEXT("Vals")
+                            .FormulaR1C1 = DISPLAYTEXT("RankVals")
                         Else
                             .FormulaR1C1 = DISPLAYTEXT("RankX")
                         End If

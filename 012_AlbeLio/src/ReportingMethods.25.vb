@@ -100,7 +100,11 @@ Partial Public Module ReportingMethods
             ReDim RankInfo(n).AxisTitles(3)
             For k = 1 To 3
                 Dim oTitle As XmlNode = oGroup.SelectSingleNode(Choose(k, "xtitle", "ytitle", "ztitle"))
-                RankInfo(n).AxisTitles(k) = If(oTitle Is Nothing, "", oTitle.InnerText)
+                If oTitle Is Nothing Then
+                    RankInfo(n).AxisTitles(k) = ""
+                Else
+                    RankInfo(n).AxisTitles(k) = oTitle.InnerText
+                End If
             Next
             Dim oItems As XmlNodeList = oGroup.SelectNodes("items/item")
             RankInfo(n).RankItemsCount = oItems.Count

@@ -164,7 +164,7 @@ Partial Public Module ReportingMethods
                                 ' Vote weight is shown only when it reads as a number above zero;
                                 ' otherwise the cell is left blank.
                                 sList = sList & IIf(Val(Parti.Location(x).Participant(y).Pfields(z)) > 0, Parti.Location(x).Participant(y).Pfields(z), "")
-                            ElseIf Parti.HeaderIndex(z) <> DISPLAYTEXT("Device ID") Then
+                            ElseIf Parti.HeaderIndex(z) <> DISPLAYTEXT("DevID") Then
                                 ' The Device ID field is skipped but its tab is still added below,
                                 ' so later fields stay under their headers; that column then stays
                                 ' blank and is hidden by the autofit loop.

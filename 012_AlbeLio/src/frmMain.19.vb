@@ -158,7 +158,7 @@ Partial Public Class frmMain
                     dBest = AnswerPoints(i, m_tQnA(i).Answers(1).AnswerVal)
                 Case "H"
                     bCorrect = sResp <> "" AndAlso Replace(sResp, ",", "") = Join(m_tQnA(i).MatchOrder, "")
-                    dPoints = If(bCorrect, m_tQnA(i).DefaultCorrect, m_tQnA(i).DefaultIncorrect)
+                    dPoints = IIf(bCorrect, m_tQnA(i).DefaultCorrect, m_tQnA(i).DefaultIncorrect)
                     dBest = m_tQnA(i).DefaultCorrect
                 Case Else
                     dBest = 0

@@ -110,8 +110,8 @@ SkipCur:
                         SessionView.BeginUpdate()
                         For i = 0 To SessionView.Items.Count - 1
                             ' Rows hold bare file names, so the path is cut after its last
-                            ' backslash. For example, "D:\Sessions\Week1" becomes "Week1". With no
-                            ' backslash, LastIndexOf gives -1 and the whole string is kept.
+                            ' backslash or slash. For example, "D:\Sessions\Week1" becomes "Week1".
+                            ' With neither, LastIndexOfAny gives -1 and the whole string is kept.
                             If SessionView.Items.Item(i).Text = (m_sCurSession.Substring(m_sCurSession.LastIndexOfAny("\/") + 1)) Then
                                 SessionView.Items.Item(i).Selected = True
                                 Exit For

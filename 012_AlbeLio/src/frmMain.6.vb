@@ -527,7 +527,13 @@ Partial Public Class frmMain
                         strResponses = ""
                         ' The response elements (one per location) are joined with "/", as for
                         ' the other types.
-                        strResponses = String.Join("/", xmlNode.SelectSingleNode("responses").SelectNodes("response").Cast(Of XmlNode).Select(Function(n) n.InnerText))
+                        For Each xmlNode2 In xmlNode.SelectSingleNode("responses").SelectNodes("response")
+                            If strResponses = "" Then
+                                strResponses = xmlNode2.InnerText
+                            Else
+                                strResponses = strResponses & "/" & xmlNode2.InnerText
+                            End If
+                        Next
 
                         ' Each keyword becomes one answer, and all of them share the keywords
                         ' value. "red;blue" gives AnswerCnt 2 stored in Answers(1) and Answers(2).

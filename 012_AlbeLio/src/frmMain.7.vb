@@ -462,7 +462,7 @@ Partial Public Class frmMain
         'Find the item that includes the name
         For i = 0 To SessionView.Items.Count - 1
             ' sLoadFile may be a bare file name or a full path; taking the text after the last
-            ' backslash matches either against the item text.
+            ' backslash or slash matches either against the item text.
             If SessionView.Items(i).Text = sLoadFile.Substring(sLoadFile.LastIndexOfAny("\/") + 1) Then
                 SessionView.Items(i).Selected = True
                 lCurIndex = i

@@ -254,25 +254,7 @@ Namespace Microsoft.Office.Interop.Excel
             End Set
         End Property
 
-        Public Property Value2 As Object
-            Get
-                Return Value
-            End Get
-            Set(ByVal v As Object)
-                Value = v
-            End Set
-        End Property
-
         Public Property FormulaR1C1 As Object
-            Get
-                Return Value
-            End Get
-            Set(ByVal v As Object)
-                Value = v
-            End Set
-        End Property
-
-        Public Property Formula As Object
             Get
                 Return Value
             End Get
@@ -413,10 +395,6 @@ Namespace Microsoft.Office.Interop.Excel
         Public Sub [Select]()
             Sheet.Book.ActiveSheet = Sheet
             Sheet.SelectedRange = Me
-        End Sub
-
-        Public Sub Activate()
-            [Select]()
         End Sub
 
         Public Function AddComment(Optional ByVal Text As Object = Nothing) As Comment

@@ -101,10 +101,6 @@ Namespace Microsoft.Office.Interop.Excel
             Book.ActiveSheet = Me
         End Sub
 
-        Public Sub Activate()
-            Book.ActiveSheet = Me
-        End Sub
-
         Public Sub Unprotect(Optional ByVal Password As Object = Nothing)
         End Sub
 
@@ -171,7 +167,7 @@ Namespace Microsoft.Office.Interop.Excel
     Public Class OLEObjects
         Inherits ItemList(Of OLEObject)
         Public Function Add(Optional ByVal ClassType As Object = Nothing, Optional ByVal Filename As Object = Nothing, Optional ByVal Link As Object = Nothing, Optional ByVal DisplayAsIcon As Object = Nothing) As OLEObject
-            Dim o As New OLEObject With {.FileName = CStr(Filename), .Link = CBool(If(Link, False)), .DisplayAsIcon = CBool(If(DisplayAsIcon, False))}
+            Dim o As New OLEObject With {.FileName = CStr(Filename)}
             List.Add(o)
             Return o
         End Function
@@ -180,8 +176,6 @@ Namespace Microsoft.Office.Interop.Excel
     ' An embedded file (MakeBundle embeds the Word reports).
     Public Class OLEObject
         Public Property FileName As String
-        Public Property Link As Boolean
-        Public Property DisplayAsIcon As Boolean
     End Class
 
     Public Class Comment

@@ -3,9 +3,6 @@
 ' properties both of them keep.
 Namespace Microsoft.Office.Core
     Public Enum MsoDocProperties
-        msoPropertyTypeNumber = 1
-        msoPropertyTypeBoolean = 2
-        msoPropertyTypeDate = 3
         msoPropertyTypeString = 4
     End Enum
     Public Enum MsoPresetTexture

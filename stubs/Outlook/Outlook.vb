@@ -19,15 +19,11 @@ Namespace Microsoft.Office.Interop.Outlook
         Public ReadOnly Property Attachments As New Attachments()
         Public Property Subject As String
         Public Property Body As String
-        Public Property Sent As Boolean
-        Public Property Displayed As Boolean
         Public Sub Send()
             Deliver()
-            Sent = True
         End Sub
         Public Sub Display(Optional ByVal Modal As Object = Nothing)
             Deliver()
-            Displayed = True
         End Sub
 
         Private Sub Deliver()

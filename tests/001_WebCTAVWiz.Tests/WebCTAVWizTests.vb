@@ -2,18 +2,20 @@
 
 ''' <summary>
 ''' The WebCT wizard through showWizard, against the learning-context stand-in services of the SOAP
-''' host (its data file web/webct-data.xml: designer dana/secret of the sections BIO101 Section A
-''' and CHEM1 Section A).
+''' host (a copy of its data file webct-data.xml for each test: designer dana/secret of the
+''' sections BIO101 Section A and CHEM1 Section A).
 ''' </summary>
 Public Class WebCTAVWizTests
     Implements IClassFixture(Of HostFixture)
 
     Private ReadOnly m_oServer As Uri
     Private Shared ReadOnly MyDocs As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Personal), "DraleZa")
-    Private Shared ReadOnly CourseData As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "..", "..", "stubs", "SoapHost", "bin", "Debug", "net48", "web", "webct-data.xml"))
+    Private ReadOnly CourseData As String
 
     Public Sub New(ByVal oHost As HostFixture)
         m_oServer = New Uri(oHost.Server)
+        oHost.NewData()
+        CourseData = Path.Combine(oHost.Data, "webct-data.xml")
         Directory.CreateDirectory(Path.Combine(MyDocs, "Sessions", "Backup"))
         Directory.CreateDirectory(Path.Combine(MyDocs, "Participants"))
     End Sub
@@ -50,8 +52,8 @@ Public Class WebCTAVWizTests
                                                  w.btnSelAll.PerformClick()
                                                  Answering(Sub() w.btnNext.PerformClick(), sFiles(0), sFiles(1), "OK")
                                              End Sub)
-        Assert.NotEmpty(sRefused)
-        Assert.NotEmpty(sNoneChecked)
+        Assert.Equal(CStr(WebCTAVWiz.Language.DISPLAYTEXT("WebCTExp-LoginError")), sRefused)
+        Assert.Equal(CStr(WebCTAVWiz.Language.DISPLAYTEXT("WebCTExp-MustCheckSectionImp")), sNoneChecked)
         Dim Rows = Function(f As String) String.Join("|", LoadXml(f).SelectNodes("//participant").Cast(Of Xml.XmlElement).Select(Function(p) p.GetAttribute("id") & " " & String.Join(" ", p.ChildNodes.Cast(Of Xml.XmlNode).Select(Function(n) n.InnerText))))
         ' Sam's entry is found by its summary, Ann's by its fixed times; Bob has none.
         Assert.Equal("0A1B2C Stone Sam sam 1001|0B2C3D Able Ann ann 1002| Baker Bob bob 1003", Rows(sFiles(0)))
@@ -61,57 +63,42 @@ Public Class WebCTAVWizTests
     ''' <summary>
     ''' Logs in for an export, picks BIO101's section and a session of Data/TPSession.xml (Bob in
     ''' Room2, listed first; Ann and Sam in Room1, whose responses come first), then runs the last
-    ''' step. Returns the preview rows; the data file goes back as it was.
+    ''' step. Returns the preview rows.
     ''' </summary>
-    Private Function Export(ByVal oLastStep As Action(Of WebCTAVWiz.WebCTExp), ByVal oCheck As Action) As List(Of String)
-        Dim sZip As String = Path.Combine(MyDocs, "Sessions", "quiz.tpz")
-        If File.Exists(sZip) Then File.Delete(sZip)
-        Using oZip As IO.Compression.ZipArchive = IO.Compression.ZipFile.Open(sZip, IO.Compression.ZipArchiveMode.Create)
-            IO.Compression.ZipFileExtensions.CreateEntryFromFile(oZip, Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Data", "TPSession.xml"), "TPSession.xml")
-        End Using
-        Dim bData() As Byte = File.ReadAllBytes(CourseData)
+    Private Function Export(ByVal oLastStep As Action(Of WebCTAVWiz.WebCTExp)) As List(Of String)
+        MakeSession(Path.Combine(MyDocs, "Sessions", "quiz.tpz"))
         Dim lPreview As New List(Of String)
-        Try
-            Dim w As New WebCTAVWiz.WebCTExp()
-            WhenShown(w, AddressOf w.showWizard, Sub()
-                                                     w.rdExp.Checked = True
-                                                     LogIn(w, "secret")
-                                                     w.lstCourses.SelectedIndex = w.lstCourses.Items.IndexOf("BIO101 Section A")
-                                                     w.btnNext.PerformClick()
-                                                     w.SessionView.Items.Cast(Of ListViewItem).First(Function(i) i.Text = "quiz.tpz").Selected = True
-                                                     w.btnNext.PerformClick()
-                                                     lPreview.AddRange(w.lstPreview.Items.Cast(Of ListViewItem).Select(Function(i) String.Join(" ", i.SubItems.Cast(Of ListViewItem.ListViewSubItem).Select(Function(x) x.Text))))
-                                                     oLastStep(w)
-                                                     Answering(Sub() w.btnNext.PerformClick(), "OK")
-                                                 End Sub)
-            oCheck()
-        Finally
-            File.WriteAllBytes(CourseData, bData)
-        End Try
+        Dim w As New WebCTAVWiz.WebCTExp()
+        WhenShown(w, AddressOf w.showWizard, Sub()
+                                                 w.rdExp.Checked = True
+                                                 LogIn(w, "secret")
+                                                 w.lstCourses.SelectedIndex = w.lstCourses.Items.IndexOf("BIO101 Section A")
+                                                 w.btnNext.PerformClick()
+                                                 w.SessionView.Items.Cast(Of ListViewItem).First(Function(i) i.Text = "quiz.tpz").Selected = True
+                                                 w.btnNext.PerformClick()
+                                                 lPreview.AddRange(w.lstPreview.Items.Cast(Of ListViewItem).Select(Function(i) String.Join(" ", i.SubItems.Cast(Of ListViewItem.ListViewSubItem).Select(Function(x) x.Text))))
+                                                 oLastStep(w)
+                                                 Answering(Sub() w.btnNext.PerformClick(), "OK")
+                                             End Sub)
         Return lPreview
     End Function
 
     <Fact>
     Public Sub ExportScores_WritesANewGradebookColumn_WithEachScoredStudent()
-        Dim sValues As String = Nothing
         Dim lPreview As List(Of String) = Export(Sub(w)
                                                      w.chkAddGrade.Checked = True : w.txtCol.Text = "Quiz 1" : w.txtMax.Text = "15"
-                                                 End Sub,
-                                                 Sub()
-                                                     Dim oCourse As Xml.XmlNode = LoadXml(CourseData).SelectSingleNode("//course[@id='BIO101']")
-                                                     Dim oColumn As Xml.XmlElement = CType(oCourse.SelectSingleNode("column[@label='Quiz 1']"), Xml.XmlElement)
-                                                     sValues = oColumn.GetAttribute("maxValue") & " " & String.Join(";", oCourse.SelectNodes("value[@column='" & oColumn.GetAttribute("id") & "']").Cast(Of Xml.XmlElement).Select(Function(v) v.GetAttribute("member") & "=" & v.InnerText))
                                                  End Sub)
         Assert.Equal({"bob Baker, Bob 0", "ann Able, Ann 15", "sam Stone, Sam -"}, lPreview)
+        Dim oCourse As Xml.XmlNode = LoadXml(CourseData).SelectSingleNode("//course[@id='BIO101']")
+        Dim oColumn As Xml.XmlElement = CType(oCourse.SelectSingleNode("column[@label='Quiz 1']"), Xml.XmlElement)
         ' Sam gave no answer and gets no value.
-        Assert.Equal("15 bob=0;ann=15", sValues)
+        Assert.Equal("15 bob=0;ann=15", oColumn.GetAttribute("maxValue") & " " & String.Join(";", oCourse.SelectNodes("value[@column='" & oColumn.GetAttribute("id") & "']").Cast(Of Xml.XmlElement).Select(Function(v) v.GetAttribute("member") & "=" & v.InnerText)))
     End Sub
 
     <Fact>
     Public Sub EmailReports_SendsEachStudentTheirOwnReport()
-        Dim lMails As New List(Of Xml.XmlElement)
-        Export(Sub(w) w.chkReports.Checked = True,
-               Sub() lMails.AddRange(LoadXml(CourseData).SelectNodes("//mail[@delivered='true']").Cast(Of Xml.XmlElement)))
+        Export(Sub(w) w.chkReports.Checked = True)
+        Dim lMails As List(Of Xml.XmlElement) = LoadXml(CourseData).SelectNodes("//mail[@delivered='true']").Cast(Of Xml.XmlElement).ToList()
         Assert.Equal({"bob", "ann", "sam"}, lMails.Select(Function(m) m.GetAttribute("to")))
         Assert.All(lMails, Sub(m) Assert.Equal("2001", m.GetAttribute("context")))
         Assert.All(lMails, Sub(m) Assert.Contains("2+2?", m.InnerText))

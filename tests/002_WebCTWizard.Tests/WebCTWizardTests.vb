@@ -2,15 +2,19 @@
 
 ''' <summary>
 ''' The WebCT wizard through ShowWizard, which runs 005, against the course-server stand-in of the
-''' SOAP host (its data file web/webct-data.xml: designer dana/secret of BIO101 and CHEM1).
+''' SOAP host (a copy of its data file webct-data.xml for each test: designer dana/secret of BIO101
+''' and CHEM1).
 ''' </summary>
 Public Class WebCTWizardTests
     Implements IClassFixture(Of HostFixture)
 
     Private ReadOnly m_oServer As Uri
+    Private ReadOnly CourseData As String
 
     Public Sub New(ByVal oHost As HostFixture)
         m_oServer = New Uri(oHost.Server)
+        oHost.NewData()
+        CourseData = Path.Combine(oHost.Data, "webct-data.xml")
     End Sub
 
     ''' <summary>Shows the wizard, logs in with the task chosen, then runs the steps; returns its result.</summary>
@@ -38,8 +42,6 @@ Public Class WebCTWizardTests
                                                        End Sub)
         Assert.Equal({"BIO101", "Stone,Sam,0A1B2C,Able,Ann,0B2C3D,Baker,Bob,0C3D4E,", "CHEM1", "Cole,Cy,0D4E5F,"}, sRows.Cast(Of String))
     End Sub
-    Private Shared ReadOnly CourseData As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "..", "..", "stubs", "SoapHost", "bin", "Debug", "net48", "web", "webct-data.xml"))
-
     ''' <summary>The values of a column of BIO101 in the stand-in's data, "member=value;...".</summary>
     Private Function Values(ByVal sColumnLabel As String) As String
         Dim oCourse As Xml.XmlElement = CType(LoadXml(CourseData).SelectSingleNode("//course[@id='BIO101']"), Xml.XmlElement)
@@ -53,51 +55,36 @@ Public Class WebCTWizardTests
     ''' </summary>
     <Fact>
     Public Sub ExportGrades_WritesANewColumnWithTheScoredStudents()
-        Dim sZips As New List(Of String)
-        For Each sData As String In {"TPSession.xml", "Makeup.xml"}
-            Dim sZip As String = Path.Combine(Path.GetTempPath(), "webct-" & Path.GetFileNameWithoutExtension(sData) & ".tpz")
-            If File.Exists(sZip) Then File.Delete(sZip)
-            Using oZip As IO.Compression.ZipArchive = IO.Compression.ZipFile.Open(sZip, IO.Compression.ZipArchiveMode.Create)
-                IO.Compression.ZipFileExtensions.CreateEntryFromFile(oZip, Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Data", sData), "TPSession.xml")
-            End Using
-            sZips.Add(sZip)
-        Next
-        Dim sColumn As String = "Quiz " & Now.Ticks
+        Dim sZips() As String = {MakeSession(Path.Combine(Path.GetTempPath(), "webct-quiz.tpz")), MakeSession(Path.Combine(Path.GetTempPath(), "webct-makeup.tpz"), "Makeup.xml")}
         Dim w As New WebCT_Wizard.WebCTWiz()
         Run(w, w.RadioButton2, Sub()
                                    Answering(Sub() w.btnNext.PerformClick(), sZips(0))
                                    w.classList.Items.Cast(Of ListViewItem).First(Function(i) i.Text = "BIO101").Checked = True
-                                   w.colName.Text = sColumn : w.mValue.Text = ""
+                                   w.colName.Text = "Quiz 1" : w.mValue.Text = ""
                                    Answering(Sub() w.btnNext.PerformClick(), "OK", "Retry")
                                    w.btnNext.PerformClick()
                                    w.server.Text = m_oServer.Host : w.port.Text = m_oServer.Port.ToString()
                                    w.uname.Text = "dana" : w.pass.Text = "secret"
                                    Answering(Sub() w.btnNext.PerformClick(), sZips(1))
                                    w.classList.Items.Cast(Of ListViewItem).First(Function(i) i.Text = "BIO101").Checked = True
-                                   w.colName.Text = sColumn : w.mValue.Text = "15"
+                                   w.colName.Text = "Quiz 1" : w.mValue.Text = "15"
                                    w.btnNext.PerformClick()
                                End Sub)
         ' Sam answered both right in the makeup session (100 a correct choice); Ann and Bob gave no answer there and are left out.
-        Assert.Equal("sam=200", Values(sColumn))
+        Assert.Equal("sam=200", Values("Quiz 1"))
     End Sub
 
     <Fact>
     Public Sub UploadDeviceIDs_WritesTheKeyPadIDsOfKnownStudents()
         Dim sFile As String = Path.Combine(Path.GetTempPath(), "webct-devices.txt")
         File.WriteAllLines(sFile, {"Able,Ann,0FFF01", "Nobody,No,0FFF02", "Baker,Bob,0FFF03"})
-        ' The stand-in keeps what is written: its data goes back as it was for the other tests.
-        Dim bData() As Byte = File.ReadAllBytes(CourseData)
-        Try
-            Dim w As New WebCT_Wizard.WebCTWiz()
-            Run(w, w.RadioButton3, Sub()
-                                       w.btnNext.PerformClick()
-                                       w.classList.Items.Cast(Of ListViewItem).First(Function(i) i.Text = "BIO101").Checked = True
-                                       w.txtFN.Text = sFile
-                                       w.btnNext.PerformClick()
-                                   End Sub)
-            Assert.Equal("sam=0A1B2C;ann=0FFF01;bob=0FFF03", Values("KeyPadID"))
-        Finally
-            File.WriteAllBytes(CourseData, bData)
-        End Try
+        Dim w As New WebCT_Wizard.WebCTWiz()
+        Run(w, w.RadioButton3, Sub()
+                                   w.btnNext.PerformClick()
+                                   w.classList.Items.Cast(Of ListViewItem).First(Function(i) i.Text = "BIO101").Checked = True
+                                   w.txtFN.Text = sFile
+                                   w.btnNext.PerformClick()
+                               End Sub)
+        Assert.Equal("sam=0A1B2C;ann=0FFF01;bob=0FFF03", Values("KeyPadID"))
     End Sub
 End Class

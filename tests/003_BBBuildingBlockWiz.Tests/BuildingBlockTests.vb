@@ -2,16 +2,18 @@
 
 ''' <summary>
 ''' The building-block wizard through showWizard, against the stand-in services of the SOAP host
-''' (its data files web/bbtp-data.xml and web/bb-data.xml).
+''' (copies of its data files bbtp-data.xml and bb-data.xml, and a folder of its exports).
 ''' </summary>
 Public Class BuildingBlockTests
     Implements IClassFixture(Of HostFixture)
 
     Private ReadOnly m_sServer As String
+    Private ReadOnly m_sExports As String
     Private Shared ReadOnly MyDocs As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Personal), "DraleZa")
 
     Public Sub New(ByVal oHost As HostFixture)
         m_sServer = oHost.Server
+        m_sExports = Path.Combine(oHost.Data, "exports")
         Directory.CreateDirectory(Path.Combine(MyDocs, "Sessions", "Backup"))
         Directory.CreateDirectory(Path.Combine(MyDocs, "Participants"))
     End Sub
@@ -63,7 +65,7 @@ Public Class BuildingBlockTests
                    w.btnNext.PerformClick()
                    Answering(Sub() w.btnNext.PerformClick(), sFiles(0), sFiles(1), "OK")
                End Sub)
-        Assert.NotEmpty(sRefused)
+        Assert.Equal(CStr(BBBuildingBlockWiz.Language.DISPLAYTEXT("WebCTExp-LoginError")), sRefused)
         Dim doc As Xml.XmlDocument = LoadXml(sFiles(0))
         Assert.Equal({"Location", "Device #", "Last Name", "First Name", "Device ID", "Blackboard User ID", "Course Role"}, doc.SelectNodes("//headeritems/item").Cast(Of Xml.XmlNode).Select(Function(n) n.InnerText))
         Assert.Equal(" Teacher Tess teacher Instructor|0A1B2C Able & <Co> Ann s2 Student| Baker Bob s3 Student", String.Join("|", doc.SelectNodes("//participant").Cast(Of Xml.XmlElement).Select(Function(p) p.GetAttribute("id") & " " & String.Join(" ", p.ChildNodes.Cast(Of Xml.XmlNode).Select(Function(n) n.InnerText)))))
@@ -132,7 +134,7 @@ Public Class BuildingBlockTests
                  Answering(Sub() Click(0), sSource)
                  lNames.Add(String.Join(";", w.SessionView.Items.Cast(Of ListViewItem).Select(Function(i) i.Text).OrderBy(Function(t) t)))
                  w.SessionView.Focus()
-                 w.SessionView.Items(0).Selected = True
+                 w.SessionView.Items.Cast(Of ListViewItem).First(Function(i) i.Text = "week1.tpz").Selected = True
                  Pump(200)
                  Answering(Sub() Click(1), "Yes")
                  lNames.Add(String.Join(";", w.SessionView.Items.Cast(Of ListViewItem).Select(Function(i) i.Text)))
@@ -142,9 +144,9 @@ Public Class BuildingBlockTests
                  w.Dispose()
              End Sub)
         Assert.Equal("Copy of week1.tpz;week1.tpz", lNames(0))
-        Assert.Equal(1, lNames(1).Split(";"c).Length)
+        Assert.Equal("Copy of week1.tpz", lNames(1))
         Assert.Equal("old.tpz", lNames(2))
-        Assert.Single(Directory.GetFiles(sSessions))
+        Assert.Equal({"Copy of week1.tpz"}, Directory.GetFiles(sSessions).Select(Function(f) Path.GetFileName(f)))
     End Sub
 
     <Fact>
@@ -165,13 +167,7 @@ Public Class BuildingBlockTests
     <Fact>
     Public Sub ExportGrades_SendsEachStudentsScoreAndReport_WithNamesIntact()
         Dim sSessions As String = Path.Combine(MyDocs, "Sessions")
-        Dim sZip As String = Path.Combine(sSessions, "quiz.tpz")
-        If File.Exists(sZip) Then File.Delete(sZip)
-        Using oZip As IO.Compression.ZipArchive = IO.Compression.ZipFile.Open(sZip, IO.Compression.ZipArchiveMode.Create)
-            IO.Compression.ZipFileExtensions.CreateEntryFromFile(oZip, Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Data", "TPSession.xml"), "TPSession.xml")
-        End Using
-        Dim sExports As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "..", "..", "stubs", "SoapHost", "bin", "Debug", "net48", "web", "exports"))
-        Dim tStart As Date = Now
+        MakeSession(Path.Combine(sSessions, "quiz.tpz"))
         Dim w As New BBBuildingBlockWiz.BBBBWiz(False)
         Dim lPreview As New List(Of String)
         Run(w, Sub()
@@ -186,7 +182,7 @@ Public Class BuildingBlockTests
                    w.chkReports.Checked = True : w.txtYourEmail.Text = "tess.hall@north.example"
                    Answering(Sub() w.btnNext.PerformClick(), "OK")
                End Sub)
-        Dim sFile As String = Directory.GetFiles(sExports).Where(Function(f) File.GetLastWriteTime(f) >= tStart.AddSeconds(-1)).Single()
+        Dim sFile As String = Directory.GetFiles(m_sExports).Single()
         Dim doc As New Xml.XmlDocument()
         doc.Load(sFile)
         Assert.Equal("MATH101", doc.SelectSingleNode("//BB_Course").Attributes(0).Value)
@@ -194,6 +190,6 @@ Public Class BuildingBlockTests
         Assert.StartsWith("DraleZa report for Ann Able & <Co> in Algebra", doc.SelectSingleNode("//BB_User/Email/Subject").InnerText)
         Assert.Equal("tess.hall@north.example", doc.SelectSingleNode("//BB_User/Email/From").InnerText)
         Assert.Contains("2+2?", doc.SelectSingleNode("//BB_User/Email/Content").InnerText)
-        Assert.NotEmpty(lPreview)
+        Assert.Equal({"s2 Able & <Co>, Ann 15", "s3 Baker, Bob 0", "s4 Cole, Cy -"}, lPreview)
     End Sub
 End Class

@@ -2,7 +2,7 @@
 
 ''' <summary>
 ''' The Enterprise Manager dialogs through their public members, against the SOAP stand-in host
-''' (stubs/SoapHost, its data file web/em-data.xml) started on a free loopback port.
+''' (stubs/SoapHost, a copy of its data file em-data.xml) started on a free loopback port.
 ''' </summary>
 Public Class EMWizTests
     Implements IClassFixture(Of HostFixture)
@@ -48,7 +48,7 @@ Public Class EMWizTests
                  sRows = New Global.EMWiz.EMMainWiz().ShowWizard()
                  oTimer.Dispose()
              End Sub)
-        Assert.NotEmpty(lBad(0))
+        Assert.Equal("Either the server could not be found or your log-in information is incorrect.", lBad(0))
         Assert.Equal(1, sRows.GetLength(0))
         Assert.Equal("MATH1 Algebra", sRows(0, 0))
         Assert.StartsWith("Lee,Ann,0A1B2C,Ng,Bo,0A1B2D", sRows(0, 1))

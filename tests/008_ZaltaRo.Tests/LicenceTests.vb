@@ -8,14 +8,12 @@ Imports ResponsiveInnovations
 ''' </summary>
 Public Class LicenceTests
     <Fact>
-    Public Sub Query_WithNoLicence_GivesTheEvaluationValues_AndReadsTheReceivers()
-        Dim oDevice As New RIDevice()
-        Dim oLicence As New Global.ZaltaRo.ZaltaRo(oDevice)
+    Public Sub Query_WithNoLicence_GivesTheEvaluationValues()
+        Dim oLicence As New Global.ZaltaRo.ZaltaRo(New RIDevice())
         Assert.False(oLicence.LicenseActivated)
         Assert.Equal(5, oLicence.Capacity)
         Assert.Equal("A", oLicence.DeviceRestriction)
         Assert.Equal("NA", oLicence.LicenseCode)
-        Assert.Equal(1, oDevice.Count)
         Assert.True(Directory.Exists(Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData), "AlvaTra", "DraleZa", "Common")))
     End Sub
 

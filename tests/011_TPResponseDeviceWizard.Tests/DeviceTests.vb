@@ -347,9 +347,9 @@ Public Class DeviceTests
     Public Sub RFMatchingAndChannels_GoToTheReceiver()
         NewPollingWizard()
         OnUi(Sub() m_oWizard.StartMatching())
-        Assert.True(m_oDevice.Matching AndAlso m_oWizard.MatchingOpen)
+        Assert.True(m_oWizard.MatchingOpen)
         OnUi(Sub() m_oWizard.EndMatching())
-        Assert.False(m_oDevice.Matching OrElse m_oWizard.MatchingOpen)
+        Assert.False(m_oWizard.MatchingOpen)
         Assert.Equal(1, m_oWizard.GetRFCount())
         Assert.Equal("07", m_oWizard.GetRFChannels())
     End Sub

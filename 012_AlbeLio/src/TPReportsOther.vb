@@ -458,7 +458,7 @@ Public Module TPReportsOther
         Try
             ' Made inside the Try. Mono has no OLE DB: no object is made there (a connection throws,
             ' and again when it is finalized), and the Catch shows why.
-            If Type.GetType("Mono.Runtime") IsNot Nothing Then Throw New PlatformNotSupportedException()
+            If Not Type.GetType("Mono.Runtime") Is Nothing Then Throw New PlatformNotSupportedException()
             VFPCnt = New System.Data.OleDb.OleDbConnection(sConString)
             VFPCnt2 = New System.Data.OleDb.OleDbConnection(sConString)
             VFPCmd = New System.Data.OleDb.OleDbCommand

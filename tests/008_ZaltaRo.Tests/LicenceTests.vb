@@ -95,7 +95,7 @@ Public Class LicenceTests
         Assert.False(oLicence.LicenseActivated)
         Assert.True(Not File.Exists(sStore) OrElse New FileInfo(sStore).Length = 0, "no licence record in the computer store")
     End Sub
-    ''' <summary>Proxy settings: a manual address and port are kept and shown again, also after Done with credentials, which are not stored.</summary>
+    ''' <summary>Proxy settings: after Done with credentials, the manual address and port are kept and shown again; the credentials are not stored.</summary>
     <Fact>
     Public Sub ProxySettings_ManualAddressIsKept_CredentialsAreNotStored()
         OnUi(Sub()
@@ -104,22 +104,16 @@ Public Class LicenceTests
                  f.radManual.Checked = True
                  f.txtAddress.Text = "proxy.invalid"
                  f.txtPort.Text = "8080"
+                 f.chkAuth.Checked = True
+                 f.txtuser.Text = "ann" : f.txtpass.Text = "pw" : f.txtdomain.Text = "school"
                  f.btnDone.PerformClick()
                  Dim g As New Global.ZaltaRo.frmProxySettings()
                  g.Show()
                  Assert.Equal("proxy.invalid", g.txtAddress.Text)
                  Assert.Equal("8080", g.txtPort.Text)
                  Assert.True(g.radManual.Checked)
-                 g.chkAuth.Checked = True
-                 g.txtuser.Text = "ann" : g.txtpass.Text = "pw" : g.txtdomain.Text = "school"
-                 g.btnDone.PerformClick()
-                 Dim h As New Global.ZaltaRo.frmProxySettings()
-                 h.Show()
-                 Assert.Equal("proxy.invalid", h.txtAddress.Text)
-                 Assert.Equal("8080", h.txtPort.Text)
-                 Assert.False(h.chkAuth.Checked)
-                 Assert.Equal("", h.txtuser.Text)
-                 h.Dispose()
+                 Assert.False(g.chkAuth.Checked)
+                 Assert.Equal("", g.txtuser.Text)
                  g.Dispose()
                  f.Dispose()
              End Sub)

@@ -23,6 +23,9 @@ Public Module Ui
     ''' <summary>Runs work on the UI thread; False when it is stopped after two minutes (oError then tells where it was).</summary>
     Private Function RunOnUi(ByVal work As Action, ByRef oError As Exception) As Boolean
         If m_oThread Is Nothing Then
+            ' Mono's file dialogs open on the Desktop when the folder they last used is gone (the
+            ' tests delete theirs); the test HOME has one, as a user's home does.
+            IO.Directory.CreateDirectory(Environment.GetFolderPath(Environment.SpecialFolder.Desktop))
             Dim oWork As New Concurrent.BlockingCollection(Of Action)
             m_oWork = oWork
             m_oThread = New Thread(Sub()

@@ -17,14 +17,19 @@ Public Class WebCTWizardTests
         CourseData = Path.Combine(oHost.Data, "webct-data.xml")
     End Sub
 
+    ''' <summary>Types the stand-in's server, port and designer into the login step.</summary>
+    Private Sub FillLogIn(ByVal w As WebCT_Wizard.WebCTWiz)
+        w.server.Text = m_oServer.Host : w.port.Text = m_oServer.Port.ToString()
+        w.uname.Text = "dana" : w.pass.Text = "secret"
+    End Sub
+
     ''' <summary>Shows the wizard, logs in with the task chosen, then runs the steps; returns its result.</summary>
     Private Function Run(ByVal w As WebCT_Wizard.WebCTWiz, ByVal oTask As RadioButton, ByVal oSteps As Action) As String(,)
         Dim sResult(,) As String = Nothing
         WhenShown(w, Sub() sResult = w.ShowWizard(), Sub()
                                                          oTask.Checked = True
                                                          w.btnNext.PerformClick()
-                                                         w.server.Text = m_oServer.Host : w.port.Text = m_oServer.Port.ToString()
-                                                         w.uname.Text = "dana" : w.pass.Text = "secret"
+                                                         FillLogIn(w)
                                                          oSteps()
                                                      End Sub)
         Return sResult
@@ -63,8 +68,7 @@ Public Class WebCTWizardTests
                                    w.colName.Text = "Quiz 1" : w.mValue.Text = ""
                                    Answering(Sub() w.btnNext.PerformClick(), "OK", "Retry")
                                    w.btnNext.PerformClick()
-                                   w.server.Text = m_oServer.Host : w.port.Text = m_oServer.Port.ToString()
-                                   w.uname.Text = "dana" : w.pass.Text = "secret"
+                                   FillLogIn(w)
                                    Answering(Sub() w.btnNext.PerformClick(), sZips(1))
                                    w.classList.Items.Cast(Of ListViewItem).First(Function(i) i.Text = "BIO101").Checked = True
                                    w.colName.Text = "Quiz 1" : w.mValue.Text = "15"

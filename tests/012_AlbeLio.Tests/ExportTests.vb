@@ -126,13 +126,17 @@ Public Class ExportTests
                      Answering(Sub() ClickToolBar(f, f.ToolBar4, 1, "ToolBar4_ButtonClick"), sScheme, "OK")
                  End Sub)
         Assert.Contains("<header field=""true"">phone</header>", File.ReadAllText(sScheme))
+        ' Opens a session with "Use export schemes" and the saved scheme chosen, and goes on to the fields.
+        Dim WithScheme As Action(Of frmMain, String) = Sub(f, sData)
+                                                           File.Copy(sScheme, Path.Combine(Docs, "Export Schemes", "Mine.tpx"))
+                                                           ToGroups(f, sData)
+                                                           f.ChkUseSchemes.Checked = True
+                                                           Pump(200)
+                                                           f.SchemeView.Items.Cast(Of ListViewItem).First(Function(i) i.Text = "Mine.tpx").Selected = True
+                                                           GoNext(f)
+                                                       End Sub
         WithMain(Sub(f)
-                     File.Copy(sScheme, Path.Combine(Docs, "Export Schemes", "Mine.tpx"))
-                     ToGroups(f)
-                     f.ChkUseSchemes.Checked = True
-                     Pump(200)
-                     f.SchemeView.Items.Cast(Of ListViewItem).First(Function(i) i.Text = "Mine.tpx").Selected = True
-                     GoNext(f)
+                     WithScheme(f, "Reports.xml")
                      Assert.True(f.optPVALS.Checked)
                      Assert.True(f.Partview.Items.Cast(Of ListViewItem).First(Function(i) i.Text = "Phone").Checked)
                      GoNext(f)
@@ -141,12 +145,8 @@ Public Class ExportTests
                      Assert.Equal(sExport, f.txtExport.Text)
                  End Sub)
         WithMain(Sub(f)
-                     File.Copy(sScheme, Path.Combine(Docs, "Export Schemes", "Mine.tpx"))
-                     ToGroups(f, "QuizA.xml")
-                     f.ChkUseSchemes.Checked = True
-                     Pump(200)
-                     f.SchemeView.Items.Cast(Of ListViewItem).First(Function(i) i.Text = "Mine.tpx").Selected = True
-                     GoNext(f) : GoNext(f) : GoNext(f)
+                     WithScheme(f, "QuizA.xml")
+                     GoNext(f) : GoNext(f)
                      Assert.Contains(String.Join(vbTab, """1""", """2""", """0A1B2D""", """Bo Ng""", """50"""), f.txtExport.Text)
                  End Sub)
     End Sub

@@ -199,7 +199,7 @@ Partial Public Module ReportingMethods
             'Loop on children of participant (headeritem)
             For Each oXmlSubElem In oXmlAtt.ChildNodes
                 If oXmlSubElem.Name = "group" Then
-                    If Array.IndexOf(struGroup.GroupIndex, oXmlSubElem.GetAttribute("name")) >= 0 AndAlso oXmlSubElem.InnerText Then
+                    If Array.IndexOf(struGroup.GroupIndex, oXmlSubElem.GetAttribute("name")) >= 0 Then
                         k = Array.IndexOf(struGroup.GroupIndex, oXmlSubElem.GetAttribute("name"))
                         ' The key is the location with all line breaks removed, a colon, then the
                         ' unit id, as in "Room 1:5". Responses build the same form from location
@@ -217,14 +217,18 @@ Partial Public Module ReportingMethods
                             End If
                         Catch
                         End Try
-                        ' A device is listed once per group but may be listed in several groups.
-                        If struGroup.Groups(k).LocDevice Is Nothing Then
-                            ReDim Preserve struGroup.Groups(k).LocDevice(0)
-                            struGroup.Groups(k).LocDevice(0) = sError
-                        Else
-                            If Array.IndexOf(struGroup.Groups(k).LocDevice, sError) = -1 Then
-                                ReDim Preserve struGroup.Groups(k).LocDevice(UBound(struGroup.Groups(k).LocDevice) + 1)
-                                struGroup.Groups(k).LocDevice(UBound(struGroup.Groups(k).LocDevice)) = sError
+                        ' A device is listed once per group but may be listed in several groups;
+                        ' it is a member only where its element reads True, while its attendance
+                        ' above is kept for every listed group element.
+                        If oXmlSubElem.InnerText Then
+                            If struGroup.Groups(k).LocDevice Is Nothing Then
+                                ReDim Preserve struGroup.Groups(k).LocDevice(0)
+                                struGroup.Groups(k).LocDevice(0) = sError
+                            Else
+                                If Array.IndexOf(struGroup.Groups(k).LocDevice, sError) = -1 Then
+                                    ReDim Preserve struGroup.Groups(k).LocDevice(UBound(struGroup.Groups(k).LocDevice) + 1)
+                                    struGroup.Groups(k).LocDevice(UBound(struGroup.Groups(k).LocDevice)) = sError
+                                End If
                             End If
                         End If
                     End If

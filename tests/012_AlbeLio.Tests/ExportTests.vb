@@ -34,7 +34,7 @@ Public Class ExportTests
                      ToColumns(f)
                      GoNext(f)
                      Dim sLines() As String = f.txtExport.Text.Split({vbCrLf, vbLf}, StringSplitOptions.RemoveEmptyEntries)
-                     Assert.Contains("""Room1"",""2"",""0A1B2D"",""Bo"",""Ng"",""555-0102"",""False"",""True"",""33.33"",""F"",""33.33""", sLines)
+                     Assert.Contains("""Room1"",""2"",""0A1B2D"",""Bo"",""Ng"",""555-0102"",""False"",""False"",""33.33"",""F"",""33.33""", sLines)
                      Assert.Contains("""Room2"",""1"",""0A1B2F"",""Di"",""Po"",""555-0104"",""False"",""True"",""66.67"",""D"",""66.67""", sLines)
                      Assert.Contains("""Capital of France?"",""Paris"",""paris"",""Paris"",""Rome"",""paris"",""Rome""", sLines)
                      Assert.Contains("""Largest planet?"",""Mars"",""Jupiter"",""Venus"",""2"",""2"",""3"",""2""", sLines)
@@ -79,7 +79,7 @@ Public Class ExportTests
                                   End Sub)
                      Assert.EndsWith("""Ann"",""Lee"",""555-0101"",""True"",""False"",""150"",""A"",""30""", f.txtExample.Text)
                      GoNext(f)
-                     Assert.Contains("""Bo"",""Ng"",""555-0102"",""False"",""True"",""50"",""F"",""10""", f.txtExport.Text)
+                     Assert.Contains("""Bo"",""Ng"",""555-0102"",""False"",""False"",""50"",""F"",""10""", f.txtExport.Text)
                      Assert.Contains("""Cy"",""Oz"",""555-0103"",""True"",""False"",""100"",""A"",""20""", f.txtExport.Text)
                  End Sub)
     End Sub

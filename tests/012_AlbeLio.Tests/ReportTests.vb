@@ -3,9 +3,9 @@ Imports NPOI.HSSF.UserModel
 
 ''' <summary>
 ''' The report wizard: each report of the tree, generated from the running main window on the
-''' reports session (Data/Reports.xml: two locations, four participants of whom one is absent,
-''' multiple choice, demographic, fill-in, moment-to-moment, ranking, standards and feedback),
-''' read back from the workbook or document it shows.
+''' reports session (Data/Reports.xml: two locations, four participants of whom one is absent
+''' and one in no team, multiple choice, demographic, fill-in, moment-to-moment, ranking,
+''' standards and feedback), read back from the workbook or document it shows.
 ''' </summary>
 Public Class ReportTests
     ''' <summary>Each report alone shows the rows it computes from the session (rows of a document are its paragraphs, tabs as "|").</summary>
@@ -14,12 +14,12 @@ Public Class ReportTests
     <InlineData("nResQuesChart", "4|||||3|75%", "Venus|||||1|25%")>
     <InlineData("nRankSum", "X criterion:|Cost", "Item A|||||3|4", "Item B|||||7|2")>
     <InlineData("nM2MRes", "Turning Moment to Moment Results", "|1.5" & vbLf & "|2" & vbLf & "|3")>
-    <InlineData("nDemoComp", "|Paris;paris|Response Other|Total" & vbLf & "Team A|1|0|1" & vbLf & "Team B|0|2|2" & vbLf & "First|1|0|1" & vbLf & "Second|0|2|2")>
+    <InlineData("nDemoComp", "|Paris;paris|Response Other|Total" & vbLf & "Team A|1|0|1" & vbLf & "Team B|0|1|1" & vbLf & "First|1|0|1" & vbLf & "Second|0|2|2")>
     <InlineData("nGraphComp", "Team A|100.00%|0.00%|0.00%" & vbLf & "Team B|0.00%|100.00%|0.00%")>
     <InlineData("nPListXL", "1|Room2|0A1B2F||||Di|Po|555-0104|False|True")>
     <InlineData("nPListWord", "Turning Participant List", "Device #|Location|Device ID|First Name|Last Name|Phone|Team A|Team B", "3|Room1|0A1B2E|Cy|Oz|555-0103|True|False")>
     <InlineData("nPartRes", "3|Room1|0A1B2E||Cy|Oz|555-0103|True|False|1|1|paris|-|3")>
-    <InlineData("nPartResC-I", "2|Room1|0A1B2D||Bo|Ng|555-0102|False|True|2 i|2|Rome i|-|2 c|33.33%")>
+    <InlineData("nPartResC-I", "2|Room1|0A1B2D||Bo|Ng|555-0102|False|False|2 i|2|Rome i|-|2 c|33.33%")>
     <InlineData("nPartResPts", "1|Room1|0A1B2C||Ann|Lee|555-0101|True|False|1 c|1|Paris c|-|2 c|30")>
     <InlineData("nResPartADet", " Bo Ng|||||||Responses||Answers", "3) Capital of France?|||||||Rome i||Keywords: Paris; paris")>
     <InlineData("nResPartRDet", "3) Capital of France?||||||Rome " & vbLf & "    [Paris;paris]", "Correct %||||||33.33%")>
@@ -27,10 +27,10 @@ Public Class ReportTests
     <InlineData("nResPart", "5) Largest planet?|||||||3 i" & vbLf & "|Jupiter" & vbLf & "|||||||66.67%")>
     <InlineData("nOutline", "1) 2+2?" & vbLf & "|correct - 4" & vbLf & "|incorrect - 5")>
     <InlineData("nPartQC", "Bo Ng Says  (10:01): ||||Too fast", "Presenter Says (10:02): ||||Slowing down")>
-    <InlineData("nResGrp", "|3.) Venus", "|Team B = 50%", "|Team B = 100%")>
+    <InlineData("nResGrp", "|3.) Venus", "|Team B = 100%" & vbLf & vbLf & vbLf & vbLf & "2.)  Year?")>
     <InlineData("nOAllStds", "Math.1 = 75%", "Geo.1 = 50%", "|Keywords: Paris;paris||||||50%|2")>
     <InlineData("nIndStds", " Bo Ng" & vbLf & vbLf & "|Math.1 = 50%", "|Geo.1 = 100%" & vbLf & "|3.)  Capital of France? (fill in the blank)" & vbLf & "ü|Response: Paris", "|Geo.1 = 0%" & vbLf & "|3.)  Capital of France? (fill in the blank)" & vbLf & "û|Response: Rome")>
-    <InlineData("nGrpStds", "Math.1" & vbLf & vbLf & "|Team A = ", "|Team B = 75%", "Geo.1", "|Team B = 0%")>
+    <InlineData("nGrpStds", "Math.1" & vbLf & vbLf & "|Team A = ", "|Team B = 100%", "|Second = 75%", "Geo.1", "|Team B = 0%")>
     <InlineData("nIndScor", "5||88.89%|||33.33%||-55.56%", "3||Rome i|||Paris;paris||66.67%")>
     <InlineData("nAttend", "Room1|2|Bo|Ng|ü", "Room1|3|Cy|Oz" & vbLf & "Room2|1|Di|Po|ü")>
     Public Sub EachReport_ShowsWhatItComputesFromTheSession(ByVal sTag As String, ParamArray expected() As String)

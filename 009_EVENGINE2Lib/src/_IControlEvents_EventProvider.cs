@@ -171,11 +171,21 @@ namespace EVENGINE2Lib
 		}
 
 		/// <summary>
-		/// Dispose only suppresses finalization; sinks still advised stay connected until each
-		/// handler is removed.
+		/// Dispose unadvises every sink still connected and releases the connection point.
 		/// </summary>
 		public void Dispose()
 		{
+			lock(this)
+			{
+				if(m_ConnectionPoint != null)
+				{
+					foreach(_IControlEvents_SinkHelper eventSinkHelper in m_aEventSinkHelpers)
+						m_ConnectionPoint.Unadvise(eventSinkHelper.m_dwCookie);
+					Marshal.ReleaseComObject(m_ConnectionPoint);
+					m_ConnectionPoint = null;
+					m_aEventSinkHelpers = null;
+				}
+			}
 			System.GC.SuppressFinalize(this);
 		}
 	}

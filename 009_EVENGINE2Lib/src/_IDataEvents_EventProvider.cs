@@ -160,11 +160,25 @@ namespace EVENGINE2Lib
 		}
 
 		/// <summary>
-		/// No connection is released here; the event remove accessors are the only place Unadvise
-		/// is called.
+		/// Unadvises every sink that is still attached and releases the connection point.
 		/// </summary>
 		public void Dispose()
 		{
+			lock(this)
+			{
+				if( m_ConnectionPoint != null)
+				{
+					int nHelperCount = m_aEventSinkHelpers.Count;
+					for(int nHelper = 0; nHelper < nHelperCount; nHelper++)
+					{
+						_IDataEvents_SinkHelper eventSinkHelper = (_IDataEvents_SinkHelper)m_aEventSinkHelpers[nHelper];
+						m_ConnectionPoint.Unadvise(eventSinkHelper.m_dwCookie);
+					}
+					Marshal.ReleaseComObject(m_ConnectionPoint);
+					m_ConnectionPoint = null;
+					m_aEventSinkHelpers = null;
+				}
+			}
 			System.GC.SuppressFinalize(this);
 		}
 	}

@@ -13,7 +13,7 @@ namespace RIDevWrapper
 
     public RIDevWrapper()
     {
-      m_eventQueue = new Queue();
+      m_eventQueue = Queue.Synchronized(new Queue());
     }
 
     // Open Device
@@ -180,7 +180,7 @@ namespace RIDevWrapper
     private void RIDevReceive(object sender, ResponseEventArgs e)
     {
       // This runs on whatever thread the RIDevice raises Response on, while GetEvent dequeues from
-      // the caller's thread, and the Queue is not synchronized.
+      // the caller's thread, so the Queue is a synchronized wrapper.
       m_eventQueue.Enqueue(e);
     }
   }

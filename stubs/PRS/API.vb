@@ -1,5 +1,5 @@
 ' Stand-in for the PRS serial brand's decoder library (PRS.API). It decodes one 7-byte block of
-' the receiver's stream as the wizard reads it (frmSetup.7.vb): byte 0 the header, bytes 1-5 the
+' the receiver's stream as the wizard reads it (frmSetup.SerialReceive.vb): byte 0 the header, bytes 1-5 the
 ' keypad serial, byte 6 the button in its high four bits. The serial is the keypad number of a
 ' fixed-ID keypad (customer ID ending in "F"); programmable keypads number 1 to 9999.
 ' Without a customer ID nothing is decoded: "0,0,0".

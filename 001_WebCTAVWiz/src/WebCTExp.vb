@@ -96,7 +96,7 @@ Partial Public Class WebCTExp
     End Sub
 
 #Region "Custom Paint Code for Border of Form"
-    Private Sub frmPList_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Me.Paint
+    Private Sub WebCTExp_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Me.Paint
         Dim MyColorArray(0) As Color
         Dim MyBrush As Brush
         Dim MyLargeRec As System.Drawing.RectangleF

@@ -143,7 +143,7 @@ Public Class WebCTWiz
 
     End Sub
 
-    Private Sub frmPList_Paint(ByVal sender As System.Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles MyBase.Paint
+    Private Sub WebCTWiz_Paint(ByVal sender As System.Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles MyBase.Paint
 
         Dim GradientColor(0) As Color
         Dim GDBrush As Drawing.Drawing2D.PathGradientBrush

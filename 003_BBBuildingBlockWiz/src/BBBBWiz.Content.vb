@@ -245,7 +245,7 @@ Partial Public Class BBBBWiz
     ''' GetFiles throws if TempSession does not exist, and Delete throws on a file still in use;
     ''' either surfaces while the form closes.
     ''' </summary>
-    Private Sub WebCTExp_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles Me.Closing
+    Private Sub BBBBWiz_Closing(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles Me.Closing
         '"Housekeeping" related to the session file, etc.
         Dim arrDF() As String = System.IO.Directory.GetFiles(TempSession)
         For CP As Integer = 0 To arrDF.Length - 1

@@ -9,7 +9,7 @@ Imports System.Security.Cryptography
 Partial Public Class BBBBWiz
     Inherits System.Windows.Forms.Form
 
-    Private Sub frmPList_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Me.Paint
+    Private Sub BBBBWiz_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Me.Paint
 
 
         'create the colors

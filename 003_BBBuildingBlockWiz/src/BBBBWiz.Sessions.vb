@@ -83,7 +83,7 @@ Partial Public Class BBBBWiz
 
     End Sub
 
-    Private Sub WebCTExp_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub BBBBWiz_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         StudCnt = 0
 

@@ -59,7 +59,7 @@ Public Class BlkBrdWiz
         Me.Text = CStr("Blackboard " & Language.DISPLAYTEXT("Wizard"))
     End Sub
 
-    Private Sub frmPList_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles MyBase.Paint
+    Private Sub BlkBrdWiz_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles MyBase.Paint
         'Draw the background form gradients
         Dim myColors(0) As System.Drawing.Color
         Dim myBrush As System.Drawing.Brush

@@ -13,7 +13,7 @@ Public Class EMMainWiz
     End Sub
 
 #Region "Appearance Code"
-    Private Sub frmPList_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles MyBase.Paint
+    Private Sub EMMainWiz_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles MyBase.Paint
         'draw background gradient
         Dim Colors As Color() = New Color(0) {}
         Dim Path As System.Drawing.Drawing2D.GraphicsPath = New Drawing2D.GraphicsPath

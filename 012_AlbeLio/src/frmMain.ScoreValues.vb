@@ -85,27 +85,27 @@ Partial Public Class frmMain
 
     End Sub
 
-    Private Sub ComboBox1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtScale5.Click
+    Private Sub txtScale5_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtScale5.Click
         ChangeScoreValues()
     End Sub
 
-    Private Sub ComboBox2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtScale4.Click
+    Private Sub txtScale4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtScale4.Click
         ChangeScoreValues()
     End Sub
 
-    Private Sub ComboBox3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtScale3.Click
+    Private Sub txtScale3_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtScale3.Click
         ChangeScoreValues()
     End Sub
 
-    Private Sub ComboBox4_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtScale2.Click
+    Private Sub txtScale2_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtScale2.Click
         ChangeScoreValues()
     End Sub
 
-    Private Sub ComboBox5_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtScale1.Click
+    Private Sub txtScale1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtScale1.Click
         ChangeScoreValues()
     End Sub
 
-    Private Sub ComboBox6_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtScale0.Click
+    Private Sub txtScale0_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtScale0.Click
         ChangeScoreValues()
     End Sub
 

@@ -143,7 +143,7 @@ Public Class frmAddFieldGroup
         Me.Close()
     End Sub
 
-    Private Sub frmAddGroup_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
+    Private Sub frmAddFieldGroup_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
         ' Any close other than Finish, including the title-bar close box, discards the new
         ' entries.
         If m_bSaveNewHeaders = False Then

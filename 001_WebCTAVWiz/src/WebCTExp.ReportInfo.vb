@@ -235,7 +235,11 @@ Partial Public Class WebCTExp
                             For i = 0 To CurInfo(LocIndex).EndKey - CurInfo(LocIndex).StartKey
                                 Select Case oQuesNode.GetAttribute("type")
                                     Case "E", "F"
-                                        CurInfo(LocIndex).PartResps(Start).Responses &= Times(i) & ";"
+                                        If i <= UBound(Times) Then
+                                            CurInfo(LocIndex).PartResps(Start).Responses &= Times(i) & ";"
+                                        Else
+                                            CurInfo(LocIndex).PartResps(Start).Responses &= "-;"
+                                        End If
                                     Case "M"
                                         CurInfo(LocIndex).PartResps(Start).Responses &= "-;"
                                     Case Else
@@ -314,6 +318,8 @@ Partial Public Class WebCTExp
                                                             CurInfo(LocIndex).PartResps(Start).PTotal += prevIndex
 
                                                         End If
+                                                    Else
+                                                        CurInfo(LocIndex).PartResps(Start).Responses &= "-;"
                                                     End If
                                                 End If
                                             Else
@@ -399,7 +405,7 @@ Partial Public Class WebCTExp
                                                 End If
                                                 ' This drops the trailing comma, so "1 c,3 c," is
                                                 ' stored as "1 c,3 c;".
-                                                tempCorr = VB.Left(tempCorr, Len(tempCorr) - 1)
+                                                If (Len(tempCorr) > 0) Then tempCorr = VB.Left(tempCorr, Len(tempCorr) - 1)
                                                 CurInfo(LocIndex).PartResps(Start).Responses &= tempCorr & ";"
                                             End If
                                         Else

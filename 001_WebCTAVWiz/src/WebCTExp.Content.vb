@@ -192,7 +192,7 @@ Partial Public Class WebCTExp
                                             ' With no numeric answer, the raw first token is
                                             ' appended so the participant's entry still shows
                                             ' something.
-                                            If iAnswer = 0 Then sNm = sNm + sBits(0)
+                                            If iAnswer = 0 AndAlso sBits.Length > 1 Then sNm = sNm & " " & sBits(0)
 
                                             ' Add the User's Answer
                                             sLog = sLog + CType(Language.DISPLAYTEXT("WebCTExp-YourResp"), String) & " " & sNm & vbCr

@@ -110,6 +110,8 @@ Partial Public Class WebCTExp
         objPathGradientBrush.SurroundColors = MyColorArray
         objPathGradientBrush.CenterColor = Color.FromArgb(239, 150, 21)
         e.Graphics.FillPath(objPathGradientBrush, objGraphicsPath)
+        objPathGradientBrush.Dispose()
+        objGraphicsPath.Dispose()
 
         objGraphicsPath = New GraphicsPath
         ' A circle with diameter H/4, centred on the left edge at y = H - H/8. Only its right half
@@ -125,26 +127,34 @@ Partial Public Class WebCTExp
         ' painted after the gradients, so they stay visible only in the strips it does not cover.
         MyLargeRec = New System.Drawing.RectangleF(-18, -77, Me.Width, Me.Height)
         MyBrush = Brushes.Black
-        e.Graphics.FillRegion(MyBrush, GetRoundedRect(MyLargeRec, 12))
+        Using objRegion As Region = GetRoundedRect(MyLargeRec, 12)
+            e.Graphics.FillRegion(MyBrush, objRegion)
+        End Using
 
         ' White is painted over black 1 px smaller at the same origin. This leaves a 1 px black
         ' line along the right and bottom edges, so the order of these two fills matters.
         MyLargeRec = New System.Drawing.RectangleF(-18, -77, Me.Width - 1, Me.Height - 1)
         MyBrush = Brushes.White
-        e.Graphics.FillRegion(MyBrush, GetRoundedRect(MyLargeRec, 12))
+        Using objRegion As Region = GetRoundedRect(MyLargeRec, 12)
+            e.Graphics.FillRegion(MyBrush, objRegion)
+        End Using
 
 
         ' x works out to 12. The band reaches past the right and bottom edges, so only its
         ' top-left corner shows rounded.
         MyLargeRec = New System.Drawing.RectangleF(Me.Width - (Me.Width - 12), Me.Height - 66, Me.Width, Me.Height / 4)
         MyBrush = Brushes.Black
-        e.Graphics.FillRegion(MyBrush, GetRoundedRect(MyLargeRec, 7))
+        Using objRegion As Region = GetRoundedRect(MyLargeRec, 7)
+            e.Graphics.FillRegion(MyBrush, objRegion)
+        End Using
 
         ' Offset 1 px right and down inside the black band, leaving a 1 px black outline on its
         ' top and left.
         MyLargeRec = New System.Drawing.RectangleF(Me.Width - (Me.Width - 12) + 1, Me.Height - 66 + 1, Me.Width, (Me.Height / 4))
         MyBrush = New SolidBrush(Color.FromArgb(51, 153, 255))
-        e.Graphics.FillRegion(MyBrush, GetRoundedRect(MyLargeRec, 7))
+        Using objRegion As Region = GetRoundedRect(MyLargeRec, 7)
+            e.Graphics.FillRegion(MyBrush, objRegion)
+        End Using
 
         ' MyBrush must end as the SolidBrush created above. Disposing a stock Brushes.* brush
         ' would fail.
@@ -215,7 +225,9 @@ Partial Public Class WebCTExp
 
         End With
 
-        Return New Region(Path)
+        Dim objRegion As New Region(Path)
+        Path.Dispose()
+        Return objRegion
 
     End Function
     Private Function GetCapsule(ByVal BaseRect As RectangleF) As Region
@@ -267,7 +279,9 @@ Partial Public Class WebCTExp
 
         End With
 
-        Return New Region(Path)
+        Dim objRegion As New Region(Path)
+        Path.Dispose()
+        Return objRegion
 
     End Function
 #End Region
@@ -356,7 +370,7 @@ Partial Public Class WebCTExp
             Catch ex As Exception
                 'file did not exist - make a new one
                 Dim sxml As String = ""
-                sxml = "<tplogin><WebCTAV><ip>" & server.Text & "</ip><port>" & port.Text & "</port></WebCTAV></tplogin>"
+                sxml = "<tplogin><WebCTAV><ip>" & System.Security.SecurityElement.Escape(server.Text) & "</ip><port>" & System.Security.SecurityElement.Escape(port.Text) & "</port></WebCTAV></tplogin>"
 
 
                 verxmlTest.LoadXml(sxml)

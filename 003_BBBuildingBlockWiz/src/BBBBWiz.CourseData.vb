@@ -41,6 +41,9 @@ Partial Public Class BBBBWiz
 
         'bottom'''''''''''''''''''''''''''''''''''''''''''''''''''
 
+        fillPath.Dispose()
+        gradientBrush.Dispose()
+
         'create a GraphicsPath object
         fillPath = New System.Drawing.Drawing2D.GraphicsPath()
         'add an ellipse to that object
@@ -67,26 +70,34 @@ Partial Public Class BBBBWiz
         ' offset pushes the top-left corners off the form, leaving only the bottom-right
         ' corner visibly rounded. This comes after both ellipses, so only the parts of them
         ' outside the panel stay visible.
-        e.Graphics.FillRegion(fillBrush, GetRoundedRect(rect, 12))
+        Using rgn As Region = GetRoundedRect(rect, 12)
+            e.Graphics.FillRegion(fillBrush, rgn)
+        End Using
 
         rect = New RectangleF(-18, -77, Me.Width - 1, Me.Height - 1)
         fillBrush = Brushes.White
 
-        e.Graphics.FillRegion(fillBrush, GetRoundedRect(rect, 12))
+        Using rgn As Region = GetRoundedRect(rect, 12)
+            e.Graphics.FillRegion(fillBrush, rgn)
+        End Using
 
         ' Me.Width - (Me.Width - 12) is always 12. The bar starts 12 pixels in and 66 above
         ' the bottom, and runs past the right edge.
         rect = New RectangleF(Me.Width - (Me.Width - 12), Me.Height - 66, Me.Width, Me.Height / 4)
         fillBrush = Brushes.Black
 
-        e.Graphics.FillRegion(fillBrush, GetRoundedRect(rect, 7))
+        Using rgn As Region = GetRoundedRect(rect, 7)
+            e.Graphics.FillRegion(fillBrush, rgn)
+        End Using
 
         ' The blue fill is shifted one pixel right and down over the black one, leaving a
         ' black line on the top and left of the bar.
         rect = New RectangleF(Me.Width - (Me.Width - 12) + 1, Me.Height - 66 + 1, Me.Width, Me.Height / 4)
         fillBrush = New SolidBrush(Color.FromArgb(51, 153, 255))
 
-        e.Graphics.FillRegion(fillBrush, GetRoundedRect(rect, 7))
+        Using rgn As Region = GetRoundedRect(rect, 7)
+            e.Graphics.FillRegion(fillBrush, rgn)
+        End Using
 
 
         'dispose the objects created
@@ -504,7 +515,7 @@ Partial Public Class BBBBWiz
             Catch ex As Exception
                 xmlStr = ""
                 xmlStr &= "<tplogin>"
-                xmlStr &= "<Blackboard><ip>" & server.Text & "</ip>"
+                xmlStr &= "<Blackboard><ip>" & System.Security.SecurityElement.Escape(server.Text) & "</ip>"
                 xmlStr &= "</Blackboard>"
                 xmlStr &= "</tplogin>"
                 XMLDoc.LoadXml(xmlStr)
@@ -539,9 +550,11 @@ Partial Public Class BBBBWiz
             ' finished.
             fValid.ShowDialog()
             If fValid.IsValid Then
+                fValid.Dispose()
                 fValid = Nothing
                 Return True
             Else
+                fValid.Dispose()
                 fValid = Nothing
                 Return False
             End If

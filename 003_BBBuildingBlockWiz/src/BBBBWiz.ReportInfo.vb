@@ -224,7 +224,11 @@ Private Function FillReportInfo(ByRef CurInfo() As Structures.ReportInfo, ByRef 
                         For total = 0 To CurInfo(i).EndKey - CurInfo(i).StartKey
                             Select Case oElement.GetAttribute("type")
                                 Case "E", "F"
-                                    CurInfo(i).PartResps(j).Responses = CurInfo(i).PartResps(j).Responses & AnswerList(total) & ";"
+                                    If total <= UBound(AnswerList) Then
+                                        CurInfo(i).PartResps(j).Responses = CurInfo(i).PartResps(j).Responses & AnswerList(total) & ";"
+                                    Else
+                                        CurInfo(i).PartResps(j).Responses = CurInfo(i).PartResps(j).Responses & "-;"
+                                    End If
                                 Case "M"
                                     CurInfo(i).PartResps(j).Responses = CurInfo(i).PartResps(j).Responses & "-;"
                                 Case Else
@@ -300,6 +304,8 @@ Private Function FillReportInfo(ByRef CurInfo() As Structures.ReportInfo, ByRef 
                                                             End If
                                                             CurInfo(i).PartResps(j).PTotal += AnswerCorrect
                                                     End Select
+                                                Else
+                                                    CurInfo(i).PartResps(j).Responses = CurInfo(i).PartResps(j).Responses & ansval & ";"
                                                 End If
                                             End If
                                         Else
@@ -388,7 +394,7 @@ Private Function FillReportInfo(ByRef CurInfo() As Structures.ReportInfo, ByRef 
                                             End If
                                             ' Drops the trailing comma before the entry is closed
                                             ' with ";".
-                                            TempString = Strings.Left(TempString, (Len(TempString) - 1))
+                                            If Len(TempString) > 0 Then TempString = Strings.Left(TempString, (Len(TempString) - 1))
                                             CurInfo(i).PartResps(j).Responses = CurInfo(i).PartResps(j).Responses & TempString & ";"
                                         End If
                                     Else
@@ -437,7 +443,7 @@ Private Function FillReportInfo(ByRef CurInfo() As Structures.ReportInfo, ByRef 
                 ' of entries. Example: "a;b;" with respCount 4 gives UBound 2, and two "-;" are
                 ' added. This also fills slots outside StartKey to EndKey that never received a
                 ' response.
-                If UBound(AnsList) + 1 < respCount Then
+                If UBound(AnsList) < respCount Then
                     ReportEnd = respCount - UBound(AnsList)
                     For total = 1 To ReportEnd
                         CurInfo(i).PartResps(j).Responses = CurInfo(i).PartResps(j).Responses & "-;"

@@ -6,7 +6,7 @@ Public Class frmValidUser
     Inherits System.Windows.Forms.Form
     Public Function ValidateAll(ByVal sender As Object, ByVal certificate As X509Certificate, _
             ByVal chain As X509Chain, ByVal sslPolicyErrors As System.Net.Security.SslPolicyErrors) As Boolean
-        Return True
+        Return sslPolicyErrors = System.Net.Security.SslPolicyErrors.None
     End Function
 
     Public bShibboleth As Boolean = False
@@ -86,7 +86,8 @@ Public Class frmValidUser
             End If
             If Me.wbTest.Document.Title = "Certificate Error: Navigation Blocked" Then
                 sKeyPattern = "Certificate"
-                Me.tmrTrigger.Enabled = True
+                Me.IsValid = False
+                Me.ExitForm()
                 Exit Sub
             End If
         End If

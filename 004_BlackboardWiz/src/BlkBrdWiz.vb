@@ -74,6 +74,8 @@ Public Class BlkBrdWiz
         myGradient.SurroundColors = myColors
         myGradient.CenterColor = System.Drawing.Color.FromArgb(CType(CType(239, Byte), Integer), CType(CType(150, Byte), Integer), CType(CType(21, Byte), Integer))
         e.Graphics.FillPath(myGradient, myPath)
+        myPath.Dispose()
+        myGradient.Dispose()
         'Second, gradent from bottom left corner
         myPath = New System.Drawing.Drawing2D.GraphicsPath
         ' This is a small ellipse centered on the left edge near the bottom, spanning x -H/8..H/8
@@ -87,17 +89,25 @@ Public Class BlkBrdWiz
         'Draw shadow for lower right corner
         myRect = New System.Drawing.RectangleF(CInt(-18), CInt(-77), CInt(Me.Width), CInt(Me.Height))
         myBrush = System.Drawing.Brushes.Black
-        e.Graphics.FillRegion(myBrush, GetRoundedRect(myRect, 12))
+        Using rgn As Region = GetRoundedRect(myRect, 12)
+            e.Graphics.FillRegion(myBrush, rgn)
+        End Using
         myRect = New System.Drawing.RectangleF(CInt(-18), CInt(-77), CInt(Me.Width - 1), CInt(Me.Height - 1))
         myBrush = System.Drawing.Brushes.White
-        e.Graphics.FillRegion(myBrush, GetRoundedRect(myRect, 12))
+        Using rgn As Region = GetRoundedRect(myRect, 12)
+            e.Graphics.FillRegion(myBrush, rgn)
+        End Using
         'Draw shadow for header
         myRect = New System.Drawing.RectangleF(CInt(Me.Width - (Me.Width - 12)), CInt(Me.Height - 66), CInt(Me.Width), CSng(Me.Height / 4))
         myBrush = System.Drawing.Brushes.Black
-        e.Graphics.FillRegion(myBrush, GetRoundedRect(myRect, 7))
+        Using rgn As Region = GetRoundedRect(myRect, 7)
+            e.Graphics.FillRegion(myBrush, rgn)
+        End Using
         myRect = New System.Drawing.RectangleF(CInt(Me.Width - (Me.Width - 12) + 1), CInt(Me.Height - 66 + 1), CInt(Me.Width), CSng(Me.Height / 4))
         myBrush = New SolidBrush(Color.FromArgb(51, 153, 255))
-        e.Graphics.FillRegion(myBrush, GetRoundedRect(myRect, 7))
+        Using rgn As Region = GetRoundedRect(myRect, 7)
+            e.Graphics.FillRegion(myBrush, rgn)
+        End Using
         myPath.Dispose()
         myGradient.Dispose()
         myBrush.Dispose()
@@ -368,7 +378,7 @@ Public Class BlkBrdWiz
                     txtCourse.BeginUpdate()
                     Dim i As Integer = 0
                     For i = 0 To sCList.Length - 1
-                        txtCourse.Items.Add(sCList(i))
+                        If Not txtCourse.Items.Contains(sCList(i)) Then txtCourse.Items.Add(sCList(i))
                     Next
                     txtCourse.EndUpdate()
                 End If
@@ -535,7 +545,7 @@ Public Class BlkBrdWiz
                 v = v.Substring(0, v.Length - 1)
                 ' This path builds the document from scratch, with the same element names that
                 ' ShowWizard reads back.
-                data = "<tplogin><Blackboard><ip>" & server.Text & "</ip><courselist>" & v & "</courselist><fieldID>" & CStr(iField) & "</fieldID></Blackboard></tplogin>"
+                data = "<tplogin><Blackboard><ip>" & System.Security.SecurityElement.Escape(server.Text) & "</ip><courselist>" & System.Security.SecurityElement.Escape(v) & "</courselist><fieldID>" & CStr(iField) & "</fieldID></Blackboard></tplogin>"
                 xmlSettings.LoadXml(data)
 
                 ' A Nothing encoding makes XmlTextWriter write UTF-8. Formatting.None writes the

@@ -36,6 +36,7 @@ Public Class WCTExports
 
         If port.Equals("") Then
             port = "8900"
+            prt = port
         End If
 
         baseURL = host + ":" + port + "/webct/axis/services"
@@ -128,16 +129,16 @@ Public Class WCTExports
                 GoTo EndDeal
             End If
 
+            If particList.Equals("") Then
+                retVal = "@&%ErrReceivingTxt"
+                GoTo EndDeal
+            End If
+
             newColumn = gradeSvc.getDefaultColumn(userSession, courseId, cName, "N")
             newColumn.setMaxValue(maxVal)
             newColumn.setAlignment("C")
             colm = gradeSvc.createColumn(userSession, courseId, newColumn)
             colmId = colm.getColumnId()
-
-            If particList.Equals("") Then
-                retVal = "@&%ErrReceivingTxt"
-                GoTo EndDeal
-            End If
 
             charVal = particList.GetEnumerator
             Dim charVal2 As CharEnumerator = particList.GetEnumerator

@@ -35,6 +35,7 @@ Public Class WCTImports
         End If
         If port.Equals("") Then
             port = "8900"
+            prt = port
         End If
 
 
@@ -111,32 +112,35 @@ Public Class WCTImports
         Dim studentWebCTId As String
 
         gradeSvc = New GradebookService(gradeURL)
-        sectionId = gradeSvc.getSectionWebctIds(userSession, courseId)
-        subjects = gradeSvc.getMemberDescriptions(userSession, courseId, sectionId)
-        checkColumns = gradeSvc.getSectionColumns(userSession, courseId)
-        colmId = ""
+        Try
+            sectionId = gradeSvc.getSectionWebctIds(userSession, courseId)
+            subjects = gradeSvc.getMemberDescriptions(userSession, courseId, sectionId)
+            checkColumns = gradeSvc.getSectionColumns(userSession, courseId)
+            colmId = ""
 
-        For j = 0 To checkColumns.Length - 1
-            If checkColumns(j).getLabel() = "KeyPadID" Then
-                colmId = checkColumns(j).getColumnId()
-                Exit For
-            End If
-        Next
+            For j = 0 To checkColumns.Length - 1
+                If checkColumns(j).getLabel() = "KeyPadID" Then
+                    colmId = checkColumns(j).getColumnId()
+                    Exit For
+                End If
+            Next
 
-        ' Without a KeyPadID column there are no device IDs to read.
-        If colmId = "" Then Return particList
-        resultList = gradeSvc.getMemberAttrValues(userSession, courseId, sectionId, colmId)
-        j = 0
-        For j = 0 To resultList.Length - 1
-            studentValue = New ColumnValue()
-            studentValue.columnId = resultList(j).getColumnId()
-            studentValue.value = resultList(j).getValue()
-            studentWebCTId = resultList(j).getWebCTID()
-            studentDescriptor = gradeSvc.getMemberDescription(userSession, courseId, studentWebCTId)
-            returnLine = studentDescriptor.getLastName() + "," + studentDescriptor.getFirstName() + "," + studentValue.getValue()
-            particList = particList + returnLine + ","
-        Next
-        gradeSvc.Dispose()
+            ' Without a KeyPadID column there are no device IDs to read.
+            If colmId = "" Then Return particList
+            resultList = gradeSvc.getMemberAttrValues(userSession, courseId, sectionId, colmId)
+            j = 0
+            For j = 0 To resultList.Length - 1
+                studentValue = New ColumnValue()
+                studentValue.columnId = resultList(j).getColumnId()
+                studentValue.value = resultList(j).getValue()
+                studentWebCTId = resultList(j).getWebCTID()
+                studentDescriptor = gradeSvc.getMemberDescription(userSession, courseId, studentWebCTId)
+                returnLine = studentDescriptor.getLastName() + "," + studentDescriptor.getFirstName() + "," + studentValue.getValue()
+                particList = particList + returnLine + ","
+            Next
+        Finally
+            gradeSvc.Dispose()
+        End Try
 
         Return particList
     End Function

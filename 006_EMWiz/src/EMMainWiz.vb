@@ -27,6 +27,8 @@ Public Class EMMainWiz
         PathGradientBrush.CenterColor = Color.FromArgb(239, 150, 21)
         e.Graphics.FillPath(PathGradientBrush, Path)
 
+        Path.Dispose()
+        PathGradientBrush.Dispose()
         Path = New System.Drawing.Drawing2D.GraphicsPath
         ' This circle, Height/4 across, is centred on the left edge at 7/8 of the height, so only
         ' its right half shows.
@@ -44,7 +46,9 @@ Public Class EMMainWiz
 
         ' The rectangle starts at -18, -77, so only its lower-right rounded corner falls inside
         ' the form.
-        e.Graphics.FillRegion(fillColor, GetRoundedRect(pathRect, 12))
+        Using rgn As Region = GetRoundedRect(pathRect, 12)
+            e.Graphics.FillRegion(fillColor, rgn)
+        End Using
 
         'REGION 2 - 3D effect
         pathRect = New RectangleF(-18, -77, Me.Width - 1, Me.Height - 1)
@@ -53,20 +57,26 @@ Public Class EMMainWiz
 
         ' Same origin, 1 pixel smaller, so the black fill above shows as a 1-pixel edge on the
         ' right and bottom.
-        e.Graphics.FillRegion(fillColor, GetRoundedRect(pathRect, 12))
+        Using rgn As Region = GetRoundedRect(pathRect, 12)
+            e.Graphics.FillRegion(fillColor, rgn)
+        End Using
 
         'REGION 3 - Button bar
         pathRect = New RectangleF(Me.Width - (Me.Width - 12), Me.Height - 66, Me.Width, Me.Height / 4)
         fillColor = System.Drawing.Brushes.Black
 
-        e.Graphics.FillRegion(fillColor, GetRoundedRect(pathRect, 7))
+        Using rgn As Region = GetRoundedRect(pathRect, 7)
+            e.Graphics.FillRegion(fillColor, rgn)
+        End Using
 
         'REGION 4 - 3D Effect
 
         pathRect = New RectangleF(Me.Width - (Me.Width - 12) + 1, Me.Height - 66 + 1, Me.Width, Me.Height / 4)
         fillColor = New SolidBrush(Color.FromArgb(51, 153, 255))
 
-        e.Graphics.FillRegion(fillColor, GetRoundedRect(pathRect, 7))
+        Using rgn As Region = GetRoundedRect(pathRect, 7)
+            e.Graphics.FillRegion(fillColor, rgn)
+        End Using
 
 
         Path.Dispose()
@@ -311,12 +321,12 @@ Public Class EMMainWiz
                     If m_oEMI.ConnectionSettings(uname.Text, pass.Text, server.Text & "/tplicman.asmx") = True Then
                         m_oEMI.UseClientCredentials = True
                         Try
-                            ' If this call throws, sClasses keeps its earlier value. When that
-                            ' value is Nothing, the loop below throws and shows the log-in
-                            ' message.
+                            ' If this call throws, sClasses is set to Nothing, so the loop
+                            ' below throws and shows the log-in message.
                             sClasses = m_oEMI.GetFacultyClasses
                         Catch exp As Exception
                             MsgBox(exp.ToString)
+                            sClasses = Nothing
                         End Try
 
                         Try
@@ -357,15 +367,16 @@ Public Class EMMainWiz
                             ' sOutPrep gets one row per checked class and two columns: column 0
                             ' holds the list text ("code name") and column 1 the joined
                             ' participant fields.
-                            ReDim Preserve sOutPrep(classList.CheckedItems.Count - 1, 1)
+                            ReDim sOutPrep(classList.CheckedItems.Count - 1, 1)
                             Dim i As Integer, a As Integer, b As Integer, sFirst() As String, sLast() As String, sRole() As String
                             Dim oXMLdoc As System.Xml.XmlDocument, oXMLnde As System.Xml.XmlNode, sOutPut As String
                             Dim sVar As String
                             For i = 0 To classList.CheckedItems.Count - 1 'Loop through classes
                                 sOutPut = "" 'reset string
-                                ' The field arrays are not cleared between classes, so only the
+                                ' The field arrays are cleared between classes, and only the
                                 ' first a entries are read below.
                                 a = 0 'participant count
+                                Erase sFirst, sLast, sRole
                                 oXMLdoc = New System.Xml.XmlDocument() 'reset xml doc
                                 oXMLdoc.XmlResolver = Nothing
                                 ' CheckedIndices gives the position in classList, and that
@@ -440,6 +451,7 @@ Public Class EMMainWiz
                             Form.ActiveForm.Cursor = Cursors.Default
                         Catch ex As Exception
                         End Try
+                        MsgBox("The class rosters could not be imported: " & exp.Message, MsgBoxStyle.Exclamation, "DraleZa")
                     End Try
             End Select
         End If
@@ -481,6 +493,8 @@ Public Class EMMainWiz
     ''' </summary>
     Public Function ShowWizard(Optional ByRef owner As System.Windows.Forms.IWin32Window = Nothing, Optional ByVal sServe As String = "", Optional ByVal sUN As String = "", Optional ByVal sPass As String = "") As String(,)
         sServer = sServe
+        sUname = sUN
+        sPW = sPass
         Try
             Dim sSetUp As String = System.Environment.GetFolderPath(System.Environment.SpecialFolder.ApplicationData) & "\AlvaTra\DraleZa\"
             Dim sSetUpFile As String, readXMLdoc As System.Xml.XmlDocument, oXMLnde As System.Xml.XmlNode, oXMLpart As System.Xml.XmlNode, oXMLvars As System.Xml.XmlNode
@@ -548,11 +562,10 @@ Public Class EMMainWiz
                 readXMLdoc.Save(sSetUpFile)
             Catch exp As Exception
                 Dim sMake As String = ""
-                ' The server text is inserted without escaping. A "<" or "&" in it makes LoadXml
-                ' throw, which reaches the outer message box.
+                ' The server text is escaped, so a "<" or "&" in it is kept as text.
                 sMake = "<tplogin>" & _
                             "<TPEM>" & _
-                                "<ip>" & server.Text & "</ip>" & _
+                                "<ip>" & System.Security.SecurityElement.Escape(server.Text) & "</ip>" & _
                             "</TPEM>" & _
                         "</tplogin>"
                 readXMLdoc.LoadXml(sMake)

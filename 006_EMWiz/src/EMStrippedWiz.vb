@@ -79,19 +79,22 @@ Public Class EMStrippedWiz
         connected = m_oEMI.ConnectionSettings(TextUName.Text, TextPass.Text, Server.Text & "/tplicman.asmx")
         If (connected) Then
             m_oEMI.UseClientCredentials = True
-            sClasses = m_oEMI.GetFacultyClasses()
             Try
+                sClasses = m_oEMI.GetFacultyClasses()
                 iCounter = 0
                 classList.Items.Clear()
                 classList.BeginUpdate()
-                ' If GetFacultyClasses returns Nothing, Length throws and the user sees the log-in
-                ' message.
-                For iCounter = 0 To sClasses.Length - 1
-                    ' Items are added in sClasses order, so a list index is also an sClasses
-                    ' index; Import relies on this.
-                    classList.Items.Add(sClasses(iCounter).m_ClassCode & " " & sClasses(iCounter).m_ClassName)
-                Next
-                classList.EndUpdate()
+                Try
+                    ' If GetFacultyClasses returns Nothing, Length throws and the user sees the log-in
+                    ' message.
+                    For iCounter = 0 To sClasses.Length - 1
+                        ' Items are added in sClasses order, so a list index is also an sClasses
+                        ' index; Import relies on this.
+                        classList.Items.Add(sClasses(iCounter).m_ClassCode & " " & sClasses(iCounter).m_ClassName)
+                    Next
+                Finally
+                    classList.EndUpdate()
+                End Try
 
             Catch ex As Exception
                 MsgBox("Your log-in information is incorrect.", MsgBoxStyle.OKOnly + MsgBoxStyle.Exclamation, "DraleZa")
@@ -257,7 +260,7 @@ Public Class EMStrippedWiz
             Catch fileex As Exception
                 'create a new logfile.
                 Dim xml As String = ""
-                xml = "<tplogin><TPEM><ip>" & Server.Text & "</ip></TPEM></tplogin>"
+                xml = "<tplogin><TPEM><ip>" & System.Security.SecurityElement.Escape(Server.Text) & "</ip></TPEM></tplogin>"
                 xmlDoc.LoadXml(xml)
 
                 Dim writer As XmlTextWriter = New XmlTextWriter(logfile, Nothing)

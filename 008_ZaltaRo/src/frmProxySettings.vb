@@ -116,6 +116,7 @@ Public Class frmProxySettings
             request.Proxy = oProxy
             response = request.GetResponse
             If Not response.GetResponseStream() Is Nothing Then
+                response.Close()
                 Return True
             Else
                 response.Close()
@@ -168,6 +169,8 @@ Public Class frmProxySettings
                 '// Use credentials
                 If chkAuth.Checked = True Then
                     oProxy.Credentials = New Net.NetworkCredential(txtuser.Text, txtpass.Text, txtdomain.Text)
+                Else
+                    oProxy.Credentials = Nothing
                 End If
             Catch ex As Exception
                 Return False
@@ -231,7 +234,10 @@ Public Class frmProxySettings
 
     Private Sub btnDone_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles btnDone.Click
         If radManual.Checked = True Then
-            SetProxyMode()
+            If SetProxyMode() = False Then
+                MessageBox.Show(Language.DISPLAYTEXT("Proxy-MsgTestFailed"))
+                Exit Sub
+            End If
         End If
 
         If radAuto.Checked = True Then

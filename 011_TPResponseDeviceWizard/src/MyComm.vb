@@ -90,7 +90,7 @@ Class MyComm
                 Else
                     ' With no bytes waiting, the upper bound is -1, which gives an empty array.
                     Dim iChunk(m_oPort.BytesToRead - 1) As Byte
-                    m_oPort.Read(iChunk, 0, m_oPort.BytesToRead)
+                    m_oPort.Read(iChunk, 0, iChunk.Length)
                     Return iChunk
                 End If
             Else

@@ -478,7 +478,7 @@ Public Class TPRespDeviceWiz
             ResetHashTables()
         Else
             m_tGroupLocInfo.HashList.FromList = True
-            For iLoc = 1 To UBound(m_tLocInfo)
+            For iLoc = 0 To UBound(m_tLocInfo)
                 If m_tLocInfo(iLoc).InUse Then m_tLocInfo(iLoc).HashList.FromList = True
             Next
         End If
@@ -639,9 +639,9 @@ Public Class TPRespDeviceWiz
                         Response = Replace(Response, ",", DEL2)
                         Response = Replace(Response, ";", DEL1)
                         Response = Replace(Response, "/", DEL3)
-                        ' The check runs before appending, so only the first keystroke into an
-                        ' empty slot is counted.
-                        If LocInfo.Responses(PadNum - LocInfo.StartNum).Value = "" Then m_iResponseCount += 1
+                        ' The slot is checked before appending, so only the first accepted
+                        ' keystroke into an empty slot is counted.
+                        Dim bWasEmpty As Boolean = (LocInfo.Responses(PadNum - LocInfo.StartNum).Value = "")
                         ' Turning vPad entries accept any text; other devices build a number one
                         ' keystroke at a time from digits and ".".
                         If LocInfo.Type = "Turning vPad" Then
@@ -649,6 +649,7 @@ Public Class TPRespDeviceWiz
                         Else
                             If IsNumeric(Response) OrElse Response = "." Then LocInfo.Responses(PadNum - LocInfo.StartNum).Value &= Response
                         End If
+                        If bWasEmpty AndAlso LocInfo.Responses(PadNum - LocInfo.StartNum).Value <> "" Then m_iResponseCount += 1
                         LocInfo.Responses(PadNum - LocInfo.StartNum).TimeIn = Now.Ticks
                         RaiseEvent NewResponse(LocInfo.Location, PadNum, Response, DevId)
                     Case ResponseType.QuestionComment

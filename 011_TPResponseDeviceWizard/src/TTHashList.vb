@@ -67,8 +67,16 @@ Public Class TTHashList
                     While DeviceHash.ContainsValue(m_lKeyNum)
                         m_lKeyNum += 1
                     End While
+                    If m_lKeyNum > m_lEndingKey Then Return 0
                     DeviceHash.Add(Data, m_lKeyNum)
-                    PInfoList.Add(PInfo)
+                    While PInfoList.Count < m_lKeyNum - m_lStartingKey
+                        PInfoList.Add("")
+                    End While
+                    If PInfoList.Count > m_lKeyNum - m_lStartingKey Then
+                        PInfoList(m_lKeyNum - m_lStartingKey) = PInfo
+                    Else
+                        PInfoList.Add(PInfo)
+                    End If
                     m_lKeyNum += 1
                 End If
                 Return DeviceHash(Data)
@@ -97,11 +105,14 @@ Public Class TTHashList
 
             lrealindex = DeviceHash.Item(Data)
             ' A number outside the current Start/End range gets re-added, so the device receives a
-            ' new number in range and keeps its participant info.
+            ' new number in range. It keeps its participant info when its slot is at or above
+            ' StartKey.
             If lrealindex < m_lStartingKey Or lrealindex > m_lEndingKey Then
                 DeviceHash.Remove(Data)
-                sTempPInfo = PInfoList.Item(lrealindex - m_lStartingKey)
-                PInfoList.RemoveAt(lrealindex - m_lStartingKey)
+                If lrealindex >= m_lStartingKey Then
+                    sTempPInfo = PInfoList.Item(lrealindex - m_lStartingKey)
+                    PInfoList(lrealindex - m_lStartingKey) = ""
+                End If
                 Return Me.AddValue(Data, sTempPInfo)
             Else
                 Return DeviceHash.Item(Data)

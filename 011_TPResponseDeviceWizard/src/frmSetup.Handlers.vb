@@ -204,10 +204,10 @@ Partial Friend Class frmSetup
 
             m_eMode = vpPollMode.vpSingle
 
-            StartPolling()
             ' Items left over from an earlier test are dropped before the timer starts draining
             ' the queue.
             m_aNewPollItems.Clear()
+            StartPolling()
             tmrNewPollItem.Start()
 
             If chkMag.Checked = True Then

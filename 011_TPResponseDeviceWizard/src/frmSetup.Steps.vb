@@ -302,7 +302,7 @@ Partial Friend Class frmSetup
 
     End Sub
     ''' <summary>
-    ''' Returns True at the first checked port and stores that port's Tag value in m_iGoodPorts.
+    ''' Stores the Tag value of every checked port in m_iGoodPorts and returns True.
     ''' Returns False when no port is checked.
     ''' </summary>
     Private Function GetGoodPorts() As Boolean
@@ -310,12 +310,12 @@ Partial Friend Class frmSetup
         Dim iGoodPortCount As Integer
         For J = 0 To PortView.Items.Count - 1
             If PortView.Items.Item(J).Checked Then
-                ReDim m_iGoodPorts(iGoodPortCount)
+                ReDim Preserve m_iGoodPorts(iGoodPortCount)
                 m_iGoodPorts(iGoodPortCount) = CInt(Val(PortView.Items.Item(J).Tag))
                 iGoodPortCount = iGoodPortCount + 1
-                Return True
             End If
         Next
+        Return iGoodPortCount > 0
     End Function
 
     Private Sub frmSetup_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown

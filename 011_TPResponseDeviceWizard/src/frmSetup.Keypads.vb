@@ -112,6 +112,8 @@ Partial Friend Class frmSetup
         ' The loop starts at 1, so SCOM(0) is kept for reuse and only the extra ports are
         ' released.
         For u = 1 To m_iSCOMs - 1
+            If SCOM(u).PortOpen Then SCOM(u).PortOpen = False
+            RemoveHandler SCOM(u).DataReceived, AddressOf SCOM_Receive
             SCOM(u) = Nothing
         Next
         m_iSCOMs = 0

@@ -17,6 +17,7 @@ Partial Friend Class frmSetup
                 Dim lItemNumber As Integer
                 Dim sPadID As String
                 Dim HighAlert As Boolean = False
+                Dim eRType As TPRDWOther.ResponseType = LocInfo.RType
                 Dim data_parse As String = ""
                 Dim padindex As Integer = Data.Index
 
@@ -49,6 +50,8 @@ Partial Friend Class frmSetup
                     ' The last Split element is always skipped. It is either the empty string
                     ' after a final "_]" or the fragment just moved to the buffer.
                     For i = 0 To UBound(paketanzahl) - 1
+                        HighAlert = False
+                        LocInfo.RType = eRType
                         Dim paket() As String
                         paket = Split(paketanzahl(i), "_|")
 
@@ -126,9 +129,8 @@ Partial Friend Class frmSetup
                                             Continue For
                                         End If
                                         vPadHost.Send(padindex, System.Text.Encoding.UTF8.GetBytes("vp2OK_]"))
-                                        ' LocInfo is not reset between packets, so this type
-                                        ' carries over to later packets in the same receive and
-                                        ' back to the caller.
+                                        ' This type applies to this packet only; it is put back
+                                        ' before the next packet and when the receive ends.
                                         LocInfo.RType = TPRDWOther.ResponseType.QuestionComment
                                         If paket(3).Length = 0 Then
                                             paket(3) = "?"  'no text is not ok
@@ -232,6 +234,9 @@ Partial Friend Class frmSetup
                                 End Select
                         End Select
                     Next i
+                    LocInfo.RType = eRType
+                Else
+                    m_svPadBuffer(padindex) = data_parse
                 End If
 
             End If
@@ -348,6 +353,8 @@ Partial Friend Class frmSetup
             ellipse2.CenterColor = Color.FromArgb(239, 150, 21) ' orange
             e.Graphics.FillPath(ellipse2, path2)
             'LOWER LEFT
+            ellipse2.Dispose()
+            path2.Dispose()
             path2 = New Drawing2D.GraphicsPath()
             ' With Height 400 this is a 100-wide circle at (-50, 300), centred on the left edge.
             path2.AddEllipse(0 - CInt(Height / 8), Height - CInt(Height / 4), CInt(Height / 4), CInt(Height / 4))
@@ -363,18 +370,26 @@ Partial Friend Class frmSetup
             ' 1 pixel smaller over the black one, leaves a black edge on the right and bottom.
             Dim y As RectangleF = New RectangleF(-18, -77, Width, Height)
             br = Brushes.Black
-            e.Graphics.FillRegion(br, GetRoundedRect(y, 12))
+            Using rgn As Region = GetRoundedRect(y, 12)
+                e.Graphics.FillRegion(br, rgn)
+            End Using
             y = New RectangleF(-18, -77, Width - 1, Height - 1)
             br = Brushes.White
-            e.Graphics.FillRegion(br, GetRoundedRect(y, 12))
+            Using rgn As Region = GetRoundedRect(y, 12)
+                e.Graphics.FillRegion(br, rgn)
+            End Using
             'ADD Blue box
             y = New RectangleF(Width - (Width - 12), Height - 66, Width, (Height / 4))
             br = Brushes.Black
-            e.Graphics.FillRegion(br, GetRoundedRect(y, 7))
+            Using rgn As Region = GetRoundedRect(y, 7)
+                e.Graphics.FillRegion(br, rgn)
+            End Using
             'Fill it with blue
             y = New RectangleF(Width - (Width - 12) + 1, Height - 66 + 1, Width, (Height / 4))
             br = New SolidBrush(Color.FromArgb(51, 153, 255))
-            e.Graphics.FillRegion(br, GetRoundedRect(y, 7))
+            Using rgn As Region = GetRoundedRect(y, 7)
+                e.Graphics.FillRegion(br, rgn)
+            End Using
             ' By now br holds the new SolidBrush. The shared Brushes.Black and Brushes.White must
             ' not be disposed.
             path2.Dispose()
@@ -460,7 +475,9 @@ Partial Friend Class frmSetup
         End With
 
         'return the path 
-        Return New Region(path)
+        Dim rgn As New Region(path)
+        path.Dispose()
+        Return rgn
     End Function
 
     Private Function GetCapsule(ByVal BaseRect As RectangleF) As Region
@@ -500,7 +517,9 @@ Partial Friend Class frmSetup
             End Try
         End With
 
-        Return New Region(path)
+        Dim rgn As New Region(path)
+        path.Dispose()
+        Return rgn
 
     End Function
 

@@ -858,10 +858,12 @@ Public Module LanguageInitialization
             Next
         ElseIf CTRL.GetType Is GetType(TabPage) Then
             'set the "tabname.Text" to "LanguageXML value where key="tabname">
-            CTRL.Text = DISPLAYTEXT(CTRL.Name.ToString).ToString
+            If DISPLAYTEXT.ContainsKey(CTRL.Name.ToString) Then
+                CTRL.Text = DISPLAYTEXT(CTRL.Name.ToString).ToString
+            End If
 
-            ' The TabPage lookup just above has no ContainsKey check. A tab page whose name is not
-            ' a key makes ToString throw NullReferenceException before its children are reached.
+            ' A tab page whose name is not a key keeps its designer text, and its children are
+            ' still visited.
             For Each gCtl In CTRL.Controls
                 SetCtlTexts(gCtl)
             Next
@@ -872,7 +874,7 @@ Public Module LanguageInitialization
             ' key such as "ColumnHeader10".
             lvCTRL = CTRL
             For n = 0 To lvCTRL.Columns.Count - 1
-                If lvCTRL.Columns(n).Tag <> "" OrElse Not lvCTRL.Columns(n).Tag Is Nothing Then
+                If lvCTRL.Columns(n).Tag <> "" AndAlso Not lvCTRL.Columns(n).Tag Is Nothing Then
                     lvCTRL.Columns(n).Text = DISPLAYTEXT(lvCTRL.Columns(n).Tag)
                 End If
             Next

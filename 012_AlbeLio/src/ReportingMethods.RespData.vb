@@ -23,6 +23,12 @@ Partial Public Module ReportingMethods
             xmlDoc.Load(Path & "\TPSession.xml")
         Catch e As Exception
             MessageBox.Show(e.ToString)
+            oExcel.Quit()
+            ReleaseCOMObjects(oExcel)
+            oExcel = Nothing
+            xmlDoc = Nothing
+            System.Windows.Forms.Cursor.Current = Cursors.Default
+            Exit Sub
         End Try
 
         'create a new workbook
@@ -229,6 +235,7 @@ Partial Public Module ReportingMethods
             ' The file name is the current bundle number.
             oExcel.ActiveWorkbook.SaveAs(USERAPPDATA & "\Bundle\" & CStr(m_iReportBundNum) & ".xls")
             oExcel.ActiveWorkbook.Close()
+            oExcel.Quit()
         Else 'otherwise make the file visible
             oExcel.Visible = True
         End If

@@ -101,13 +101,19 @@ Partial Public Module ReportingMethods
         Dim otherSheet As String
         Dim sheetseries As String
 
-        ' The wait cursor stays until either the cancel path or the normal end resets it.
+        ' The wait cursor stays until the load failure path, the cancel path or the normal end
+        ' resets it.
         System.Windows.Forms.Cursor.Current = Cursors.WaitCursor
 
         Try
             XDocument.Load(Path & "\TPSession.xml")
         Catch ex As Exception
             MessageBox.Show(ex.ToString())
+            App.Quit()
+            ReleaseCOMObjects(App)
+            App = Nothing
+            System.Windows.Forms.Cursor.Current = Cursors.Default
+            Exit Sub
         End Try
 
         App.Workbooks.Add()
@@ -280,6 +286,7 @@ Partial Public Module ReportingMethods
                                 ReDim dWeights(2)
                                 KeyWords = XQuestion.SelectSingleNode("keywords")
                                 QKeywordArray = Nothing
+                                sKeyStr = ""
                                 iSortCount = 0
                                 If Not KeyWords Is Nothing Then
                                     QKeywordArray = Split(KeyWords.InnerText, ";")
@@ -536,7 +543,7 @@ Partial Public Module ReportingMethods
 
                                     ReDim Preserve foundCell(2)
                                     If iIterate = 1 Then
-                                        If sKeyStr <> "" Then bHasKeyColor = True
+                                        bHasKeyColor = (sKeyStr <> "")
                                     Else
                                         bHasKeyColor = False
                                     End If
@@ -857,6 +864,7 @@ Partial Public Module ReportingMethods
             ' number, and the workbook is closed so the hidden Excel keeps nothing open.
             App.ActiveWorkbook.SaveAs(USERAPPDATA & "\Bundle\" & m_iReportBundNum & ".xls")
             App.ActiveWorkbook.Close()
+            App.Quit()
         Else
             App.Visible = True
         End If

@@ -26,7 +26,6 @@ Partial Public Module ReportingMethods
         Dim xmlSession As New XmlDocument
         Dim xmlResponse As XmlElement
         Dim xmlQuestions As XmlElement
-        Dim DClicker As String = "ABCDEFGHIJKLMNOPQRSTUVWXYZ"
         Dim SplitList() As String
         Dim tempstr As String
         Dim lastQ As Long
@@ -48,6 +47,11 @@ Partial Public Module ReportingMethods
             xmlSession.Load(Path & "\TPSession.xml")
         Catch ex As Exception
             MessageBox.Show(ex.ToString)
+            xlApp.Quit()
+            TPReportsOther.ReleaseCOMObjects(xlApp)
+            xlApp = Nothing
+            Cursor.Current = Cursors.Default
+            Exit Sub
         End Try
         xmlQuestions = CType(xmlSession.DocumentElement.SelectSingleNode("questions"), XmlElement)
 
@@ -136,7 +140,7 @@ Partial Public Module ReportingMethods
             TPReportsOther.m_frmMain.PBar.Maximum = qc
             For Each xmlResponse In xmlQuestions.ChildNodes
                 Try
-                    TPReportsOther.m_frmMain.PBar.Value = ix
+                    TPReportsOther.m_frmMain.PBar.Value = Math.Min(ix, TPReportsOther.m_frmMain.PBar.Maximum)
                     Application.DoEvents()
                     ' Clear the flag before leaving so the next report does not start out
                     ' cancelled. The workbook is closed unsaved and Excel is quit before the COM
@@ -191,14 +195,14 @@ Partial Public Module ReportingMethods
                             dm = "={" & Trim(tempstr) & "}"
 
                             For ic = 0 To UBound(SplitList)
-                                ' Each chart gets its own TempData column, given by letter dd of
-                                ' DClicker. The first chart's three values go to B1:B3.
-                                With xlShee.Range(DClicker.Substring(dd, 1) & ic + 1 & ":" & DClicker.Substring(dd, 1) & ic + 1)
+                                ' Each chart gets its own TempData column, column dd + 1. The
+                                ' first chart's three values go to B1:B3.
+                                With xlShee.Cells(ic + 1, dd + 1)
                                     .FormulaR1C1 = SplitList(ic)
                                 End With
                             Next
 
-                            oSeries.Values = xlShee.Range(DClicker.Substring(dd, 1) & "1:" & DClicker.Substring(dd, 1) & (UBound(SplitList) + 1))
+                            oSeries.Values = xlShee.Range(xlShee.Cells(1, dd + 1), xlShee.Cells(UBound(SplitList) + 1, dd + 1))
                             With xlChart.Chart.SeriesCollection(1).Border
                                 .ColorIndex = 57
                                 .Weight = 4
@@ -315,6 +319,7 @@ Partial Public Module ReportingMethods
         If Bundled Then
             xlApp.ActiveWorkbook.SaveAs(USERAPPDATA & "\Bundle\" & m_iReportBundNum & ".xls")
             xlApp.ActiveWorkbook.Close()
+            xlApp.Quit()
 
         Else
             xlApp.Visible = True
@@ -326,11 +331,14 @@ Partial Public Module ReportingMethods
         ' Release the COM references and collect so that no reference held here keeps the Excel
         ' process alive.
         TPReportsOther.ReleaseCOMObjects(xlRange)
+        TPReportsOther.ReleaseCOMObjects(oSeries)
+        TPReportsOther.ReleaseCOMObjects(xlShee)
         TPReportsOther.ReleaseCOMObjects(xlSheet)
         TPReportsOther.ReleaseCOMObjects(xlApp)
         TPReportsOther.ReleaseCOMObjects(xlChart)
         xlApp = Nothing
         xlSheet = Nothing
+        xlShee = Nothing
         xlRange = Nothing
         xlChart = Nothing
         oSeries = Nothing

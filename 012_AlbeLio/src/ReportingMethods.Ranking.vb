@@ -374,8 +374,9 @@ Partial Public Module ReportingMethods
 
 
                     ' Any error while building the chart is swallowed, and the loop moves on to
-                    ' the next question. An error before the 28-row advance below leaves TempRow
-                    ' where the table ended.
+                    ' the next question. After an error TempRow still moves 28 rows past where
+                    ' the table ended.
+                    Dim ChartTopRow As Integer = TempRow
                     Try
                         ' The chart's top is placed at TempRow * 12.875 points, as an estimate of
                         ' that row's position. Example: row 20 gives 257.5 points. The chart is
@@ -422,6 +423,7 @@ Partial Public Module ReportingMethods
                                 If (RankInfo(myrow).AxisTitles(3) <> "") Then
                                     ' Column H supplies the bubble size only for questions with a
                                     ' Z criterion.
+                                    objSeries.ChartType = Microsoft.Office.Interop.Excel.XlChartType.xlBubble
                                     objSeries.BubbleSizes = "={" & objWorksheet.Cells(ChartRow, 8).Value & "}"
                                 End If
 
@@ -584,6 +586,7 @@ Partial Public Module ReportingMethods
                             excel.ActiveWindow.SelectedSheets.HPageBreaks.Add(objWorksheet.Rows(TempRow))
                         End If
                     Catch ex As Exception
+                        TempRow = ChartTopRow + 28
                     End Try
                 Next
             Else
@@ -642,6 +645,7 @@ Partial Public Module ReportingMethods
             ' under USERAPPDATA. The workbook is closed after saving.
             excel.ActiveWorkbook.SaveAs(USERAPPDATA & "\Bundle\" & m_iReportBundNum & ".xls", , , , , , Microsoft.Office.Interop.Excel.XlSaveAsAccessMode.xlNoChange)
             excel.ActiveWorkbook.Close()
+            excel.Quit()
 
         Else
             ' The non-bundled report is handed to the user in a visible Excel window and is not

@@ -104,6 +104,7 @@ Namespace Microsoft.Office.Interop.Excel
         Public Property XValues As Object
         Public Property Name As Object
         Public Property BubbleSizes As Object
+        Public Property ChartType As XlChartType
         Public Property HasDataLabels As Boolean
         Public ReadOnly Property Border As New ChartBorder()
         Public Property MarkerBackgroundColorIndex As Object

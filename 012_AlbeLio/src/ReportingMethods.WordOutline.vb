@@ -34,6 +34,10 @@ Partial Public Module ReportingMethods
             oXMLDoc.Load(Path & "\TPSession.xml")
         Catch ex As Exception
             MessageBox.Show(ex.ToString)
+            wdDoc.Close(False)
+            wdApp.Quit()
+            ReleaseCOMObjects(wdDoc)
+            ReleaseCOMObjects(wdApp)
             Exit Sub
         End Try
         With wdDoc.Content

@@ -94,9 +94,9 @@ Partial Public Module ReportingMethods
                 msoRng = Nothing
                 SourceSheet.OLEObjects().Add(FileName:=strFiles(idx), link:=False, displayasicon:=False)
 
-                ' Excel sheet names must be unique, so two documents with the same report type
-                ' give the same name.
-                SourceSheet.Name = DISPLAYTEXT.Item("MkBundWd") & " " & DocTitle
+                ' Excel sheet names must be unique, so a counter is appended when two documents
+                ' with the same report type give the same name.
+                SourceSheet.Name = UniqueSheetName(DestWb.Workbooks(1), DISPLAYTEXT.Item("MkBundWd") & " " & DocTitle)
 
                 SourceSheet.Move(before:=DestWb.Workbooks(1) _
                 .Sheets(ResultSheetName))
@@ -107,10 +107,8 @@ Partial Public Module ReportingMethods
             fileCount = fileCount + 1
         Next
 
-        ' Set only when a document was processed.
-        If CollapseWorkbook = True Then
-            SourceApp.Quit()
-        End If
+        ' Word is started before the loop, whether or not a document was processed.
+        SourceApp.Quit()
 
         DestWb.ActiveWorkbook.CustomDocumentProperties.Add(DISPLAYTEXT.Item("TurnRepType"), _
                                                         False, OfficeConst.msoPropertyTypeString, DISPLAYTEXT.Item("MkBundName"))
@@ -133,5 +131,25 @@ Partial Public Module ReportingMethods
         customProp = Nothing
         DestWb = Nothing
         SourceSheet = Nothing
+    End Function
+
+    Private Function UniqueSheetName(ByVal Wb As Excel.Workbook, ByVal BaseName As String) As String
+        Dim Candidate As String = BaseName
+        Dim n As Integer = 1
+        Dim Found As Boolean = True
+        Do While Found
+            Found = False
+            For Each Sh As Object In Wb.Sheets
+                If String.Compare(CStr(Sh.Name), Candidate, True) = 0 Then
+                    Found = True
+                    Exit For
+                End If
+            Next
+            If Found Then
+                n += 1
+                Candidate = BaseName & " (" & n & ")"
+            End If
+        Loop
+        Return Candidate
     End Function
 End Module

@@ -92,6 +92,11 @@ Partial Public Module ReportingMethods
             SessionDoc.Load(Path & "\TPSession.xml")
         Catch ex As Exception
             MessageBox.Show(ex.ToString)
+            xlApp.Quit()
+            ReleaseCOMObjects(xlApp)
+            xlApp = Nothing
+            System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default
+            Exit Sub
         End Try
 
         xlApp.Workbooks.Add()
@@ -165,6 +170,7 @@ Partial Public Module ReportingMethods
         ' From here CurStandardsNodes holds the questions element. Both the question loop and the
         ' progress bar maximum below read it.
         CurStandardsNodes = SessionDoc.DocumentElement.SelectSingleNode("questions")
+        StandardsFound = False
 
         If Not CurStandardsNodes Is Nothing Then
             For Each CurQuestionNode In CurStandardsNodes.ChildNodes
@@ -437,9 +443,9 @@ Partial Public Module ReportingMethods
 
                                                                 If Not (IncorrectResponses(j) = "-") Then
                                                                     If CorrectAnswer = True Then
-                                                                        NumAnswers(0) += 1
+                                                                        NumAnswers(0) += weight
                                                                     Else
-                                                                        NumAnswers(1) += 1
+                                                                        NumAnswers(1) += weight
                                                                     End If
                                                                     CurQuestStandCount = CurQuestStandCount + weight
                                                                 End If
@@ -923,7 +929,11 @@ Partial Public Module ReportingMethods
                         ' The score averages the correct-answer percentages over scored questions
                         ' only; "E" and "M" questions do not raise QuestionCount. Example:
                         ' questions at 80 and 50 give 130 / 2 = 65, shown as "name = 65%".
-                        .FormulaR1C1 = Questions.Item(i) & " = " & Math.Round((StandardCount / QuestionCount), 2) & "%"
+                        If QuestionCount = 0 Then
+                            .FormulaR1C1 = LanguageInitialization.DISPLAYTEXT.Item("0%")
+                        Else
+                            .FormulaR1C1 = Questions.Item(i) & " = " & Math.Round((StandardCount / QuestionCount), 2) & "%"
+                        End If
                     Catch
                         .FormulaR1C1 = LanguageInitialization.DISPLAYTEXT.Item("0%")
                     End Try
@@ -961,6 +971,7 @@ Partial Public Module ReportingMethods
             ' closed. Otherwise Excel is made visible and the workbook stays open for the user.
             xlApp.ActiveWorkbook.SaveAs(USERAPPDATA & "\Bundle\" & m_iReportBundNum & ".xls")
             xlApp.ActiveWorkbook.Close()
+            xlApp.Quit()
         Else
             xlApp.Visible = True
         End If

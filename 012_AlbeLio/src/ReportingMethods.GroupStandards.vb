@@ -90,6 +90,11 @@ Partial Public Module ReportingMethods
             oXmlDoc.Load(Path & "\TPSession.xml")
         Catch ex As Exception
             MessageBox.Show(ex.ToString)
+            oExcel.Quit()
+            ReleaseCOMObjects(oExcel)
+            oExcel = Nothing
+            Cursor.Current = Cursors.Default
+            Exit Sub
         End Try
 
         'Add another sheet to Excel
@@ -584,6 +589,9 @@ Partial Public Module ReportingMethods
                                             ' Array.IndexOf on a choice number finds only correct
                                             ' choices.
                                             ReDim iCorrAns(CInt(Val(oXmlAtt.GetAttribute("count"))))
+                                            For iNumAns = 0 To UBound(iCorrAns)
+                                                iCorrAns(iNumAns) = -1
+                                            Next
                                             If bZeroBased = False Then
                                                 iNumAns = 1
                                             Else
@@ -760,6 +768,7 @@ Partial Public Module ReportingMethods
             'show workbook
             oExcel.ActiveWorkbook.SaveAs(USERAPPDATA & "\Bundle\" & m_iReportBundNum & ".xls")
             oExcel.ActiveWorkbook.Close()
+            oExcel.Quit()
         Else
             oExcel.visible = True
         End If

@@ -45,6 +45,11 @@ Partial Public Module ReportingMethods
             xmlSessDoc.Load(Path & "\TPSession.xml")
         Catch ex As Exception
             MessageBox.Show(ex.ToString)
+            eApp.Quit()
+            TPReportsOther.ReleaseCOMObjects(eApp)
+            eApp = Nothing
+            Cursor.Current = Cursors.Default
+            Return
         End Try
         eApp.Workbooks.Add()
 
@@ -374,11 +379,11 @@ Partial Public Module ReportingMethods
                                         If IsNumeric(xmlAnsv.GetAttribute("value")) OrElse xmlAnsv.GetAttribute("value").ToUpper = "CORRECT" Then
                                             blnCorrectAns = True
                                             ReDim Preserve strAnswers(UBound(strAnswers) + 1)
-                                            ' When the running label is 9, one-based numbering
-                                            ' stores "0" and zero-based stores "9". A response
-                                            ' digit must match this stored text to count as
-                                            ' correct.
-                                            If intPartCount + 1 = 10 Then
+                                            ' When the running label is 10, one-based numbering
+                                            ' stores "0"; otherwise the label itself is stored. A
+                                            ' response digit must match this stored text to count
+                                            ' as correct.
+                                            If intPartCount = 10 Then
                                                 If blnZeroBased = True Then
                                                     strAnswers(UBound(strAnswers)) = CStr(intPartCount)
                                                 Else
@@ -435,7 +440,6 @@ Partial Public Module ReportingMethods
 
                                 xmlAnswers = xmlQuestion.SelectSingleNode("responses")
                                 If Not xmlAnswers Is Nothing Then
-                                    Dim intPart As Integer = 0
                                     For Each xmlAnsv As XmlElement In xmlAnswers
                                         If xmlAnsv.Name = "response" Then
                                             ' Each response is comma-separated. Field 0 is the
@@ -464,10 +468,9 @@ Partial Public Module ReportingMethods
                                                     Case "F"
                                                         If Not GroupList.Groups(i).LocDevice Is Nothing AndAlso Array.IndexOf(GroupList.Groups(i).LocDevice, strCombined) <> -1 Then
                                                             ' Only entries marked "True" or with no attendance
-                                                            ' recorded add to the total. intPart advances once
-                                                            ' per answer across all responses of this question
-                                                            ' and starts again at 0 for each group.
-                                                            If GroupList.Attended(intPart) = "True" OrElse GroupList.Attended(intPart) = Nothing Then intTotal += 1
+                                                            ' recorded add to the total. The entry is looked up
+                                                            ' by the unit id of the answer.
+                                                            If UnitAttended(GroupList.Attended, intStart + intLocCounter) Then intTotal += 1
                                                             If CheckKeywords(strSplit, strAnsList(intLocCounter)) = True Then intPercentTotal += 1
                                                         End If
                                                     Case "H"
@@ -476,7 +479,7 @@ Partial Public Module ReportingMethods
                                                         ' its whole answer equals that string.
                                                         Dim strCorrectAns As String = xmlQuestion.SelectSingleNode("keywords").InnerText.Replace(";", "")
                                                         If Not GroupList.Groups(i).LocDevice Is Nothing AndAlso Array.IndexOf(GroupList.Groups(i).LocDevice, strCombined) <> -1 Then
-                                                            If GroupList.Attended(intPart) = "True" OrElse GroupList.Attended(intPart) = Nothing Then intTotal += 1
+                                                            If UnitAttended(GroupList.Attended, intStart + intLocCounter) Then intTotal += 1
                                                             If strAnsList(intLocCounter) = strCorrectAns Then intPercentTotal += 1
                                                         End If
                                                     Case Else
@@ -487,13 +490,12 @@ Partial Public Module ReportingMethods
                                                         ' either count.
                                                         For intTextCounter As Integer = 0 To Len(strAnsList(intLocCounter)) - 1
                                                             If Not GroupList.Groups(i).LocDevice Is Nothing AndAlso Array.IndexOf(GroupList.Groups(i).LocDevice, strCombined) <> -1 Then
-                                                                If GroupList.Attended(intPart) = "True" OrElse GroupList.Attended(intPart) = Nothing Then intTotal += 1
+                                                                If UnitAttended(GroupList.Attended, intStart + intLocCounter) Then intTotal += 1
                                                                 If Array.IndexOf(strAnswers, strAnsList(intLocCounter).Substring(intTextCounter, 1)) <> -1 Then intPercentTotal += 1
                                                             End If
                                                         Next
                                                 End Select
                                                 intQuesNum += 1
-                                                intPart += 1
                                             Next
                                         End If
                                     Next
@@ -557,6 +559,7 @@ Partial Public Module ReportingMethods
             ' distinct number.
             eApp.ActiveWorkbook._SaveAs(TPReportsOther.USERAPPDATA & "\Bundle\" & TPReportsOther.m_iReportBundNum & ".xls")
             eApp.ActiveWorkbook.Close()
+            eApp.Quit()
         Else
             eApp.Visible = True
         End If
@@ -579,5 +582,11 @@ Partial Public Module ReportingMethods
         GC.Collect()
         Cursor.Current = Cursors.Default
     End Sub
+
+    Private Function UnitAttended(ByVal Attended() As String, ByVal intUnitId As Integer) As Boolean
+        ' Unit ids outside the attendance list count as having no attendance recorded.
+        If intUnitId < 1 OrElse intUnitId > Attended.Length Then Return True
+        Return Attended(intUnitId - 1) = "True" OrElse Attended(intUnitId - 1) = Nothing
+    End Function
 
 End Module

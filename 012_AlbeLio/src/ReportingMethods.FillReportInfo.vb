@@ -172,12 +172,11 @@ Partial Public Module ReportingMethods
                 Else
                     ZeroBasedMC = False
                 End If
-                ' Point settings are skipped for E and M questions. Init only runs when both
-                ' cvalue and ivalue exist, so otherwise tmpQuesPointInfo keeps the previous
-                ' question's values.
+                ' Point settings are skipped for E and M questions. Init runs for every other
+                ' question, so no point values carry over from the previous question.
                 If xmlQuestionNode.GetAttribute("type") <> "E" And xmlQuestionNode.GetAttribute("type") <> "M" Then
+                    tmpQuesPointInfo.Init()
                     If xmlQuestionNode.HasAttribute("cvalue") And xmlQuestionNode.HasAttribute("ivalue") Then
-                        tmpQuesPointInfo.Init()
                         ' An empty cvalue leaves CPoints off, and correct answers then earn 100
                         ' points. An empty ivalue leaves IPoints off, and incorrect answers earn
                         ' nothing.
@@ -261,7 +260,7 @@ Partial Public Module ReportingMethods
                 ' totalCount counts the questions with grading switched on at this point and ends
                 ' up in m_iCTotal.
                 If UseKeywords = True Then
-                    If xmlQuestionNode.GetAttribute("type") <> "E" Or xmlQuestionNode.GetAttribute("type") <> "M" Then
+                    If xmlQuestionNode.GetAttribute("type") <> "E" And xmlQuestionNode.GetAttribute("type") <> "M" Then
                         totalCount = totalCount + 1
                     End If
                 End If
@@ -611,7 +610,7 @@ Partial Public Module ReportingMethods
 
                                                 ElseIf Graded Then
                                                     If iTeamIncorrect <= UBound(BlankAttendance) AndAlso BlankAttendance(iTeamIncorrect) = True Then
-                                                        tmpString = tmpString & " i"
+                                                        tmpString = tmpString & " i,"
                                                     End If
 
                                                 End If
@@ -901,7 +900,7 @@ Partial Public Module ReportingMethods
                                                     ' option got an i marker. Options that map to N do
                                                     ' not prevent it.
                                                     If Graded And UseKeywords Then
-                                                        If InStr(tmpString, "i") = 0 Then
+                                                        If InStr(tmpString, "i") = 0 And tmpString <> "" Then
                                                             iNumCorrectAttempts = iNumCorrectAttempts + 1
                                                             CurInfo(iKeyIDX).PartResps(iKeySTemp).CTotal = CurInfo(iKeyIDX).PartResps(iKeySTemp).CTotal + 1
                                                         End If
@@ -911,7 +910,7 @@ Partial Public Module ReportingMethods
 
 
                                                     ' Drops the trailing comma.
-                                                    tmpString = Left(tmpString, Len(tmpString) - 1)
+                                                    If tmpString <> "" Then tmpString = Left(tmpString, Len(tmpString) - 1)
 
                                                     CurInfo(iKeyIDX).PartResps(iKeySTemp).Responses = CurInfo(iKeyIDX).PartResps(iKeySTemp).Responses & tmpString & ";"
 
@@ -1028,9 +1027,9 @@ Partial Public Module ReportingMethods
                     UBTmpaString = UBound(arrTempString) + 1
 
                     ' Pads each string up to the final width. Split counts the empty element after
-                    ' the last ";", which is why the remainder uses UBound. Example: width 5 and
-                    ' "a;b;c;" give 4 elements, 4 < 5, and 5 - 3 = 2 blanks, for 5 tokens.
-                    If (UBTmpaString < NumOfQues) Then
+                    ' the last ";", which is why the check and the remainder use UBound. Example:
+                    ' width 5 and "a;b;c;" give UBound 3, 3 < 5, and 5 - 3 = 2 blanks, for 5 tokens.
+                    If (UBound(arrTempString) < NumOfQues) Then
                         MaxRemainder = NumOfQues - UBound(arrTempString)
                         For iPadCount = 1 To MaxRemainder
                             CurInfo(iCurrentIDX).PartResps(iLeftOver).Responses = CurInfo(iCurrentIDX).PartResps(iLeftOver).Responses + "-;"

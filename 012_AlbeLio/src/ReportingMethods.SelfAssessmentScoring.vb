@@ -34,11 +34,11 @@ Partial Public Module ReportingMethods
         m_frmMain.PBar.Visible = True
 
         Try
-            ' A failed load is reported but processing goes on. The lookups below then find
-            ' nothing.
+            ' A failed load is reported, and no report is built.
             xmlDoc.Load(Path + "\TPSession.xml")
         Catch ex As Exception
             MessageBox.Show(ex.ToString)
+            xmlDoc = Nothing
         End Try
 
         If Not xmlDoc Is Nothing Then
@@ -369,6 +369,10 @@ Partial Public Module ReportingMethods
                                                     ' answers.
                                                     owsheet.Cells(n + rowtable(l) - 9, 3).formular1c1 = Splits(l)
                                                 Next
+                                            Else
+                                                For l = 0 To UBound(rowtable) Step 1
+                                                    owsheet.Cells(n + rowtable(l) - 9, 3).formular1c1 = ""
+                                                Next
                                             End If
                                             'now adjust n for number of rows copied and deleted
                                             n = n + (iBlockRows - 14)
@@ -378,12 +382,12 @@ Partial Public Module ReportingMethods
                                                 ' / 10 gives 70%. It goes into the value row t that
                                                 ' was written earlier.
                                                 owsheet.Cells.Range("F" & CStr(t) & ":" + "F" & CStr(t)).FormulaR1C1 = CStr(Round(CType(RepInfo(j).PartResps(PartInfo.Location(q).Participant(r).UnitID).CTotal / m_iCTotal, Double) * 100, 2)) & "%"
+                                                ' The value shown is the participant's fraction
+                                                ' correct minus the class average, in percentage
+                                                ' points. Example: 7 of 10 against an average of 0.55
+                                                ' gives 15%.
+                                                owsheet.Cells.Range("H" & CStr(t) & ":" + "H" & CStr(t)).FormulaR1C1 = CStr(Round(((RepInfo(j).PartResps(PartInfo.Location(q).Participant(r).UnitID).CTotal / m_iCTotal - m_dAvgPerCorrect) * 100), 2)) & "%"
                                             End If
-                                            ' The value shown is the participant's fraction
-                                            ' correct minus the class average, in percentage
-                                            ' points. Example: 7 of 10 against an average of 0.55
-                                            ' gives 15%.
-                                            owsheet.Cells.Range("H" & CStr(t) & ":" + "H" & CStr(t)).FormulaR1C1 = CStr(Round(((RepInfo(j).PartResps(PartInfo.Location(q).Participant(r).UnitID).CTotal / m_iCTotal - m_dAvgPerCorrect) * 100), 2)) & "%"
                                             If PartInfo.Location(q).Participant(r).Attended = "False" Then
                                                 ' The name row lies 10 rows above the table start o.
                                                 ' The range therefore covers the whole block from
@@ -514,8 +518,8 @@ Partial Public Module ReportingMethods
 
                                             If m_iCTotal <> 0 Then
                                                 owsheet.Cells.Range("F" & CStr(t) & ":" + "F" & CStr(t)).FormulaR1C1 = CStr(Round(CType(RepInfo(j).PartResps(PartInfo.Location(q).Participant(r).UnitID).CTotal / m_iCTotal, Double) * 100, 2)) & "%"
+                                                owsheet.Cells.Range("H" & CStr(t) & ":" + "H" & CStr(t)).FormulaR1C1 = CStr(Round(((RepInfo(j).PartResps(PartInfo.Location(q).Participant(r).UnitID).CTotal / m_iCTotal - m_dAvgPerCorrect) * 100), 2)) & "%"
                                             End If
-                                            owsheet.Cells.Range("H" & CStr(t) & ":" + "H" & CStr(t)).FormulaR1C1 = CStr(Round(((RepInfo(j).PartResps(PartInfo.Location(q).Participant(r).UnitID).CTotal / m_iCTotal - m_dAvgPerCorrect) * 100), 2)) & "%"
                                             If PartInfo.Location(q).Participant(r).Attended = "False" Then
                                                 ' For the first block the grey is only recorded here
                                                 ' and applied after the loop. Greying now would copy
@@ -579,6 +583,8 @@ Partial Public Module ReportingMethods
         m_frmMain.PBar.Value = 0
         m_frmMain.PBar.Visible = False
 
+        If Not xApp.Visible Then xApp.Quit()
+        ReleaseCOMObjects(orngGrey)
         ReleaseCOMObjects(orng)
         ReleaseCOMObjects(owsheet)
         ReleaseCOMObjects(xApp)

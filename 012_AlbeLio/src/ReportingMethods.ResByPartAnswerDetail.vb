@@ -33,6 +33,7 @@ Partial Module ReportingMethods
         Dim xmlAnswer As XmlElement
         Dim booleanAnswerList(0) As String
         Dim MergeStart(0) As String
+        Dim MergeMatch(0) As Boolean
         Dim MatchKeywords() As String
         Dim XLSheet As Microsoft.Office.Interop.Excel.Worksheet
         Dim sRespPartValue(), XLSheetName() As String
@@ -53,6 +54,7 @@ Partial Module ReportingMethods
             xmlSession.Load(Path & "\TPSession.xml")
         Catch ex As Exception
             MessageBox.Show(ex.ToString)
+            xmlSession = Nothing
         End Try
         '12-19-07 revert back to 2003 Format: Excel.ApplicationClass
         If Not xmlSession Is Nothing Then
@@ -100,7 +102,7 @@ Partial Module ReportingMethods
                 'Set Title of Report.
                 XLRange = XLSheet.Range("A1:H1")
                 With XLRange
-                    ' -4108 is xlCenter and -4131 is xlLeft in Excel's alignment constants; -4130
+                    ' -4108 is xlCenter and -4131 is xlLeft in Excel's alignment constants; -4160
                     ' further down is xlTop.
                     .HorizontalAlignment = -4108
                     .Merge()
@@ -209,7 +211,7 @@ Partial Module ReportingMethods
                                     ReportInfoWS = False
                                     k = k + 1
                                     If excel.ActiveWorkbook.Sheets.Count < k Then
-                                        excel.ActiveWorkbook.Sheets.Add()
+                                        excel.ActiveWorkbook.Sheets.Add(After:=excel.ActiveWorkbook.Sheets(excel.ActiveWorkbook.Sheets.Count))
                                     End If
                                     XLSheet = excel.ActiveWorkbook.Sheets(k)
                                     excel.ActiveWorkbook.Sheets(k).Visible = True
@@ -308,7 +310,7 @@ Partial Module ReportingMethods
                                     If Participants.Location(xPartnum).Participant(Xpartcnt1).Attended = "False" Then
                                         ' Greys the participant's header and block to mark
                                         ' absence.
-                                        XLSheet.Range("A" & intRow - 1 & ":" & XLLetter & intRow + XLStart - 4).Font.ColorIndex = 48
+                                        XLSheet.Range("A" & intRow - 1 & ":" & XLLetter & intRow + XLStart - 7).Font.ColorIndex = 48
                                     End If
                                     ' Advances past the copied block plus one blank row. Example:
                                     ' XLStart = 20 means the block covers rows 7 to 20 (14 rows),
@@ -415,7 +417,7 @@ Partial Module ReportingMethods
                                             End If
                                             With XLRange
                                                 .HorizontalAlignment = -4131
-                                                .VerticalAlignment = -4130
+                                                .VerticalAlignment = -4160
                                                 .WrapText = True
                                                 .MergeCells = False
                                                 .Merge()
@@ -441,7 +443,7 @@ Partial Module ReportingMethods
                                                     With XLRange
                                                         .ColumnWidth = 30
                                                         .HorizontalAlignment = -4131
-                                                        .VerticalAlignment = -4130
+                                                        .VerticalAlignment = -4160
                                                         .WrapText = True
                                                         .MergeCells = False
                                                         .Merge()
@@ -453,7 +455,9 @@ Partial Module ReportingMethods
                                                     ' highlight loop stops at UBound - 1.
                                                     If xNum3 = grLines(xNum3) Then
                                                         MergeStart(UBound(MergeStart)) = XLLetter & intRow & ":" & XLLetter & intRow + xLinesPerCell
+                                                        MergeMatch(UBound(MergeStart)) = (xmlQuestion.GetAttribute("type") = "H")
                                                         ReDim Preserve MergeStart(UBound(MergeStart) + 1)
+                                                        ReDim Preserve MergeMatch(UBound(MergeStart))
                                                         xlgrp += 1
                                                     End If
                                                 Else
@@ -462,7 +466,9 @@ Partial Module ReportingMethods
                                                     XLSheet.Range(XLLetter + intRow.ToString & ":" & XLLetter & intRow).ColumnWidth = 30
                                                     If xNum3 = grLines(xNum3) Then
                                                         MergeStart(UBound(MergeStart)) = XLLetter & intRow & ":" & XLLetter & intRow + xLinesPerCell
+                                                        MergeMatch(UBound(MergeStart)) = (xmlQuestion.GetAttribute("type") = "H")
                                                         ReDim Preserve MergeStart(UBound(MergeStart) + 1)
+                                                        ReDim Preserve MergeMatch(UBound(MergeStart))
                                                         xlgrp += 1
                                                     End If
                                                 End If
@@ -545,16 +551,15 @@ Partial Module ReportingMethods
                                     Next z
                                     ' add border to the response matching the sequence of the question then point color
                                     For z = 0 To UBound(MergeStart) - 1
-                                        ' Correct answers get a full border. The type check reads
-                                        ' xmlQuestion as the question loop left it, which is the
-                                        ' last question.
+                                        ' Correct answers get a full border. The type check uses
+                                        ' the type of the question each entry was recorded for.
                                         XLRange = XLSheet.Range(MergeStart(z))
                                         With XLRange
                                             .Borders.Item(7).LineStyle = 1
                                             .Borders.Item(10).LineStyle = 1
                                             .Borders.Item(8).LineStyle = 1
                                             .Borders.Item(9).LineStyle = 1
-                                            If Not xmlQuestion.GetAttribute("type") = "H" Then
+                                            If Not MergeMatch(z) Then
                                                 .Font.ColorIndex = 2
                                                 .Interior.ColorIndex = 50
                                             End If
@@ -597,9 +602,12 @@ Partial Module ReportingMethods
                     ' is closed rather than shown.
                     excel.ActiveWorkbook.SaveAs(USERAPPDATA & "\Bundle\" & m_iReportBundNum & ".xls")
                     excel.ActiveWorkbook.Close()
+                    excel.Quit()
                 Else
                     excel.Visible = True
                 End If
+            Else
+                excel.Quit()
             End If
         End If
         ' This cleanup also runs when there are no participants, and it matches the cancel path

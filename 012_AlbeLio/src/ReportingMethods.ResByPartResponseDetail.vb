@@ -71,6 +71,7 @@ Partial Public Module ReportingMethods
         Catch ex As Exception
 
             MessageBox.Show(ex.ToString)
+            xmldoc = Nothing
         End Try
 
 
@@ -199,6 +200,7 @@ Partial Public Module ReportingMethods
                             ' UnitID indexes PartResps directly, so IDs past the end of the array
                             ' are skipped.
                             If m_partinfo.Location(HeaderInc).Participant(location).UnitID <= UBound(arrReportDetail(g).PartResps) Then
+                                ynext = i
                                 If arrReportDetail(g).PartResps(m_partinfo.Location(HeaderInc).Participant(location).UnitID).Responses <> "" Then
                                     m_xmlAnyResps = True
                                     ' The order of these replacements matters. Real separators
@@ -259,7 +261,7 @@ Partial Public Module ReportingMethods
                                         ' added only once j is past the sheets already in the
                                         ' workbook.
                                         If m_xlApp.ActiveWorkbook.Sheets.Count < j Then
-                                            m_xlApp.ActiveWorkbook.Sheets.Add() 'Adds a new worksheet to the workbook
+                                            m_xlApp.ActiveWorkbook.Sheets.Add(After:=m_xlApp.ActiveWorkbook.Sheets(m_xlApp.ActiveWorkbook.Sheets.Count)) 'Adds a new worksheet to the workbook
                                         End If
 
                                         m_xlApp.ActiveWindow.DisplayGridlines = False
@@ -922,8 +924,9 @@ Partial Public Module ReportingMethods
                     ' being shown.
                     m_xlApp.ActiveWorkbook.SaveAs(USERAPPDATA & "\Bundle\" & m_iReportBundNum & ".xls")
                     m_xlApp.ActiveWorkbook.Close()
+                    m_xlApp.Quit()
                 Else
-                    ' Otherwise Excel is left open for the user; Quit is only called on cancel.
+                    ' Otherwise Excel is left open for the user; Quit is not called.
                     m_xlApp.Visible = True
                 End If
             End If

@@ -38,10 +38,11 @@ Partial Public Module ReportingMethods
         System.Windows.Forms.Cursor.Current = Cursors.WaitCursor
 
         Try
-            ' A load error is only shown to the user and does not stop the method.
+            ' A load error is shown to the user, and no report is built.
             xmlSession.Load(Path & "\TPSession.xml")
         Catch ex As Exception
             MessageBox.Show(ex.ToString)
+            xmlSession = Nothing
         End Try
 
         If Not xmlSession Is Nothing Then
@@ -80,7 +81,7 @@ Partial Public Module ReportingMethods
                     count = (UBound(partList.Location(i).Participant))
                     ' The progress bar maximum is reset for each location, so the bar restarts per
                     ' location.
-                    m_frmMain.PBar.Maximum = count
+                    m_frmMain.PBar.Maximum = count + 1
                     iRowIndex = 0
                     For j = 0 To UBound(partList.Location(i).Participant)
                         iRowIndex = iRowIndex + 1
@@ -263,6 +264,7 @@ Partial Public Module ReportingMethods
                     ' shown.
                     xlApp.ActiveWorkbook.SaveAs(USERAPPDATA & "\Bundle\" & (m_iReportBundNum) & ".xls")
                     xlApp.ActiveWorkbook.Close()
+                    xlApp.Quit()
                 Else
                     xlApp.Visible = True
                 End If
@@ -296,6 +298,7 @@ Partial Public Module ReportingMethods
                 If Bundled = True Then
                     xlApp.ActiveWorkbook.SaveAs(USERAPPDATA & "\Bundle\" & (m_iReportBundNum) & ".xls")
                     xlApp.ActiveWorkbook.Close()
+                    xlApp.Quit()
                 Else
                     xlApp.Visible = True
                 End If
@@ -331,7 +334,7 @@ Partial Public Module ReportingMethods
 
     Private Sub SetExcelFontFormat(ByRef oSheet As Microsoft.Office.Interop.Excel.Worksheet)
         oSheet.Cells.Font.Size = 10
-        oSheet.Cells.Font.FontStyle = "Arial Unicode MS"
+        oSheet.Cells.Font.Name = "Arial Unicode MS"
         ' Sets every row to the same height of 12.75 points.
         oSheet.Columns.RowHeight = 12.75
     End Sub

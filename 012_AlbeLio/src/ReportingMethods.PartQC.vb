@@ -261,7 +261,7 @@ Public Module ReportingMethods
         XLRange.Font.Bold = True
 
         'Now we navigate to the userfeedback node in the XmlDocument and extract the data as necessary.
-        xlCurrentNode = XDoc.DocumentElement.SelectSingleNode("userfeedback")
+        If XDoc.DocumentElement IsNot Nothing Then xlCurrentNode = XDoc.DocumentElement.SelectSingleNode("userfeedback")
         If (xlCurrentNode IsNot Nothing) AndAlso (xlCurrentNode.ChildNodes.Count > 0) Then
             'Now we loop through the xlCurrentNode nodes and fill the data
             'DEV# Full Name
@@ -414,6 +414,7 @@ Public Module ReportingMethods
             ' save.
             XLSess.ActiveWorkbook._SaveAs(Filename:=USERAPPDATA & "\Bundle\" & m_iReportBundNum & ".xls")
             XLSess.ActiveWorkbook.Close()
+            XLSess.Quit()
         Else
             XLSess.Visible = True
         End If

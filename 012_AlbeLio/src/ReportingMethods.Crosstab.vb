@@ -104,13 +104,14 @@ Partial Public Module ReportingMethods
         Dim AnswerNodes, CurrentAnswer As XmlElement
         ' try loading the response files
         Try
-            ' A load failure only shows the exception. Processing then continues with the empty
-            ' document.
+            ' A load failure shows the exception, then Excel is quit and no report is built.
             tpdoc.Load(Path & "\TPSession.xml")
         Catch ex As Exception
-            ' at present a failed response file load returns in no error
-            ' it just does not process anything
             MessageBox.Show(ex.ToString)
+            excelApp.Quit()
+            ReleaseCOMObjects(excelApp)
+            Cursor.Current = Cursors.Default
+            Exit Sub
         End Try
         '-------------------------------------------------------------------------------------
         '	END SECTION:	OPEN RESPONSE FILE
@@ -443,7 +444,7 @@ Partial Public Module ReportingMethods
                             AnswerNodes = CurrentQuestion.SelectSingleNode("responses")
                             If AnswerNodes IsNot Nothing Then
                                 intLoop3 = 0
-                                ReDim strSplitResp(intLoop3)
+                                ReDim strSplitResp(intLoop3 - 1)
                                 For Each CurrentAnswer In AnswerNodes
                                     'increase the array size
                                     If CurrentAnswer.Name = "response" Then
@@ -715,6 +716,7 @@ SkipEmpty:
         If Bundled = True Then
             excelApp.ActiveWorkbook.SaveAs(USERAPPDATA & "\Bundle\" & m_iReportBundNum & ".xls")
             excelApp.ActiveWorkbook.Close()
+            excelApp.Quit()
         Else
             excelApp.Visible = True
         End If

@@ -77,10 +77,14 @@ Partial Public Module ReportingMethods
         Cursor.Current = Cursors.WaitCursor
 
         Try
-            ' If the session file fails to load, only a message box reports it.
+            ' If the session file fails to load, a message box reports it and Excel is quit.
             t_sSessionFilePath.Load(Path & "\TPSession.xml")
         Catch ex As Exception
             MessageBox.Show(ex.ToString())
+            t_objExcelApp.Quit()
+            ReleaseCOMObjects(t_objExcelApp)
+            Cursor.Current = Cursors.Default
+            Exit Sub
         End Try
 
         t_objExcelApp.Workbooks.Add()
@@ -397,7 +401,7 @@ Partial Public Module ReportingMethods
                                     t_xmlANSNode = CType(t_xmlDemographicNode.SelectSingleNode("responses"), XmlElement)
                                     If Not t_xmlANSNode Is Nothing Then
                                         t_intRespCount = 0
-                                        ReDim t_arrResponses(t_intRespCount)
+                                        ReDim t_arrResponses(t_intRespCount - 1)
                                         ' Only "response" elements are kept. Each is a
                                         ' comma-separated record: field 0 names the participant,
                                         ' field 1 is the first position number, and field 3 holds
@@ -472,7 +476,7 @@ Partial Public Module ReportingMethods
                                                         For k = 0 To Len(t_AnswerArray(j)) - 1
                                                             t_strAnswerText = t_AnswerArray(j).Substring(k, 1)
                                                             'if its a number and same as respective keyword character - right number is true
-                                                            If IsNumeric(t_strAnswerText) AndAlso t_strAnswerText = t_sKeyWordAry(k) Then
+                                                            If IsNumeric(t_strAnswerText) AndAlso k <= UBound(t_sKeyWordAry) AndAlso t_strAnswerText = t_sKeyWordAry(k) Then
                                                                 t_intMatched = t_intMatched + 1
                                                             End If
                                                         Next
@@ -693,6 +697,7 @@ Partial Public Module ReportingMethods
             ' The file name is the bundle number under USERAPPDATA\Bundle.
             t_objExcelApp.ActiveWorkbook.SaveAs(USERAPPDATA & "\Bundle\" & m_iReportBundNum & ".xls")
             t_objExcelApp.ActiveWorkbook.Close()
+            t_objExcelApp.Quit()
         Else
             t_objExcelApp.Visible = True
         End If

@@ -41,6 +41,7 @@ Partial Public Module ReportingMethods
         Catch ex As Exception
             ' A load failure is shown to the user rather than thrown.
             MessageBox.Show(ex.ToString)
+            doc = Nothing
         End Try
 
         If Not doc Is Nothing Then
@@ -93,7 +94,7 @@ Partial Public Module ReportingMethods
 
                     ' Set Max of progress bar
                     '----------------------------
-                    QAVE = UBound(Parti.Location(x).Participant)
+                    QAVE = UBound(Parti.Location(x).Participant) + 1
                     ' The bar maximum is reset for each location, so the bar starts over for every
                     ' location.
                     m_frmMain.PBar.Maximum = QAVE
@@ -304,6 +305,7 @@ Partial Public Module ReportingMethods
                     ' shown.
                     xlapp.ActiveWorkbook._SaveAs(Filename:=USERAPPDATA & "\Bundle\" & m_iReportBundNum & ".xls")
                     xlapp.ActiveWorkbook.Close()
+                    xlapp.Quit()
                 Else
                     ' Excel is left open and visible for the user.
                     xlapp.Visible = True
@@ -339,6 +341,7 @@ Partial Public Module ReportingMethods
                 If bundled Then
                     xlapp.ActiveWorkbook._SaveAs(Filename:=USERAPPDATA & "\Bundle\" & m_iReportBundNum & ".xls")
                     xlapp.ActiveWorkbook.Close()
+                    xlapp.Quit()
                 Else
                     xlapp.Visible = True
                 End If

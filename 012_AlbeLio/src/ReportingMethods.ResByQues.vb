@@ -62,11 +62,17 @@ Partial Module ReportingMethods
         Cursor.Current = Cursors.WaitCursor
 
         Try
-            ' A load failure is only reported in a message box, and execution continues afterward.
+            ' A load failure is reported in a message box, then Excel is quit and no report is
+            ' built.
             myXD.Load(Path & "\TPSession.xml")
 
         Catch ex As Exception
             MessageBox.Show(ex.ToString)
+            myExcel.Quit()
+            ReleaseCOMObjects(myExcel)
+            myExcel = Nothing
+            Cursor.Current = Cursors.Default
+            Return
         End Try
 
         ' Everything below works through ActiveWorkbook, so the new workbook must stay the active
@@ -242,6 +248,7 @@ Partial Module ReportingMethods
                                 xAnswers = xlist.SelectSingleNode("keywords")
                                 Dim arrKeywords() As String = Nothing
                                 Dim kwWeight As Integer = 0
+                                sKeywords = ""
                                 If Not xAnswers Is Nothing Then
                                     arrKeywords = Split(xAnswers.InnerText, ";")
                                     sKeywords = xAnswers.InnerText
@@ -349,6 +356,12 @@ Partial Module ReportingMethods
                                                 intLocIndex = Array.IndexOf(objLocName.LocIndex, xresponse.GetAttribute("location").Replace(vbCrLf, "").Replace(Chr(13), "").Replace(Chr(10), ""))
                                             End If
                                             arrResp = Split(xresponse.InnerText.Substring(xresponse.InnerText.LastIndexOf(",") + 1), ";")
+                                            arrComma = Split(xresponse.InnerText, ",")
+                                            Try
+                                                strQuesText = arrComma(1)
+                                            Catch ex As Exception
+
+                                            End Try
                                             For jIndex = 0 To UBound(arrResp) - 1
                                                 jCounter = 0
                                                 If IsNumeric(arrResp(jIndex)) Then
@@ -533,6 +546,8 @@ Partial Module ReportingMethods
                                     If kCounter = 1 Then
                                         If sKeywords <> "" Then
                                             showKey = True
+                                        Else
+                                            showKey = False
                                         End If
                                     Else
                                         showKey = False
@@ -608,9 +623,8 @@ Partial Module ReportingMethods
                                         End If
                                         ' This is the percent of the weighted total, rounded to
                                         ' two places, so 3 of 8 gives 37.5%. When nothing was
-                                        ' counted, iLen is 0 and the Double division gives NaN
-                                        ' instead of raising an error.
-                                        .FormulaR1C1 = Round(iTotAnsCount(qCounter) / iLen * 100, 2) & "%"
+                                        ' counted, iLen is 0 and 0% is shown.
+                                        .FormulaR1C1 = If(iLen = 0, 0, Round(iTotAnsCount(qCounter) / iLen * 100, 2)) & "%"
                                     End With
 
                                     ln += 1
@@ -833,6 +847,7 @@ Partial Module ReportingMethods
             ' m_iReportBundNum.
             myExcel.ActiveWorkbook.SaveAs(USERAPPDATA & "\Bundle\" & m_iReportBundNum & ".xls")
             myExcel.ActiveWorkbook.Close()
+            myExcel.Quit()
         Else
             myExcel.Visible = True
         End If

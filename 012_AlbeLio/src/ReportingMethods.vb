@@ -66,7 +66,7 @@ Partial Public Module ReportingMethods
                         ' False or a number, and any other text throws. Only True or nonzero marks
                         ' membership.
                         If SubNode.InnerText Then
-                            testGroups = Array.IndexOf(Groups.GroupIndex, SubNode.GetAttribute("name"))
+                            testGroups = If(Groups.GroupIndex Is Nothing, -1, Array.IndexOf(Groups.GroupIndex, SubNode.GetAttribute("name")))
                             Try
                                 ' Attended holds one slot per participant, in document order.
                                 If xmlNode.HasAttribute("attendance") Then
@@ -217,13 +217,15 @@ Partial Public Module ReportingMethods
                     AnswerCount = 0
                     ''Responses
                     tempNode = xmlNode.SelectSingleNode("responses")
-                    For Each AnswerNode In tempNode
-                        If AnswerNode.Name = "response" Then
-                            ReDim Preserve NewDemos(DemoCount).Responses(AnswerCount)
-                            NewDemos(DemoCount).Responses(AnswerCount) = AnswerNode.InnerText
-                            AnswerCount += 1
-                        End If
-                    Next
+                    If tempNode IsNot Nothing Then
+                        For Each AnswerNode In tempNode
+                            If AnswerNode.Name = "response" Then
+                                ReDim Preserve NewDemos(DemoCount).Responses(AnswerCount)
+                                NewDemos(DemoCount).Responses(AnswerCount) = AnswerNode.InnerText
+                                AnswerCount += 1
+                            End If
+                        Next
+                    End If
                     DemoCount += 1
                 End If
             Next

@@ -453,6 +453,7 @@ Public Module TPReportsOther
         Dim myClip As System.Windows.Forms.DataObject
         Dim XLSText As String
         Dim XMLTxtWr As System.Xml.XmlTextWriter
+        Dim LegacyFiles As New ArrayList
 
 
         Try
@@ -521,7 +522,7 @@ Public Module TPReportsOther
                         QElement.SetAttribute("value", "")
                         ' A null slide type becomes "Q" and gets no demo attribute. Only "D" sets
                         ' demo to "True".
-                        QElement.SetAttribute("type", IIf(IsDBNull(VFPRead("slidetype")) = True, "Q", Trim(VFPRead("slidetype"))))
+                        QElement.SetAttribute("type", IIf(IsDBNull(VFPRead("slidetype")) = True, "Q", Trim(VFPRead("slidetype").ToString)))
                         If IsDBNull(VFPRead("slidetype")) = False Then QElement.SetAttribute("demo", IIf(VFPRead("slidetype") = "D", "True", "False"))
 
                         ReadElement = oDoc.CreateElement("topic")
@@ -532,25 +533,25 @@ Public Module TPReportsOther
                         ReadElement = oDoc.CreateElement("ppt")
                         QElement.AppendChild(ReadElement)
                         ReadElement.SetAttribute("id", Trim(VFPRead("presuniqueid")))
-                        ReadElement.InnerText = IIf(IsDBNull(VFPRead("pptpresnam")) = True, "", CXMLStr(VFPRead("pptpresnam")))
+                        ReadElement.InnerText = IIf(IsDBNull(VFPRead("pptpresnam")) = True, "", CXMLStr(VFPRead("pptpresnam").ToString))
 
                         ReadElement = oDoc.CreateElement("text")
                         QElement.AppendChild(ReadElement)
-                        ReadElement.InnerText = IIf(IsDBNull(VFPRead("question")) = True, "", CXMLStr(VFPRead("question")))
+                        ReadElement.InnerText = IIf(IsDBNull(VFPRead("question")) = True, "", CXMLStr(VFPRead("question").ToString))
 
                         ReadElement = oDoc.CreateElement("alias")
                         QElement.AppendChild(ReadElement)
-                        ReadElement.InnerText = IIf(IsDBNull(VFPRead("title")) = True, "", CXMLStr(VFPRead("title")))
+                        ReadElement.InnerText = IIf(IsDBNull(VFPRead("title")) = True, "", CXMLStr(VFPRead("title").ToString))
 
                         ReadElement = oDoc.CreateElement("date")
                         QElement.AppendChild(ReadElement)
                         ' A null timestamp falls back to the current date and time. Both formats
                         ' follow the current culture.
-                        ReadElement.InnerText = IIf(IsDBNull(VFPRead("datetime")) = True, Now.ToShortDateString, System.Convert.ToDateTime(VFPRead("datetime")).ToShortDateString)
+                        ReadElement.InnerText = System.Convert.ToDateTime(IIf(IsDBNull(VFPRead("datetime")) = True, Now, VFPRead("datetime"))).ToShortDateString
 
                         ReadElement = oDoc.CreateElement("time")
                         QElement.AppendChild(ReadElement)
-                        ReadElement.InnerText = IIf(IsDBNull(VFPRead("datetime")) = True, Now.ToLongTimeString, System.Convert.ToDateTime(VFPRead("datetime")).ToLongTimeString)
+                        ReadElement.InnerText = System.Convert.ToDateTime(IIf(IsDBNull(VFPRead("datetime")) = True, Now, VFPRead("datetime"))).ToLongTimeString
 
                         ReadElement = oDoc.CreateElement("answers")
                         QElement.AppendChild(ReadElement)
@@ -626,8 +627,10 @@ Public Module TPReportsOther
 
                             If Bundle = False Then
                                 Resp(i, 0) = ResponsePart(0)
-                                Resp(i, 1) = ResponsePart(1)
-                                Resp(i, 2) = ResponsePart(2)
+                                If UBound(ResponsePart) >= 2 Then
+                                    Resp(i, 1) = ResponsePart(1)
+                                    Resp(i, 2) = ResponsePart(2)
+                                End If
                             End If
                         Next
                         Bundle = True
@@ -668,7 +671,7 @@ Public Module TPReportsOther
 
                             ReadElement = oDoc.CreateElement("ztitle")
                             QElement.AppendChild(ReadElement)
-                            ReadElement.InnerText = IIf(IsDBNull(VFPRead("ztitle")) = True, "", CXMLStr(VFPRead("ztitle")))
+                            ReadElement.InnerText = IIf(IsDBNull(VFPRead("ztitle")) = True, "", CXMLStr(VFPRead("ztitle").ToString))
 
                             ReadElement = oDoc.CreateElement("items")
                             QElement.AppendChild(ReadElement)
@@ -730,7 +733,7 @@ Public Module TPReportsOther
                     End If
 
                     ' The result is True once the question pass finishes. A later exception goes
-                    ' to the Catch but leaves this result unchanged.
+                    ' to the Catch, which sets the result to False.
                     tpzConvert = True
                 Else
                     tpzConvert = False
@@ -743,9 +746,9 @@ Public Module TPReportsOther
             VFPCnt.Close()
             VFPCnt2.Close()
 
-            ' Legacy database files are deleted once their data is in the document. This extension
-            ' list must match the one in tpzNeedsConverted. If several .xls files exist, the last
-            ' one listed wins.
+            ' Legacy database files are listed here and deleted once the session document is saved.
+            ' This extension list must match the one in tpzNeedsConverted. If several .xls files
+            ' exist, the last one listed wins.
             For i = 0 To UBound(FilePaths)
 
                 If FilePaths(i).Length > 2 Then
@@ -753,7 +756,7 @@ Public Module TPReportsOther
 
                         Case "bak", "dcx", "dbc", "dbt", "dbf", "fpt", "cdx", "dct", "tbk"
 
-                            System.IO.File.Delete(FilePaths(i))
+                            LegacyFiles.Add(FilePaths(i))
 
                         Case "xls"
                             XLSPath = FilePaths(i)
@@ -843,9 +846,26 @@ Public Module TPReportsOther
             XMLTxtWr.Close()
             XMLTxtWr = Nothing
 
+            For i = 0 To LegacyFiles.Count - 1
+                System.IO.File.Delete(LegacyFiles(i))
+            Next i
+
         Catch eX As System.Exception
+            tpzConvert = False
             MessageBox.Show(eX.ToString)
         End Try
+        If Not XMLTxtWr Is Nothing Then XMLTxtWr.Close()
+        If Not VFPCnt Is Nothing Then VFPCnt.Close()
+        If Not VFPCnt2 Is Nothing Then VFPCnt2.Close()
+        If Not XL Is Nothing Then
+            Try
+                XL.DisplayAlerts = False
+                XL.Quit()
+            Catch
+            End Try
+            ReleaseCOMObjects(WS)
+            ReleaseCOMObjects(XL)
+        End If
         VFPCnt = Nothing
         VFPCnt2 = Nothing
         VFPRead = Nothing
@@ -1155,6 +1175,7 @@ Public Module TPReportsOther
             oDoc.Load(Path & "\TPSession.xml")
         Catch eX As System.Exception
             MessageBox.Show(eX.ToString)
+            Exit Sub
         End Try
 
         m_DontFillEditAnswers = True

@@ -143,6 +143,7 @@ Namespace Microsoft.Office.Interop.Excel
             End Set
         End Property
         Public Property CutCopyMode As Object
+        Public Property DisplayAlerts As Boolean = True
 
         ' The version of this stand-in.
         Public ReadOnly Property Version As String

@@ -126,6 +126,7 @@ Partial Public Class frmMain
 				j = j + 1
 			Next
 			ReDim m_sItemOrder(0)
+			m_bUseOrder = False
 			j = 0
 			xnodeparts = XMLDoc.DocumentElement.SelectSingleNode("exportorder")
 			For Each cnode In xnodeparts
@@ -138,7 +139,7 @@ Partial Public Class frmMain
 				m_sItemOrder(j).Index = CInt(cnode.GetAttribute("index"))
 				j = j + 1
 				' m_bUseOrder is set only when at least one child exists. An empty list leaves it
-				' unchanged.
+				' False.
 				m_bUseOrder = True
 			Next
 			xnodeparts = XMLDoc.DocumentElement.SelectSingleNode("qualifier")
@@ -268,6 +269,7 @@ Partial Public Class frmMain
 					
 			End Select
 			
+			m_tExport.ScoreFormat = Val(strValue)
 			Dim arrdiv(4) As String
 			arrdiv(0) = xnodeparts.GetAttribute("alow")
 			arrdiv(1) = xnodeparts.GetAttribute("blow")
@@ -337,12 +339,12 @@ Partial Public Class frmMain
 				' reads a line of text from the input file
 				strValue = oRead.ReadLine
 				
-				' When the file runs out of lines, the method leaves here. Settings from the lines
+				' When the file runs out of lines, the loop ends here. Settings from the lines
 				' already read stay applied.
 				If strValue Is Nothing Then
 					
 					Me.Cursor = System.Windows.Forms.Cursors.Default
-					Exit Sub
+					Exit Do
 				End If
 				sLine = Split(strValue, "|")
 				System.Windows.Forms.Application.DoEvents()
@@ -645,10 +647,17 @@ Partial Public Class frmMain
 			oRead.Close()
 			oRead = Nothing
 			m_bInScheme = False
+			If bBreak Then
+				MsgBox(DISPLAYTEXT("ApSchemesInval"), MsgBoxStyle.Information, DISPLAYTEXT("TP-Reps"))
+				m_sCurScheme = "none"
+				lblCurScheme.Text = DISPLAYTEXT("ApSchemesNone")
+				lblCurScheme2.Text = DISPLAYTEXT("ApSchemesNone")
+			End If
 			Me.Cursor = System.Windows.Forms.Cursors.Default
 			System.Windows.Forms.Application.DoEvents()
 			Exit Sub
 		End Try
+		m_bInScheme = False
 		
 		Me.Cursor = System.Windows.Forms.Cursors.Default
 		

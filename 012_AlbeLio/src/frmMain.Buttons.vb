@@ -355,7 +355,7 @@ Partial Public Class frmMain
                 'it's possible for the current Free Response Voting to be pending.
 
                 'If no correct / incorrect keywords exist, ( either none OR pending ), mention this as well
-                If xKeywords.GetAttribute("value") = "" Then
+                If xKeywords.GetAttribute("value") = "" Or xKeywords.GetAttribute("value") = "No Value" Then
                     lblEditAnsInfo.Text = CStr(DISPLAYTEXT.Item("EQViewNoKVal"))
                 Else
                     ' The value is compared upper-cased, so "correct" and "Correct" read the same;
@@ -520,6 +520,7 @@ Partial Public Class frmMain
         If xQuestionNode.GetAttribute("type") = "F" Then
             'Set value of Keywords
             xTrueFalse = xQuestionNode.SelectSingleNode("keywords")
+            If Not xTrueFalse.GetAttribute("value") = "Correct" Then m_bSessionEdited = True
             xTrueFalse.SetAttribute("value", "Correct")
         ElseIf Not xCorrectAnswer Is Nothing Then
             ' Every answer node whose text equals any selected row is updated; Exit For only
@@ -576,6 +577,7 @@ Partial Public Class frmMain
         If xQuestionNode.GetAttribute("type") = "F" Then
             'Set value of Keywords
             xTrueFalse = xQuestionNode.SelectSingleNode("keywords")
+            If Not xTrueFalse.GetAttribute("value") = "Incorrect" Then m_bSessionEdited = True
             xTrueFalse.SetAttribute("value", "Incorrect")
         ElseIf Not xCorrectAnswer Is Nothing Then
             For Each xCorrAnsText In xCorrectAnswer.ChildNodes

@@ -88,7 +88,8 @@ Partial Public Class frmMain
 		End If
 		MenuItem2.Enabled = True
 		
-		' This assumes an item is selected, because SelectedItems(0) fails on an empty selection.
+		' With no item selected there is no question to inspect, so the menu is left as it is.
+		If EditQuesView.SelectedItems.Count = 0 Then Exit Sub
 		If m_oNode(EditQuesView.SelectedItems.Item(0).Index).GetAttribute("demo").ToUpper() = "TRUE" Then
 			MenuItem1.Visible = True
 			MenuItem2.Visible = False
@@ -329,7 +330,7 @@ Partial Public Class frmMain
                                       ' element twice if several entries match.
                                       For Each oGroupItem In oParticipant.ChildNodes
                                         If oGroupItem.Name = "group" Then
-                                          If oGroupItem.InnerText = sCTitle Then
+                                          If oGroupItem.GetAttribute("name") = sCTitle Then
                                             'GROUP EXISTS
                                             bFound = True
                                             Exit For

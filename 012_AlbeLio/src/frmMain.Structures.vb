@@ -453,7 +453,8 @@ Partial Public Class frmMain
                     ' Escape always goes to the Cancel handler, whatever panel is shown.
                     btnCancel_Click(sender, e)
             End Select
-        Catch
+        Catch ex As Exception
+            MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
 
         End Try
     End Sub

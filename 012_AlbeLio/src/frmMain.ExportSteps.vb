@@ -480,6 +480,7 @@ Partial Public Class frmMain
             xmlQuestions.Load(sFilePath & "\TPSession.xml")
         Catch excep As Exception
             MessageBox.Show(excep.ToString)
+            Exit Function
         End Try
 
         ' The session file is read on every call, but parsing happens only the first time. Later

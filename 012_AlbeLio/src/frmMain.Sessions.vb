@@ -9,7 +9,7 @@ Partial Public Class frmMain
         Dim j As Integer
         Dim sSettingsPath As String
         Dim xmlSess As XmlDocument
-        Dim bPartInfo As Boolean
+        Dim bPartInfo As Boolean = False
 
         ' Part info is loaded once; later calls return at once until PartLoaded is cleared
         ' elsewhere.
@@ -25,9 +25,10 @@ Partial Public Class frmMain
             xmlSess.Load(sSettingsPath & "\TPSession.xml")
 
         Catch e As Exception
-            ' If the load fails, the message is shown and the steps below still run against the
-            ' empty document, and PartLoaded is still set.
+            ' If the load fails, the message is shown, the steps below are skipped and PartLoaded
+            ' stays clear.
             MessageBox.Show(e.ToString)
+            xmlSess = Nothing
         End Try
 
         If Not xmlSess Is Nothing Then
@@ -61,6 +62,7 @@ Partial Public Class frmMain
 
             Partview.Visible = True
             Partview.Refresh()
+            bPartInfo = True
         End If
 
         xmlSess = Nothing
@@ -104,8 +106,16 @@ Partial Public Class frmMain
 
                     'Run through each location that has responded
                     lCurLoc = Array.IndexOf(m_tCurPartList.LocIndex, sRsps(0))
-                    If (lCurLoc > 32) Then
-                        ReDim Preserve lLast(lCurLoc, 1)
+                    If (lCurLoc > UBound(lLast, 1)) Then
+                        Dim lGrown(lCurLoc, 1) As Long
+                        For k = 0 To UBound(lLast, 1)
+                            lGrown(k, 0) = lLast(k, 0)
+                            lGrown(k, 1) = lLast(k, 1)
+                        Next k
+                        For k = UBound(lLast, 1) + 1 To lCurLoc
+                            lGrown(k, 1) = -1
+                        Next k
+                        lLast = lGrown
                     End If
                     'LR coming from question
                     lResponse = CLng(sRsps(1))

@@ -380,6 +380,9 @@ Partial Public Class frmMain
                 ' Current Session folder instead of being unzipped.
                 If CurView.SelectedItems.Item(0).Text = DISPLAYTEXT.Item("CurSess") Then
                     System.IO.File.Copy(USERAPPDATA & "\Current Session\TPSession.xml", USERAPPDATA & "\Temp\TPSession.xml")
+                    If System.IO.File.Exists(USERAPPDATA & "\Current Report\TPParticipantList.xml") Then
+                        System.IO.File.Copy(USERAPPDATA & "\Current Report\TPParticipantList.xml", USERAPPDATA & "\Temp\TPParticipantList.xml")
+                    End If
                 ElseIf CurView.Name = "SessionView" Then
                     If System.IO.File.Exists(m_sMyDocs & "\Sessions\" & CurView.SelectedItems.Item(0).Text) = False Then
                         MsgBox(DISPLAYTEXT.Item("SessViewF5Key"), MsgBoxStyle.Information, DISPLAYTEXT.Item("TP-Reps"))
@@ -407,7 +410,7 @@ Partial Public Class frmMain
                     ' suffix becomes "Quiz" followed by the suffix.
                     Me.SaveFileDialog1.FileName = Replace(CurView.SelectedItems.Item(0).Text & DISPLAYTEXT.Item("ExpXML_Sess"), ".tpz", "")
                 Else
-                    If System.IO.File.Exists(USERAPPDATA & "\Current Report\TPParticipantList.xml") = False Then
+                    If System.IO.File.Exists(USERAPPDATA & "\Temp\TPParticipantList.xml") = False Then
                         MsgBox(DISPLAYTEXT.Item("ExpXMLPListNotFound"), MsgBoxStyle.Information, DISPLAYTEXT.Item("Turning"))
                         Exit Sub
                     End If

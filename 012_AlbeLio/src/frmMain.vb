@@ -23,7 +23,7 @@ Partial Public Class frmMain
     <System.Runtime.InteropServices.DllImport("user32", _
     CharSet:=System.Runtime.InteropServices.CharSet.Ansi, SetLastError:=True, _
     ExactSpelling:=True, EntryPoint:="OpenIcon")> _
-    Public Shared Function OpenIcon(ByVal hwnd As Long) As Long
+    Public Shared Function OpenIcon(ByVal hwnd As IntPtr) As Integer
 
     End Function
 
@@ -35,7 +35,7 @@ Partial Public Class frmMain
     <System.Runtime.InteropServices.DllImport("user32", _
     CharSet:=System.Runtime.InteropServices.CharSet.Ansi, SetLastError:=True, _
     ExactSpelling:=True, EntryPoint:="SetForegroundWindow")> _
-    Public Shared Function SetForegroundWindow(ByVal hwnd As Long) As Long
+    Public Shared Function SetForegroundWindow(ByVal hwnd As IntPtr) As Integer
 
     End Function
 

@@ -78,6 +78,7 @@ Public Class TPParticipantListWizard
     Function ShowWizard(ByVal Locations As String(,)) As String
         Dim oFrm As New frmPList(Locations)
         oFrm.ShowDialog()
+        oFrm.Dispose()
         oFrm = Nothing
         ' This is read after the modal dialog closes, from the shared field the form left set.
         Return PListData.m_sPListName

@@ -31,6 +31,11 @@ Friend Class frmInput
     ''' </summary>
     Private m_bStandard As Boolean = True
 
+    ''' <summary>
+    ''' Set True only when the dialog is closed with OK.
+    ''' </summary>
+    Private m_bAccepted As Boolean = False
+
 #End Region
 
 #Region " Form Methods "
@@ -52,8 +57,10 @@ Friend Class frmInput
         pnlRange.Visible = False
         txtInput.Visible = True
         tmrFocus.Start()
+        m_bAccepted = False
         Me.ShowDialog(Owner)
-        ' Cancel clears txtInput, so an aborted dialog returns an empty string.
+        ' Closing without OK clears txtInput, so an aborted dialog returns an empty string.
+        If Not m_bAccepted Then txtInput.Text = ""
         Return txtInput.Text
     End Function
 
@@ -137,6 +144,7 @@ Friend Class frmInput
     End Sub
 
     Private Sub btnOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnOK.Click
+        m_bAccepted = True
         Me.Close()
     End Sub
 

@@ -24,6 +24,8 @@ Partial Friend Class frmPList
         e.Graphics.FillPath(pthGrBrush, mPath)
 
         'Draw the bottom ellipse
+        mPath.Dispose()
+        pthGrBrush.Dispose()
         mPath = New Drawing2D.GraphicsPath
         mPath.AddEllipse(0 - CInt(Me.Height / 8), Me.Height - CInt(Me.Height / 4), CInt(Me.Height / 4), CInt(Me.Height / 4))
         pthGrBrush = New Drawing2D.PathGradientBrush(mPath)
@@ -35,21 +37,29 @@ Partial Friend Class frmPList
         'Draw the outer bounds of the form
         oRegion = New RectangleF(-18, -77, Me.Width, Me.Height)
         oBrush = Brushes.Black
-        e.Graphics.FillRegion(oBrush, GetRoundedRect(oRegion, 12))
+        Using oRgn As Region = GetRoundedRect(oRegion, 12)
+            e.Graphics.FillRegion(oBrush, oRgn)
+        End Using
         'Fill the form with white
         oRegion = New RectangleF(-18, -77, Me.Width - 1, Me.Height - 1)
         oBrush = Brushes.White
-        e.Graphics.FillRegion(oBrush, GetRoundedRect(oRegion, 12))
+        Using oRgn As Region = GetRoundedRect(oRegion, 12)
+            e.Graphics.FillRegion(oBrush, oRgn)
+        End Using
 
         'Draw the custom added picture box
         oRegion = New RectangleF(Me.Width - (Me.Width - 12), Me.Height - (66), Me.Width, Me.Height / 4)
         oBrush = Brushes.Black
-        e.Graphics.FillRegion(oBrush, GetRoundedRect(oRegion, 7))
+        Using oRgn As Region = GetRoundedRect(oRegion, 7)
+            e.Graphics.FillRegion(oBrush, oRgn)
+        End Using
 
         'Fill that picture box with blue
         oRegion = New RectangleF(Me.Width - (Me.Width - 12) + 1, Me.Height - (66) + 1, Me.Width, Me.Height / 4)
         oBrush = New SolidBrush(Color.FromArgb(51, 153, 255))
-        e.Graphics.FillRegion(oBrush, GetRoundedRect(oRegion, 7))
+        Using oRgn As Region = GetRoundedRect(oRegion, 7)
+            e.Graphics.FillRegion(oBrush, oRgn)
+        End Using
 
         ' At this point oBrush is the SolidBrush created above, so no shared stock brush is
         ' disposed.
@@ -272,7 +282,10 @@ Partial Friend Class frmPList
                                                     m_sCustomName))
                     ' InputBox returns "" on Cancel, so the wizard stays on step 1.
                     If m_sCustomName = "" Then Exit Sub
-                    If HasInvalidChars(m_sCustomName) = True Then Exit Sub
+                    If HasInvalidChars(m_sCustomName) = True Then
+                        m_sCustomName = ""
+                        Exit Sub
+                    End If
                     Dim lCtrNewTemp As Integer = 2
                     Dim sNewTempName As String = m_oSettings.TEMPLATEPATH & "\" & m_sCustomName & ".tpc"
                     Do While File.Exists(sNewTempName) = True

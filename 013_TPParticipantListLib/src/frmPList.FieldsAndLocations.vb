@@ -113,6 +113,7 @@ Partial Friend Class frmPList
                 Next
                 lstFieldsAdded.ContextMenu = Nothing
             Case 3
+                m_bModified = True
                 GroupsView.Items.Clear()
                 GroupsView.ContextMenu = Nothing
         End Select

@@ -56,7 +56,7 @@ Partial Friend Class frmPList
     End Sub
 
     Private Sub btnRemoveGroup_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnRemoveGroup.Click
-        If (GroupsView.CheckedIndices.Count > 0) Then
+        If (GroupsView.SelectedIndices.Count > 0) Then
             m_bModified = True
             ' Walk the selected indices from last to first, so removing an item does not shift the
             ' indices still to be visited.
@@ -416,6 +416,13 @@ Partial Friend Class frmPList
         Catch ex As Exception
             ' Any failure while building or writing shows the exception and returns False.
             bHeadResult = False
+            If xmlTWriter IsNot Nothing Then
+                Try
+                    xmlTWriter.Close()
+                Catch
+                End Try
+                xmlTWriter = Nothing
+            End If
             MessageBox.Show(ex.ToString)
         End Try
         xmlOut = Nothing

@@ -105,7 +105,7 @@ Partial Friend Class frmPList
         ToolTip1.SetToolTip(btnCustom, Language.DISPLAYTEXT("plwiz-TTipCustom"))
         ToolTip1.SetToolTip(lblCName, Language.DISPLAYTEXT("plwiz-TTipChangeVal"))
         ToolTip1.SetToolTip(lblCPartNum, Language.DISPLAYTEXT("plwiz-TTipChangeVal"))
-        ToolTip1.SetToolTip(lblCFieldNum, Language.DISPLAYTEXT("plwiz-TTipChangeVal"))
+        ToolTip1.SetToolTip(lblCGroupNum, Language.DISPLAYTEXT("plwiz-TTipChangeVal"))
         ToolTip1.SetToolTip(lblCFieldNum, Language.DISPLAYTEXT("plwiz-TTipChangeVal"))
 
         ' initialize your pointer to one of the templates

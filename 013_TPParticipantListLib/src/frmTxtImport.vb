@@ -31,6 +31,9 @@ Friend Class frmTxtImport
         End If
 
         m_sInput = FileText
+        If m_sInput.IndexOf(vbCr) = -1 Then
+            m_sInput = m_sInput.Replace(vbLf, vbCrLf)
+        End If
         ' Ensures the text ends in a line break, so the last line still counts as a row.
         If Not m_sInput.EndsWith(vbCr) And Not m_sInput.EndsWith(vbLf) And Not m_sInput.EndsWith(vbCrLf) Then
             m_sInput = CStr(m_sInput & vbCrLf)
@@ -175,9 +178,11 @@ Friend Class frmTxtImport
             PVGridView.ColumnCount = 50
             PVGridView.RowCount = iNewRowS
 
-            ' The qualifier, delimiter and qualifier together are turned into a tab, and stray
-            ' qualifiers are removed next. For example, "a","b" becomes a, tab, b.
-            If m_sInput.IndexOf(sTQ & sDelimiter & sTQ) > -1 Then
+            ' With a qualifier, each delimiter outside qualifiers is turned into a tab and the
+            ' qualifiers are removed. For example, "a",2,"b" becomes a, tab, 2, tab, b.
+            If sTQ <> "" AndAlso sDelimiter <> "" Then
+                sOutput = QualifiedToTabs(m_sInput, sDelimiter, sTQ)
+            ElseIf sTQ & sDelimiter & sTQ <> "" AndAlso m_sInput.IndexOf(sTQ & sDelimiter & sTQ) > -1 Then
                 sOutput = CStr(m_sInput.Replace(CStr(sTQ & sDelimiter & sTQ), vbTab))
             Else
                 sOutput = m_sInput
@@ -229,6 +234,25 @@ Friend Class frmTxtImport
         Me.Close()
     End Sub
 
+    Private Function QualifiedToTabs(ByVal sText As String, ByVal sDelim As String, ByVal sQual As String) As String
+        Dim sb As New System.Text.StringBuilder()
+        Dim bQuoted As Boolean = False
+        Dim i As Integer = 0
+        Do While i < sText.Length
+            If String.CompareOrdinal(sText, i, sQual, 0, sQual.Length) = 0 Then
+                bQuoted = Not bQuoted
+                i = i + sQual.Length
+            ElseIf Not bQuoted AndAlso String.CompareOrdinal(sText, i, sDelim, 0, sDelim.Length) = 0 Then
+                sb.Append(vbTab)
+                i = i + sDelim.Length
+            Else
+                sb.Append(sText(i))
+                i = i + 1
+            End If
+        Loop
+        Return sb.ToString()
+    End Function
+
     Private Sub paste2grid()
         '----- copy text to the grid
 
@@ -257,6 +281,9 @@ Friend Class frmTxtImport
             If iNewRow <= PVGridView.Rows.Count - 1 Then
                 iCol = 0
                 sValues = Split(sArray(iNewRow), vbTab)
+                If sValues.Length > PVGridView.ColumnCount Then
+                    PVGridView.ColumnCount = sValues.Length
+                End If
                 For i = 0 To sValues.Length - 1
                     PVGridView.Rows(iRow).Cells(iCol).Value = VB.Replace(VB.Replace(sValues(i), vbCr, ""), vbLf, "")
                     iCol = iCol + 1

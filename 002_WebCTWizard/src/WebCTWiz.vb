@@ -159,6 +159,8 @@ Public Class WebCTWiz
         GDBrush.CenterColor = Color.FromArgb(239, 150, 21)
         e.Graphics.FillPath(GDBrush, GDPath)
 
+        GDPath.Dispose()
+        GDBrush.Dispose()
         'brush bottom left
         GDPath = New Drawing.Drawing2D.GraphicsPath
         GDPath.AddEllipse(-CInt(Me.Height / 8), Me.Height - CInt(Me.Height / 4), CInt(Me.Height / 4), CInt(Me.Height / 4))
@@ -172,24 +174,32 @@ Public Class WebCTWiz
         'Black Outline
         Dim RectF As New RectangleF(-18, -77, Me.Width, Me.Height)
         Dim ThisBrush As Brush = Brushes.Black
-        e.Graphics.FillRegion(ThisBrush, GetRoundedRect(RectF, 12))
+        Using rgn As Region = GetRoundedRect(RectF, 12)
+            e.Graphics.FillRegion(ThisBrush, rgn)
+        End Using
 
 
         'Inside Color
         RectF = New RectangleF(-18, -77, Me.Width - 1, Me.Height - 1)
         ThisBrush = Brushes.White
-        e.Graphics.FillRegion(ThisBrush, GetRoundedRect(RectF, 12))
+        Using rgn As Region = GetRoundedRect(RectF, 12)
+            e.Graphics.FillRegion(ThisBrush, rgn)
+        End Using
 
         'Black Shadow
         RectF = New RectangleF(Me.Width - (Me.Width - 12), Me.Height - (66), Me.Width, Me.Height / 4)
         ThisBrush = Brushes.Black
-        e.Graphics.FillRegion(ThisBrush, GetRoundedRect(RectF, 7))
+        Using rgn As Region = GetRoundedRect(RectF, 7)
+            e.Graphics.FillRegion(ThisBrush, rgn)
+        End Using
 
 
         'Fill Shadow
         RectF = New RectangleF(Me.Width - (Me.Width - 12) + 1, Me.Height - (66 - 1), Me.Width, Me.Height / 4)
         ThisBrush = New SolidBrush(Color.FromArgb(51, 153, 255))
-        e.Graphics.FillRegion(ThisBrush, GetRoundedRect(RectF, 7))
+        Using rgn As Region = GetRoundedRect(RectF, 7)
+            e.Graphics.FillRegion(ThisBrush, rgn)
+        End Using
 
 
 
@@ -272,7 +282,9 @@ Public Class WebCTWiz
             .CloseFigure()
         End With
         ' return the rounded rectangle region 
-        Return New Region(Path)
+        Dim rgn As New Region(Path)
+        Path.Dispose()
+        Return rgn
     End Function
 
     Private Function GetCapsule(ByVal BaseRect As RectangleF) As Region
@@ -313,7 +325,9 @@ Public Class WebCTWiz
                 .CloseFigure()
             End Try
         End With
-        Return New Region(Path)
+        Dim rgn As New Region(Path)
+        Path.Dispose()
+        Return rgn
     End Function
 
     ''' <summary>
@@ -1026,7 +1040,11 @@ Public Class WebCTWiz
                             For i As Integer = 0 To CurInfo(ind).EndKey - CurInfo(ind).StartKey
                                 Select Case item.GetAttribute("type")
                                     Case "E", "F"
-                                        CurInfo(ind).PartResps(qStart).Responses &= resp(i) & ";"
+                                        If i <= UBound(resp) Then
+                                            CurInfo(ind).PartResps(qStart).Responses &= resp(i) & ";"
+                                        Else
+                                            CurInfo(ind).PartResps(qStart).Responses &= "-;"
+                                        End If
                                     Case "M"
                                         CurInfo(ind).PartResps(qStart).Responses &= "-;"
                                     Case Else
@@ -1042,9 +1060,8 @@ Public Class WebCTWiz
                                                     If Not Graded Then
                                                         CurInfo(ind).PartResps(qStart).Responses &= CStr(sans) & ";"
                                                     Else
-                                                        ' Key presses beyond the defined choices add
-                                                        ' nothing, not even a "-;", to this question's
-                                                        ' entry.
+                                                        ' Key presses beyond the defined choices are
+                                                        ' stored as they are, without a marker.
                                                         If sans - 1 <= UBound(sChoice) Then
                                                             strans = sChoice(sans - 1)
                                                             Select Case strans
@@ -1087,6 +1104,8 @@ Public Class WebCTWiz
                                                                     End If
                                                                     CurInfo(ind).PartResps(qStart).PTotal += pts
                                                             End Select
+                                                        Else
+                                                            CurInfo(ind).PartResps(qStart).Responses &= CStr(sans) & ";"
                                                         End If
                                                     End If
                                                 Else
@@ -1168,7 +1187,7 @@ Public Class WebCTWiz
                                                     ' Drops the trailing comma. For example "1 c,3 c,"
                                                     ' becomes "1 c,3 c", stored as one
                                                     ' semicolon-terminated entry.
-                                                    respchar = Strings.Left(respchar, Len(respchar) - 1)
+                                                    If Len(respchar) > 0 Then respchar = Strings.Left(respchar, Len(respchar) - 1)
                                                     CurInfo(ind).PartResps(qStart).Responses &= respchar & ";"
                                                 End If
                                             Else
@@ -1209,7 +1228,7 @@ Public Class WebCTWiz
                     ' A trailing ";" makes Split return one extra empty element. Example: "1;2;"
                     ' has UBound 2. With qnum 4 that gives nCans 2, making "1;2;-;-;", which has
                     ' four entries.
-                    If UBound(resparray) + 1 < qnum Then
+                    If UBound(resparray) < qnum Then
                         nCans = qnum - UBound(resparray)
                         For j As Integer = 1 To nCans
                             CurInfo(i).PartResps(ii).Responses &= "-;"

@@ -153,8 +153,8 @@ Public Class ImportWebCT
                 Dim sXMLSchema As String = ""
                 sXMLSchema = "<tplogin>" & _
                 "<WebCT>" & _
-                "<ip>" & Server.Text & "</ip>" & _
-                "<port>" & PNumber.Text & "</port>" & _
+                "<ip>" & System.Security.SecurityElement.Escape(Server.Text) & "</ip>" & _
+                "<port>" & System.Security.SecurityElement.Escape(PNumber.Text) & "</port>" & _
                 "</WebCT>" & _
                 "</tplogin>"
                 oXMLDoc.LoadXml(sXMLSchema)

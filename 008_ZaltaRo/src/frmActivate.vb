@@ -524,6 +524,8 @@ Partial Class frmActivate
         pthBrush.SurroundColors = colBlend
         pthBrush.CenterColor = Color.FromArgb(239, 150, 21)
         e.Graphics.FillPath(pthBrush, pth)
+        pth.Dispose()
+        pthBrush.Dispose()
         'Draw UL
         pth = New System.Drawing.Drawing2D.GraphicsPath
         pth.AddEllipse(0 - CInt(Me.Height / 8), Me.Height - CInt(Me.Height / 4), CInt(Me.Height / 4), CInt(Me.Height / 4))
@@ -535,16 +537,24 @@ Partial Class frmActivate
         'Draw Rounded Rect
         rF = New RectangleF(-18, -77, Me.Width, Me.Height)
         rBrush = Brushes.Black
-        e.Graphics.FillRegion(rBrush, GetRoundedRect(rF, 12))
+        Using rgn As Region = GetRoundedRect(rF, 12)
+            e.Graphics.FillRegion(rBrush, rgn)
+        End Using
         rF = New RectangleF(-18, -77, Me.Width - 1, Me.Height - 1)
         rBrush = Brushes.White
-        e.Graphics.FillRegion(rBrush, GetRoundedRect(rF, 12))
+        Using rgn As Region = GetRoundedRect(rF, 12)
+            e.Graphics.FillRegion(rBrush, rgn)
+        End Using
         rF = New RectangleF(Me.Width - (Me.Width - 12), Me.Height - 66, Me.Width, Me.Height / 4)
         rBrush = Brushes.Black
-        e.Graphics.FillRegion(rBrush, GetRoundedRect(rF, 7))
+        Using rgn As Region = GetRoundedRect(rF, 7)
+            e.Graphics.FillRegion(rBrush, rgn)
+        End Using
         rF = New RectangleF(Me.Width - (Me.Width - 12) + 1, Me.Height - 66 + 1, Me.Width, Me.Height / 4)
         rBrush = New System.Drawing.SolidBrush(Color.FromArgb(51, 153, 255))
-        e.Graphics.FillRegion(rBrush, GetRoundedRect(rF, 7))
+        Using rgn As Region = GetRoundedRect(rF, 7)
+            e.Graphics.FillRegion(rBrush, rgn)
+        End Using
 
         pth.Dispose() : pthBrush.Dispose() : rBrush.Dispose()
     End Sub
@@ -587,7 +597,9 @@ Partial Class frmActivate
             .AddArc(ArcRect, 90, 90)
             .CloseFigure()
         End With
-        Return New Region(Path)
+        Dim rgn As New Region(Path)
+        Path.Dispose()
+        Return rgn
     End Function
     Private Function GetCapsule(ByVal BaseRect As RectangleF) As Region
         Dim Diameter As Single
@@ -619,7 +631,9 @@ Partial Class frmActivate
                 .CloseFigure()
             End Try
         End With
-        Return New Region(Path)
+        Dim rgn As New Region(Path)
+        Path.Dispose()
+        Return rgn
     End Function
     Private Sub frmActivate_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
         Me.Invalidate()

@@ -46,10 +46,14 @@ Partial Public Module ReportingMethods
         ' the default cursor.
         Cursor.Current = Cursors.WaitCursor
         Try
-            ' A load failure is shown to the user but does not stop the method.
+            ' A load failure is shown to the user, then Excel is quit and no report is built.
             xmlDoc.Load(Path & "\TPSession.xml")
         Catch ex As Exception
             MessageBox.Show(ex.ToString())
+            ExcelApp.Quit()
+            ReleaseCOMObjects(ExcelApp)
+            Cursor.Current = Cursors.Default
+            Exit Sub
         End Try
         Dim iRespFieldCounter As Integer
         Dim iCorrectFieldCounter As Integer
@@ -794,6 +798,7 @@ Partial Public Module ReportingMethods
         If Bundled Then
             ExcelApp.ActiveWorkbook.SaveAs(USERAPPDATA & "\Bundle\" & m_iReportBundNum & ".xls")
             ExcelApp.ActiveWorkbook.Close()
+            ExcelApp.Quit()
         Else
             ExcelApp.Visible = True
         End If

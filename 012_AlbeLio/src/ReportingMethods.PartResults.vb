@@ -56,6 +56,7 @@ Partial Public Module ReportingMethods
             XMLDoc.Load(Path & "\TPSession.xml")
         Catch ex As Exception
             MessageBox.Show(ex.ToString)
+            XMLDoc = Nothing
         End Try
         If XMLDoc IsNot Nothing Then
             FillPartInfo(PartList, XMLDoc)
@@ -388,6 +389,7 @@ Partial Public Module ReportingMethods
                     ' for the user.
                     xlApp.ActiveWorkbook._SaveAs(USERAPPDATA & "\Bundle\" & m_iReportBundNum & ".xls")
                     xlApp.ActiveWorkbook.Close()
+                    xlApp.Quit()
                 Else
                     xlApp.Visible = True
                 End If
@@ -416,6 +418,7 @@ Partial Public Module ReportingMethods
                 If Bundled Then
                     xlApp.ActiveWorkbook._SaveAs(USERAPPDATA & "\Bundle\" & m_iReportBundNum & ".xls")
                     xlApp.ActiveWorkbook.Close()
+                    xlApp.Quit()
                 Else
                     xlApp.Visible = True
                 End If

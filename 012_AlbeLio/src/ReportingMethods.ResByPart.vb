@@ -67,6 +67,7 @@ Partial Public Module ReportingMethods
             xmlTP.Load(Path & "\TPSession.xml")
         Catch ex As Exception
             MessageBox.Show(ex.ToString)
+            xmlTP = Nothing
         End Try
 
         If Not xmlTP Is Nothing Then
@@ -311,7 +312,7 @@ Partial Public Module ReportingMethods
                                                 ' The two sheets hidden at start-up are reused
                                                 ' first; a new sheet is added only once CurSheetNum
                                                 ' passes the sheet count.
-                                                If .ActiveWorkbook.Sheets.Count < CurSheetNum Then .ActiveWorkbook.Sheets.Add() 'add another sheet
+                                                If .ActiveWorkbook.Sheets.Count < CurSheetNum Then .ActiveWorkbook.Sheets.Add(After:=.ActiveWorkbook.Sheets(.ActiveWorkbook.Sheets.Count)) 'add another sheet
 
                                                 'Autofit responses column
                                                 oXLSheet.Columns("H").Autofit()
@@ -610,6 +611,7 @@ Partial Public Module ReportingMethods
                     'save the excel file as m_iReportBundNum.xls
                     oXLApp.ActiveWorkbook.SaveAs(USERAPPDATA & "\Bundle\" & m_iReportBundNum & ".xls")
                     oXLApp.ActiveWorkbook.Close()
+                    oXLApp.Quit()
                 Else
                     oXLApp.Visible = True
                 End If

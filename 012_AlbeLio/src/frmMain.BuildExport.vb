@@ -382,6 +382,8 @@ Partial Public Class frmMain
         b.CenterColor = Color.FromArgb(239, 150, 21)
         e.Graphics.FillPath(b, gp)
 
+        gp.Dispose()
+        b.Dispose()
         gp = New System.Drawing.Drawing2D.GraphicsPath
         ' This is a circle of a quarter of the height, centered on the left edge. For a height of
         ' 400 it is 100x100, centered at (0, 350).
@@ -394,25 +396,33 @@ Partial Public Class frmMain
 
         Dim newrect As New RectangleF(0 - 18, 0 - 77, Me.Width, Me.Height)
         NewBrush = Brushes.Black
-        e.Graphics.FillRegion(NewBrush, GetRoundedRect(newrect, 12.0))
+        Using rgn As Region = GetRoundedRect(newrect, 12.0)
+            e.Graphics.FillRegion(NewBrush, rgn)
+        End Using
 
         ' White is drawn one pixel smaller over black, which leaves a one-pixel black line on the
         ' right and bottom. The order of the two fills must stay as it is.
         newrect = New RectangleF(0 - 18, 0 - 77, Me.Width - 1, Me.Height - 1)
         NewBrush = Brushes.White
-        e.Graphics.FillRegion(NewBrush, GetRoundedRect(newrect, 12.0))
+        Using rgn As Region = GetRoundedRect(newrect, 12.0)
+            e.Graphics.FillRegion(NewBrush, rgn)
+        End Using
 
         newrect = New RectangleF(Me.Width - (Me.Width - 12), Me.Height - 66, Me.Width, Me.Height / 4)
         NewBrush = Brushes.Black
-        e.Graphics.FillRegion(NewBrush, GetRoundedRect(newrect, 7.0))
+        Using rgn As Region = GetRoundedRect(newrect, 7.0)
+            e.Graphics.FillRegion(NewBrush, rgn)
+        End Using
 
         ' The blue bar is shifted one pixel over the black one, which leaves a black line on its
         ' top and left.
         newrect = New RectangleF(Me.Width - (Me.Width - 12) + 1, Me.Height - 66 + 1, Me.Width, Me.Height / 4)
         NewBrush = New SolidBrush(Color.FromArgb(51, 153, 255))
-        e.Graphics.FillRegion(NewBrush, GetRoundedRect(newrect, 7.0))
+        Using rgn As Region = GetRoundedRect(newrect, 7.0)
+            e.Graphics.FillRegion(NewBrush, rgn)
+        End Using
 
-        ' Only the last path and gradient brush are disposed here.
+        ' The first path and gradient brush were disposed above; these are the second ones.
         gp.Dispose()
         b.Dispose()
         ' NewBrush holds stock brushes until the SolidBrush is created. Only that SolidBrush may
@@ -473,7 +483,9 @@ Partial Public Class frmMain
             .CloseFigure()
         End With
 
-        Return New Region(GraphPath)
+        Dim rgn As New Region(GraphPath)
+        GraphPath.Dispose()
+        Return rgn
     End Function
 
     ''' <summary>
@@ -511,7 +523,9 @@ Partial Public Class frmMain
             End Try
         End With
 
-        Return New Region(GraphPath)
+        Dim rgn As New Region(GraphPath)
+        GraphPath.Dispose()
+        Return rgn
     End Function
 
     Private Sub frmMain_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize

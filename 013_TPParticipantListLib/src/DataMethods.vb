@@ -364,6 +364,7 @@ Module DataMethods
                 'Create a new import form
                 tempForm = New frmTxtImport(sFileContent, sFilename)
                 tempForm.ShowDialog()
+                tempForm.Dispose()
                 tempForm = Nothing
             End If
         Catch oex As Exception

@@ -264,11 +264,12 @@ Public Class ParticipantListTests
         Assert.Equal("40", oJones.SelectSingleNode("custom[@name='Shoe']").InnerText)
         Assert.Equal("True", doc.SelectSingleNode("//participant[@unitid='1']/group[@name='Team A']").InnerText)
     End Sub
-    ''' <summary>Import into the open list: comma-separated text, and the first sheet of an .xls file, land from the first row on and are saved.</summary>
+    ''' <summary>Import into the open list: comma-separated text (also with line feeds alone and only the names quoted), and the first sheet of an .xls file, land from the first row on and are saved.</summary>
     <Theory>
-    <InlineData(False)>
-    <InlineData(True)>
-    Public Sub Dialog_ImportsDelimitedTextAndExcelFromTheFirstRow(ByVal bXls As Boolean)
+    <InlineData(False, False)>
+    <InlineData(False, True)>
+    <InlineData(True, False)>
+    Public Sub Dialog_ImportsDelimitedTextAndExcelFromTheFirstRow(ByVal bXls As Boolean, ByVal bQuotedNamesLf As Boolean)
         Dim sFile As String = ListCopy()
         Dim sImport As String = Path.Combine(Path.GetTempPath(), "plist-import" & If(bXls, ".xls", ".txt"))
         Dim rows As String()() = {New String() {"Brown", "CC01", "1", "44"}, New String() {"Green", "CC02", "2", "45"}}
@@ -284,6 +285,8 @@ Public Class ParticipantListTests
             Using fs As New FileStream(sImport, FileMode.Create)
                 wb.Write(fs)
             End Using
+        ElseIf bQuotedNamesLf Then
+            File.WriteAllText(sImport, String.Join(vbLf, rows.Select(Function(r) """" & r(0) & """," & String.Join(",", r.Skip(1)))))
         Else
             File.WriteAllText(sImport, String.Join(vbCrLf, rows.Select(Function(r) String.Join(",", r))))
         End If
@@ -301,6 +304,7 @@ Public Class ParticipantListTests
                     ElseIf TypeOf f Is frmTxtImport Then
                         Dim t As frmTxtImport = CType(f, frmTxtImport)
                         If Not bXls Then t.radComma.Checked = True
+                        If bQuotedNamesLf Then t.cboTQ.SelectedIndex = 0
                         bImported = True
                         t.btnImport.PerformClick()
                     ElseIf f Is oDialog AndAlso Not Application.OpenForms.Cast(Of Form).Any(Function(x) x IsNot oDialog) Then

@@ -34,7 +34,7 @@ Public Class EMWizTests
                                                                                   w.pass.Text = "secret"
                                                                                   w.btnNext.PerformClick()
                                                                                   For Each i As ListViewItem In w.classList.Items
-                                                                                      i.Checked = i.Text.StartsWith("MATH1")
+                                                                                      i.Checked = True
                                                                                   Next
                                                                                   w.btnNext.PerformClick()
                                                                               End Sub))
@@ -49,9 +49,11 @@ Public Class EMWizTests
                  oTimer.Dispose()
              End Sub)
         Assert.Equal("Either the server could not be found or your log-in information is incorrect.", lBad(0))
-        Assert.Equal(1, sRows.GetLength(0))
+        Assert.Equal(2, sRows.GetLength(0))
         Assert.Equal("MATH1 Algebra", sRows(0, 0))
         Assert.StartsWith("Lee,Ann,0A1B2C,Ng,Bo,0A1B2D", sRows(0, 1))
+        ' Po has no first name: it stays empty, not the first class's Ann.
+        Assert.Equal("Po,,0A1B2F,Oz,Cy,0A1B2E,", sRows(1, 1))
     End Sub
 
     <Fact>
@@ -68,6 +70,6 @@ Public Class EMWizTests
                  sList = w.getList()
                  w.Dispose()
              End Sub)
-        Assert.Equal("Oz,Cy,0A1B2E,", sList)
+        Assert.Equal("Po,,0A1B2F,Oz,Cy,0A1B2E,", sList)
     End Sub
 End Class

@@ -189,7 +189,9 @@ Partial Public Class BBBBWiz
 
         ' CloseFigure adds the straight sides between the four arcs.
         shapePath.CloseFigure()
-        Return New Region(shapePath)
+        Dim rgn As New Region(shapePath)
+        shapePath.Dispose()
+        Return rgn
 
     End Function
 
@@ -238,7 +240,9 @@ Partial Public Class BBBBWiz
 
             shapePath.CloseFigure()
         End Try
-        Return New Region(shapePath)
+        Dim rgn As New Region(shapePath)
+        shapePath.Dispose()
+        Return rgn
     End Function
 #End Region
 

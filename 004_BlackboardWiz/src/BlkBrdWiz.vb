@@ -211,7 +211,9 @@ Public Class BlkBrdWiz
             .CloseFigure()
         End With
 
-        Return New Region(Path)
+        Dim rgn As New Region(Path)
+        Path.Dispose()
+        Return rgn
     End Function
     ''' <summary>
     ''' A wide rectangle gets half-circle ends on the left and right, and a tall one gets them on
@@ -250,7 +252,9 @@ Public Class BlkBrdWiz
             Path.CloseFigure()
         End Try
 
-        Return New Region(Path)
+        Dim rgn As New Region(Path)
+        Path.Dispose()
+        Return rgn
     End Function
 
     ''' <summary>

@@ -175,7 +175,9 @@ Public Class EMMainWiz
 
         End With
 
-        Return New Region(RoundedRect)
+        Dim rgn As New Region(RoundedRect)
+        RoundedRect.Dispose()
+        Return rgn
 
     End Function
 
@@ -240,7 +242,9 @@ Public Class EMMainWiz
 
         End With
 
-        Return New Region(RoundedRect)
+        Dim rgn As New Region(RoundedRect)
+        RoundedRect.Dispose()
+        Return rgn
 
     End Function
 

@@ -158,7 +158,9 @@ Partial Friend Class frmPList
             .CloseFigure()
         End With
 
-        Return New Region(path)
+        Dim rgn As New Region(path)
+        path.Dispose()
+        Return rgn
 
     End Function
 
@@ -198,7 +200,9 @@ Partial Friend Class frmPList
                 .CloseFigure()
             End Try
         End With
-        Return New Region(path)
+        Dim rgn As New Region(path)
+        path.Dispose()
+        Return rgn
 
     End Function
 

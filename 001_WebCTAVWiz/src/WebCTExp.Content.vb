@@ -11,7 +11,7 @@ Partial Public Class WebCTExp
         Dim Participants As Structures.ParticipantList
         Dim Locs() As String, contents() As String, sLines() As String
         Dim DoCount As Boolean
-        Dim r As Integer, c As Integer, nResp As Integer, locidx As Integer, iIsCorrect As Integer, iAnswer As Integer, rLine As Integer, nMaxInc As Integer
+        Dim r As Integer, c As Integer, nResp As Integer, locidx As Integer, iAnswerPos As Integer, iAnswer As Integer, rLine As Integer, nMaxInc As Integer
         Dim sBuf As String, sLog As String, sNm As String, sText As String
         Dim xpNodeQuestions As XmlElement
         Dim xpNodeQuestion As XmlElement
@@ -137,7 +137,7 @@ Partial Public Class WebCTExp
                                             ' the question text before it is logged.
                                             sText = Replace(xpNodeQuestion.SelectSingleNode("text").InnerText, Chr(11), "")
                                             sLog = sLog & CStr(nResp + 1) & ") " & Replace(sText, Chr(11), "") & Chr(13)
-                                            iIsCorrect = 1
+                                            iAnswerPos = 1
                                             iAnswer = 0
                                             Dim sBits() As String = contents(nResp).Split(New Char() {" "c})
                                             sNm = contents(nResp)
@@ -165,12 +165,12 @@ Partial Public Class WebCTExp
 
                                             ' Get the answers
                                             For Each xpNodeAnswer In xpNodeQuestion.SelectSingleNode("answers")
-                                                ' iIsCorrect counts answer positions from 1,
-                                                ' whatever its name. Only the answer at the
-                                                ' participant's chosen position adds its text. For a
+                                                ' iAnswerPos counts answer positions from 1.
+                                                ' Only the answer at the participant's chosen
+                                                ' position adds its text. For a
                                                 ' response "2 c", only the second answer's text is
                                                 ' appended after "(Correct)".
-                                                If iIsCorrect = iAnswer Then
+                                                If iAnswerPos = iAnswer Then
                                                     sNm = sNm & " " & xpNodeAnswer.SelectSingleNode("text").InnerText.Replace(vbCrLf, " ")
                                                 End If
 
@@ -187,7 +187,7 @@ Partial Public Class WebCTExp
                                                 End If
 
                                                 ' Bump the answer counter
-                                                iIsCorrect = iIsCorrect + 1
+                                                iAnswerPos = iAnswerPos + 1
                                             Next
                                             ' With no numeric answer, the raw first token is
                                             ' appended so the participant's entry still shows

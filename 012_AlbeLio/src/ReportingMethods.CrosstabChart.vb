@@ -13,7 +13,7 @@ Partial Public Module ReportingMethods
     ''' </summary>
     Public Sub ExcelCrosstabChart(ByVal Path As String, Optional ByVal Bundled As Boolean = False)
         Dim t_objExcelApp As New Excel.Application
-        Dim t_sSessionFilePath As New XmlDocument
+        Dim t_xmlSessionDoc As New XmlDocument
         Dim t_objExcelWorkSheet As Excel.Worksheet
         Dim t_objExcelWorkRange As Excel.Range
         Dim t_objExcelChartObj As Excel.ChartObject
@@ -78,7 +78,7 @@ Partial Public Module ReportingMethods
 
         Try
             ' If the session file fails to load, a message box reports it and Excel is quit.
-            t_sSessionFilePath.Load(Path & "\TPSession.xml")
+            t_xmlSessionDoc.Load(Path & "\TPSession.xml")
         Catch ex As Exception
             MessageBox.Show(ex.ToString())
             t_objExcelApp.Quit()
@@ -153,10 +153,10 @@ Partial Public Module ReportingMethods
             .Font.Bold = True
         End With
 
-        If FillDemoInfo(t_DemoInfo, t_sSessionFilePath, t_GrpINFO) Then
-            FillPartInfo(t_partiInfo, t_sSessionFilePath)
+        If FillDemoInfo(t_DemoInfo, t_xmlSessionDoc, t_GrpINFO) Then
+            FillPartInfo(t_partiInfo, t_xmlSessionDoc)
             t_intRowQuestionText = 5
-            t_xmlDemographicNodes = CType(t_sSessionFilePath.DocumentElement.SelectSingleNode("questions"), XmlElement)
+            t_xmlDemographicNodes = CType(t_xmlSessionDoc.DocumentElement.SelectSingleNode("questions"), XmlElement)
             If Not t_xmlDemographicNodes Is Nothing Then
                 'Determine how many questions exist
                 t_intCount = 0
@@ -210,7 +210,7 @@ Partial Public Module ReportingMethods
                             t_xmlDemographicNode = Nothing
                             t_xmlRespNode = Nothing
 
-                            t_sSessionFilePath = Nothing
+                            t_xmlSessionDoc = Nothing
                             GC.Collect()
 
                             Cursor.Current = Cursors.Default
@@ -724,7 +724,7 @@ Partial Public Module ReportingMethods
         t_xmlDemographicNode = Nothing
         t_xmlRespNode = Nothing
 
-        t_sSessionFilePath = Nothing
+        t_xmlSessionDoc = Nothing
         GC.Collect()
 
         Cursor.Current = Cursors.Default

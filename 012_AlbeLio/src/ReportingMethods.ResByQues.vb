@@ -48,7 +48,7 @@ Partial Module ReportingMethods
 
         Dim intVoteWeight As Integer
 
-        Dim strQuesText As Integer
+        Dim intUnitBase As Integer
 
         Dim jIndex As Integer
 
@@ -278,13 +278,13 @@ Partial Module ReportingMethods
                                         arrResp = Split(xresponse.InnerText.Substring(xresponse.InnerText.LastIndexOf(",") + 1), ";")
                                         arrComma = Split(xresponse.InnerText, ",")
                                         Try
-                                            ' strQuesText is an Integer, so the second comma field
+                                            ' intUnitBase is an Integer, so the second comma field
                                             ' is converted to a number. It is the base that jIndex
                                             ' is added to when looking up the voter's unit in
                                             ' UnitIDIndex. If the field is missing or not numeric,
                                             ' the exception is ignored and the value from the
                                             ' previous response stays.
-                                            strQuesText = arrComma(1)
+                                            intUnitBase = arrComma(1)
                                         Catch ex As Exception
 
                                         End Try
@@ -296,7 +296,7 @@ Partial Module ReportingMethods
                                             ' when the location is not found (-1), or when the
                                             ' unit ID is missing for that location.
                                             If objLocName.HasParticipants = True And intLocIndex <> -1 Then
-                                                intVal = Array.IndexOf(objLocName.Location(intLocIndex).UnitIDIndex, strQuesText + jIndex)
+                                                intVal = Array.IndexOf(objLocName.Location(intLocIndex).UnitIDIndex, intUnitBase + jIndex)
                                                 If intVal <> -1 Then
                                                     If objLocName.HeaderNameHash.ContainsKey(LanguageInitialization.DISPLAYTEXT.Item("VoteWeight")) Then
                                                         ' The weight comes from the participant field whose
@@ -358,7 +358,7 @@ Partial Module ReportingMethods
                                             arrResp = Split(xresponse.InnerText.Substring(xresponse.InnerText.LastIndexOf(",") + 1), ";")
                                             arrComma = Split(xresponse.InnerText, ",")
                                             Try
-                                                strQuesText = arrComma(1)
+                                                intUnitBase = arrComma(1)
                                             Catch ex As Exception
 
                                             End Try
@@ -366,7 +366,7 @@ Partial Module ReportingMethods
                                                 jCounter = 0
                                                 If IsNumeric(arrResp(jIndex)) Then
                                                     If objLocName.HasParticipants = True And intLocIndex <> -1 Then
-                                                        intVal = Array.IndexOf(objLocName.Location(intLocIndex).UnitIDIndex, strQuesText + jIndex)
+                                                        intVal = Array.IndexOf(objLocName.Location(intLocIndex).UnitIDIndex, intUnitBase + jIndex)
                                                         If intVal <> -1 Then
                                                             If objLocName.HeaderNameHash.ContainsKey(LanguageInitialization.DISPLAYTEXT.Item("VoteWeight")) Then
                                                                 intVoteWeight = Val(objLocName.Location(intLocIndex).Participant(intVal).Pfields(objLocName.HeaderNameHash.Item(LanguageInitialization.DISPLAYTEXT.Item("VoteWeight"))))
@@ -418,14 +418,14 @@ Partial Module ReportingMethods
                                         arrResp = Split(xresponse.InnerText.Substring(xresponse.InnerText.LastIndexOf(",") + 1), ";")
                                         arrComma = Split(xresponse.InnerText, ",")
                                         Try
-                                            strQuesText = arrComma(1)
+                                            intUnitBase = arrComma(1)
                                         Catch ex As Exception
 
                                         End Try
                                         For jIndex = 0 To UBound(arrResp)
                                             If IsNumeric(arrResp(jIndex)) Then
                                                 If objLocName.HasParticipants = True And intLocIndex <> -1 Then
-                                                    intVal = Array.IndexOf(objLocName.Location(intLocIndex).UnitIDIndex, strQuesText + jIndex)
+                                                    intVal = Array.IndexOf(objLocName.Location(intLocIndex).UnitIDIndex, intUnitBase + jIndex)
                                                     If intVal <> -1 Then
                                                         If objLocName.HeaderNameHash.ContainsKey(LanguageInitialization.DISPLAYTEXT.Item("VoteWeight")) Then
                                                             intVoteWeight = Val(objLocName.Location(intLocIndex).Participant(intVal).Pfields(objLocName.HeaderNameHash.Item(LanguageInitialization.DISPLAYTEXT.Item("VoteWeight"))))

@@ -82,7 +82,6 @@ Partial Public Module ReportingMethods
         Dim tmpInt As Integer
 
         Dim totalCount As Integer
-        Dim UBTmpaString As Integer
         Dim tempCorrectPercent As Double
 
         Dim Answer As String
@@ -1024,7 +1023,6 @@ Partial Public Module ReportingMethods
                     ''''''''''''''''''''''''''''''''''''''''''''''
 
                     arrTempString = Split(CurInfo(iCurrentIDX).PartResps(iLeftOver).Responses, ";")
-                    UBTmpaString = UBound(arrTempString) + 1
 
                     ' Pads each string up to the final width. Split counts the empty element after
                     ' the last ";", which is why the check and the remainder use UBound. Example:

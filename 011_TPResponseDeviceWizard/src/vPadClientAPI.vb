@@ -49,7 +49,8 @@ Public Class vPadClientAPI
         m_iBackL = 5
         iCounter = 1
         m_iPort = 1001
-        ' The first local address decides the address family of every socket this class creates.
+        ' The first local address decides the address family of the sockets made here and in
+        ' LocalPort; Connect takes the remote address's family.
         m_oHostEntry = Dns.GetHostEntry(Dns.GetHostName())
         m_oIPAddress = m_oHostEntry.AddressList(0)
         m_oIPEndPoint = New _
@@ -277,7 +278,7 @@ Public Class vPadClientAPI
             remoteEP = _
                 New IPEndPoint(Dns.GetHostEntry(endIP).AddressList(0), endPrt)
             m_sHost = _
-                New Socket(m_oIPAddress.AddressFamily, SocketType.Stream, ProtocolType.Tcp)
+                New Socket(remoteEP.AddressFamily, SocketType.Stream, ProtocolType.Tcp)
             m_sHost.BeginConnect(remoteEP, _
                 New AsyncCallback(AddressOf WhenConnected), _
                 m_sHost)

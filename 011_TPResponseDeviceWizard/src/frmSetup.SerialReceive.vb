@@ -223,6 +223,8 @@ Partial Friend Class frmSetup
 
                 m_bIsFixed = True
                 For i = 0 To UBound(Buffer) 'Find the start of the block
+                    ' A read shorter than one block is kept whole and joined to the next read.
+                    If UBound(Buffer) < i + 6 Then LocInfo.BBuffer = Buffer : LocInfo.HasBytes = True : Exit For
                     ' Takes a 7-byte window starting at i: a header, five serial bytes and an
                     ' answer byte.
                     ReDim aBuff(6)

@@ -228,7 +228,7 @@ Public Class vPadClientAPI
             m_sHost = New Socket(m_oIPAddress.AddressFamily, _
             SocketType.Stream, ProtocolType.Tcp)
             If LConn Then
-                Dim localEndPoint As New IPEndPoint(CLng(endIP), endPrt)
+                Dim localEndPoint As New IPEndPoint(Dns.GetHostEntry(endIP).AddressList(0), endPrt)
                 m_sHost.Connect(localEndPoint)
             End If
         End Set
@@ -268,20 +268,25 @@ Public Class vPadClientAPI
 
     Public Sub Connect(ByVal Host As String, ByVal Port As Integer)
         Dim remoteEP As IPEndPoint
-        ' Ignored while a connect is pending or a connection is open. bConnecting is cleared only
-        ' in WhenConnected. The call returns before the connection completes; OnConnected or
-        ' OnError reports the outcome.
+        ' Ignored while a connect is pending or a connection is open. bConnecting is cleared in
+        ' WhenConnected, or here when the lookup or BeginConnect throws. The call returns before
+        ' the connection completes; OnConnected or OnError reports the outcome.
         If Not bConnecting And Not bConn Then
             bConnecting = True
             endIP = Host
             endPrt = Port
-            remoteEP = _
-                New IPEndPoint(Dns.GetHostEntry(endIP).AddressList(0), endPrt)
-            m_sHost = _
-                New Socket(remoteEP.AddressFamily, SocketType.Stream, ProtocolType.Tcp)
-            m_sHost.BeginConnect(remoteEP, _
-                New AsyncCallback(AddressOf WhenConnected), _
-                m_sHost)
+            Try
+                remoteEP = _
+                    New IPEndPoint(Dns.GetHostEntry(endIP).AddressList(0), endPrt)
+                m_sHost = _
+                    New Socket(remoteEP.AddressFamily, SocketType.Stream, ProtocolType.Tcp)
+                m_sHost.BeginConnect(remoteEP, _
+                    New AsyncCallback(AddressOf WhenConnected), _
+                    m_sHost)
+            Catch
+                bConnecting = False
+                Throw
+            End Try
         End If
     End Sub
 

@@ -404,7 +404,7 @@ Public Class vPadHostAPI
         vPadHostAPI.Send(ch.ClientSocket, "#?$%Command:Disconnect%$?#")
         ch.ClientSocket.Disconnect(False)
         ch.ClientSocket.Close()
-        Me.oFreedConnIds.Add(ConnectionId)
+        ' The handler's thread frees the id once, when it meets the closed socket.
         Exit Sub
       End If
     Next
@@ -582,7 +582,10 @@ Public Class vPadHostAPI
           bIncrementCounter = True
         End If
         Dim cH As New ClientHandler(handler, Me, iCID)
-        ClientSockets.Add(cH)
+        ' The reclaim thread removes from the same list.
+        SyncLock ClientSockets
+          ClientSockets.Add(cH)
+        End SyncLock
         cH.Start()
         Dim c As ConnectedEventArgs = New ConnectedEventArgs
         c.connectionId = iCID
@@ -650,20 +653,22 @@ Public Class vPadHostAPI
   Private Sub Reclaim()
     While ContinueReclaim
       Dim count As Integer
-      For count = Me.ClientSockets.Count - 1 To 0 Step -1
-        Dim ch As ClientHandler = CType(Me.ClientSockets(count), ClientHandler)
-        If Not ch.Alive Then
-          If Not ch.disCon Then
-            Dim d As DisconnectedEventArgs = New DisconnectedEventArgs
-            d.connectionId = ch.iConnID
-            d.description = "OK"
-            d.statusCode = 0
-            RaiseEvent OnDisconnected(d)
-            Me.oFreedConnIds.Add(ch.iConnID)
+      SyncLock ClientSockets
+        For count = Me.ClientSockets.Count - 1 To 0 Step -1
+          Dim ch As ClientHandler = CType(Me.ClientSockets(count), ClientHandler)
+          If Not ch.Alive Then
+            If Not ch.disCon Then
+              Dim d As DisconnectedEventArgs = New DisconnectedEventArgs
+              d.connectionId = ch.iConnID
+              d.description = "OK"
+              d.statusCode = 0
+              RaiseEvent OnDisconnected(d)
+              Me.oFreedConnIds.Add(ch.iConnID)
+            End If
+            ClientSockets.Remove(ch)
           End If
-          ClientSockets.Remove(ch)
-        End If
-      Next
+        Next
+      End SyncLock
       Thread.Sleep(200)
     End While
   End Sub

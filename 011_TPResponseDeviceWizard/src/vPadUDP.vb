@@ -75,9 +75,12 @@ Public Class vPadUDP
         Set(ByVal Value As Boolean)
             bActive = Value
 
-            ' Each assignment of True starts a reader thread. False makes the reader leave its
-            ' loop and joins it, so it must not be set from an OnDataIn or OnError handler.
+            ' Each assignment of True binds a new client to LocalHost (any address when empty) and
+            ' LocalPort and starts a reader thread. False makes the reader leave its loop and joins
+            ' it, so it must not be set from an OnDataIn or OnError handler.
             If bActive Then
+                oUdpClient.Close()
+                oUdpClient = New System.Net.Sockets.UdpClient(New System.Net.IPEndPoint(If(sLocalHost = "", System.Net.IPAddress.Any, System.Net.Dns.GetHostAddresses(sLocalHost)(0)), iLocalPort))
                 ReaderThread = New System.Threading.Thread(AddressOf Me.read)
                 ReaderThread.Start()
             Else

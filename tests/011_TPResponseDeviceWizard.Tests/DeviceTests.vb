@@ -343,6 +343,58 @@ Public Class DeviceTests
         Assert.Equal({"connected 1", "error 1 Abrupt disconnection", "connected 1"}, lEvents)
     End Sub
 
+    ''' <summary>The host drops a pad: its id is freed once, so the next two pads get two ids.</summary>
+    <Fact>
+    Public Sub VPadDroppedByTheHost_ItsIdFreedOnce()
+        NewPollingWizard()
+        Dim lEvents As New List(Of String)
+        AddHandler Setup().vPadHost.OnConnected, Sub(e) lEvents.Add("connected " & e.connectionId)
+        ConnectPad("P1")
+        ConnectPad("P2")
+        OnUi(Sub() Setup().vPadHost.Disconnect(1))
+        WaitFor(Function() Setup().vPadHost.ConnectionCount = 1)
+        Dim lNext As New List(Of TcpClient) From {New TcpClient("127.0.0.1", m_iPort)}
+        WaitFor(Function() lEvents.Count = 3)
+        lNext.Add(New TcpClient("127.0.0.1", m_iPort))
+        WaitFor(Function() lEvents.Count = 4)
+        Assert.Equal({"connected 1", "connected 2", "connected 1", "connected 3"}, lEvents)
+    End Sub
+
+    ''' <summary>
+    ''' A pad whose host name does not resolve can still connect to a host after, and one that
+    ''' changes its local port while connected connects again.
+    ''' </summary>
+    <Fact>
+    Public Sub VPadClient_ConnectsAfterAFailedLookup_AndAgainWhenItsLocalPortChanges()
+        NewPollingWizard()
+        Dim lEvents As New List(Of String)
+        AddHandler Setup().vPadHost.OnConnected, Sub(e) lEvents.Add("connected")
+        Dim oPad As New vPadClientAPI()
+        Assert.ThrowsAny(Of Exception)(Sub() oPad.Connect("no-such-host.invalid", m_iPort))
+        oPad.Connect("127.0.0.1", m_iPort)
+        WaitFor(Function() lEvents.Count = 1)
+        oPad.LocalPort = 1002
+        WaitFor(Function() lEvents.Count = 2)
+    End Sub
+
+    ''' <summary>A UDP client receives the datagrams sent to the local port it was given.</summary>
+    <Fact>
+    Public Sub VPadUDP_ReceivesOnItsLocalPort()
+        Dim oFree As New UdpClient(0)
+        Dim iPort As Integer = CType(oFree.Client.LocalEndPoint, IPEndPoint).Port
+        oFree.Close()
+        Dim sIn As String = Nothing
+        Dim oUdp As New vPadUDP With {.LocalPort = iPort, .AcceptData = True}
+        AddHandler oUdp.OnDataIn, Sub(e) sIn = e.Datagram
+        oUdp.Active = True
+        Using oSender As New UdpClient()
+            oSender.Send(Text.Encoding.ASCII.GetBytes("vp2PING_]"), 9, "127.0.0.1", iPort)
+            WaitFor(Function() sIn IsNot Nothing)
+        End Using
+        oUdp.Active = False
+        Assert.Equal("vp2PING_]", sIn)
+    End Sub
+
     <Fact>
     Public Sub RFMatchingAndChannels_GoToTheReceiver()
         NewPollingWizard()

@@ -368,7 +368,10 @@ Partial Public Module ReportingMethods
                                                 ' belongs to unit ID first + k. With first ID 5 and
                                                 ' answers "A;B;C", unit 6 gets "B". Only nodes whose
                                                 ' first field equals this participant's location are
-                                                ' read.
+                                                ' read. Without an answer for this unit the
+                                                ' question is empty and not right.
+                                                sLocation = ""
+                                                bScored = True
                                                 For Each nodGroup In nodFolder.SelectSingleNode("responses").ChildNodes
                                                     If nodGroup.Name = "response" Then
                                                         If PartInfo.HasParticipants = True Then
@@ -692,8 +695,9 @@ Partial Public Module ReportingMethods
                                                             iCorrectFieldCounter = iCorrectFieldCounter + 1
                                                         Next
                                                 End Select
-                                                ' bScored is set True by every red cross in the
-                                                ' matching and choice branches, by a "-" answer
+                                                ' bScored stays True when no answer was found, and
+                                                ' is set True by every red cross in the matching
+                                                ' and choice branches, by a "-" answer
                                                 ' from an attendee, and by the fill-in branch,
                                                 ' which counts its own point. If it is still False
                                                 ' here and the participant attended, the question

@@ -272,8 +272,9 @@ Partial Public Class frmMain
                         For LocRespCount = 0 To UBound(m_tCurPartList.Location(LocCount).Participant)
                             l = LocCount
                             l2 = m_tCurPartList.Location(LocCount).Participant(LocRespCount).UnitID
-                            ' AndAlso keeps PartResps from being read when HasResponses is False.
-                            If (m_tResponses(l).HasResponses = True) AndAlso Not m_tResponses(l).PartResps(l2).Responses = "" Then
+                            ' AndAlso keeps PartResps from being read when HasResponses is False or
+                            ' the unit ID lies past the array.
+                            If (m_tResponses(l).HasResponses = True) AndAlso (Not l2 > UBound(m_tResponses(l).PartResps)) AndAlso Not m_tResponses(l).PartResps(l2).Responses = "" Then
                                 CurLine = ""
                                 For i = 1 To DataView.Items.Count 'Col
                                     PBar.Value = i - 1

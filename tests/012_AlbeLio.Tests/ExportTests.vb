@@ -54,6 +54,20 @@ Public Class ExportTests
                  End Sub)
     End Sub
 
+    ''' <summary>Without the responses group, a participant on a device past the session's responses is left out as one without responses.</summary>
+    <Fact>
+    Public Sub Export_WithoutResponses_LeavesOutAParticipantPastTheResponses()
+        WithMain(Sub(f)
+                     ToGroups(f, WithParticipantPastTheResponses())
+                     For Each i As ListViewItem In f.QnAView.Items : i.Checked = i.Index <> 2 : Next
+                     GoNext(f)
+                     For Each i As ListViewItem In f.Partview.Items : i.Checked = True : Next
+                     GoNext(f)
+                     GoNext(f)
+                     Assert.Equal(4, f.txtExport.Text.Split({vbCrLf, vbLf}, StringSplitOptions.RemoveEmptyEntries).Count(Function(s) s.StartsWith("""Room")))
+                 End Sub)
+    End Sub
+
     ''' <summary>Vertical responses: question lines first, then participant lines with the responses; a joined column keeps both values whole.</summary>
     <Fact>
     Public Sub Export_VerticalResponses_WithAJoinedColumn()

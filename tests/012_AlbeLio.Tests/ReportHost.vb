@@ -23,6 +23,21 @@ Public Module ReportHost
         Return ShownFiles().Except(lBefore).ToList()
     End Function
 
+    ''' <summary>A copy of the reports session with one more participant, present and without responses, on device 9 of Room1, past the responses.</summary>
+    Public Function WithParticipantPastTheResponses() As String
+        Dim doc As New Xml.XmlDocument()
+        doc.Load(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Data", "Reports.xml"))
+        Dim oCy As Xml.XmlElement = CType(doc.SelectSingleNode("//participant[@unitid='3']"), Xml.XmlElement)
+        Dim oEd As Xml.XmlElement = CType(oCy.CloneNode(True), Xml.XmlElement)
+        oEd.SetAttribute("unitid", "9")
+        oEd.SetAttribute("attendance", "True")
+        oCy.ParentNode.InsertBefore(oEd, oCy)
+        CType(oCy.ParentNode, Xml.XmlElement).SetAttribute("count", "5")
+        Dim sData As String = Path.Combine(Path.GetTempPath(), "draleza-skipped.xml")
+        doc.Save(sData)
+        Return sData
+    End Function
+
     ''' <summary>Puts the session file in Sessions, opens it on step 2 and goes on to the report tree.</summary>
     Public Sub OpenReportTree(ByVal f As frmMain, ByVal sData As String)
         MakeSession(Path.Combine(Sessions, "Reports.tpz"), sData)

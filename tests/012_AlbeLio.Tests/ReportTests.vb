@@ -113,16 +113,7 @@ Public Class ReportTests
     ''' <summary>Participant results grey the row of the absent participant, also when a participant without responses was skipped before.</summary>
     <Fact>
     Public Sub PartResults_GreysTheAbsentParticipantsRow()
-        Dim doc As New XmlDocument()
-        doc.Load(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Data", "Reports.xml"))
-        Dim oCy As XmlElement = CType(doc.SelectSingleNode("//participant[@unitid='3']"), XmlElement)
-        Dim oEd As XmlElement = CType(oCy.CloneNode(True), XmlElement)
-        oEd.SetAttribute("unitid", "9")
-        oEd.SetAttribute("attendance", "True")
-        oCy.ParentNode.InsertBefore(oEd, oCy)
-        CType(oCy.ParentNode, XmlElement).SetAttribute("count", "5")
-        Dim sData As String = Path.Combine(Path.GetTempPath(), "draleza-skipped.xml")
-        doc.Save(sData)
+        Dim sData As String = WithParticipantPastTheResponses()
         WithMain(Sub(f)
                      Dim sFile As String = Assert.Single(Generate(f, sData, "nPartRes"))
                      Using fs As New FileStream(sFile, FileMode.Open, FileAccess.Read)
@@ -133,6 +124,17 @@ Public Class ReportTests
                              Assert.Equal(ws.GetRow(r).GetCell(4).ToString() = "Cy", bGrey)
                          Next
                      End Using
+                 End Sub)
+    End Sub
+
+    ''' <summary>Individual Standards: a question that the location's response leaves without an answer for the participant is not right.</summary>
+    <Fact>
+    Public Sub IndividualStandards_AQuestionWithoutAnAnswerIsNotRight()
+        Dim sData As String = Path.Combine(Path.GetTempPath(), "draleza-unanswered.xml")
+        File.WriteAllText(sData, File.ReadAllText(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Data", "Reports.xml")).Replace("<response location=""Room2"" start=""1"" end=""1"">Room2,1,1,2;", "<response location=""Room2"" start=""2"" end=""2"">Room2,2,2,2;"))
+        WithMain(Sub(f)
+                     ' Di answered the first Math.1 question right and has no answer for the second.
+                     Assert.Contains(" Di Po" & vbLf & vbLf & "|Math.1 = 50%", String.Join(vbLf, Content(Assert.Single(Generate(f, sData, "nIndStds")))))
                  End Sub)
     End Sub
 End Class

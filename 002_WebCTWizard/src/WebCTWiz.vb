@@ -520,12 +520,12 @@ Public Class WebCTWiz
                         MsgBox(Language.DISPLAYTEXT.Item("wctwiz-MsgSelOneExportItem"), MsgBoxStyle.Information, "DraleZa")
                     Else
                         asss = classList.CheckedItems(0).Text
-                    End If
 
-                    ' mValue must hold an integer. Empty or non-numeric text throws here and leads
-                    ' to the retry prompt.
-                    summaryStatus = wctEx.ExportData(list, asss, colName.Text, Convert.ToInt32(mValue.Text))
-                    If summaryStatus.StartsWith("@&%") Then Throw New Exception(Language.DISPLAYTEXT.Item(summaryStatus.Substring(3)))
+                        ' mValue must hold an integer. Empty or non-numeric text throws here and
+                        ' leads to the retry prompt.
+                        summaryStatus = wctEx.ExportData(list, asss, colName.Text, Convert.ToInt32(mValue.Text))
+                        If summaryStatus.StartsWith("@&%") Then Throw New Exception(Language.DISPLAYTEXT.Item(summaryStatus.Substring(3)))
+                    End If
                     Me.Cursor = Cursors.Default
                 Catch ex As Exception
                     MsgBox(ex.ToString, , Nothing)

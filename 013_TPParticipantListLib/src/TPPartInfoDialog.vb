@@ -1132,9 +1132,6 @@ Public Class TPPartInfoDialog
 
     Private Sub mnuOpen_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles mnuOpen.Click
         Dim ofdOpen As New OpenFileDialog
-        ' Position and count state is reset before the dialog opens, whether or not a file is
-        ' chosen.
-        ClearVars()
         ofdOpen.InitialDirectory = PListData.m_oSettings.PARTPATH
         ofdOpen.Filter = CType(DISPLAYTEXT("InfoDlg-OpenDlgFilter1") & " (*.tpp)|*.tpp|" & DISPLAYTEXT("InfoDlg-OpenDlgFilter2") & " (*.*)|*.*", String)
         ofdOpen.FilterIndex = 1
@@ -1142,6 +1139,14 @@ Public Class TPPartInfoDialog
         ofdOpen.CheckFileExists = True
 
         If ofdOpen.ShowDialog = DialogResult.OK Then
+            ' Unsaved changes are offered for saving first, as on closing; a failed save keeps the
+            ' open list.
+            Dim eSave As New System.ComponentModel.CancelEventArgs
+            TPPartInfoDialog_Closing(Me, eSave)
+            If eSave.Cancel Then Exit Sub
+            ' Position and count state is reset only when a file is chosen; a cancel keeps the
+            ' open list as it is.
+            ClearVars()
             m_sListPath = ofdOpen.FileName
             PLGridView.SelectionMode = DataGridViewSelectionMode.CellSelect
             LoadPartList(ofdOpen.FileName)

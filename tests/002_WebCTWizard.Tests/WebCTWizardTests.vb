@@ -64,6 +64,8 @@ Public Class WebCTWizardTests
         Dim w As New WebCT_Wizard.WebCTWiz()
         Run(w, w.RadioButton2, Sub()
                                    Answering(Sub() w.btnNext.PerformClick(), sZips(0))
+                                   ' With no class checked the wizard says so, exports nothing and stays open.
+                                   Assert.Single(Answering(Sub() w.btnNext.PerformClick(), "OK", "OK", "Cancel"))
                                    w.classList.Items.Cast(Of ListViewItem).First(Function(i) i.Text = "BIO101").Checked = True
                                    w.colName.Text = "Quiz 1" : w.mValue.Text = ""
                                    Answering(Sub() w.btnNext.PerformClick(), "OK", "Retry")

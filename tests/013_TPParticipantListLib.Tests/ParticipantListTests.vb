@@ -220,6 +220,42 @@ Public Class ParticipantListTests
         Return sText
     End Function
 
+    ''' <summary>Open keeps an edited list through a cancelled file dialog and offers to save it before another list is opened.</summary>
+    <Fact>
+    Public Sub Dialog_OpenAnotherList_OffersToSaveTheEdits()
+        Dim sFile As String = ListCopy()
+        Dim sOther As String = ListCopy()
+        Dim lSeen As New List(Of String)
+        Dim iStage As Integer = 0
+        Driving(Sub() Call New TPPartInfoDialog().ShowPartInfoDialog(sFile),
+                Sub(f)
+                    Dim sMessage As String = AnswerMessage(f)
+                    If sMessage IsNot Nothing Then lSeen.Add(sMessage) : Return
+                    Dim oCombo As ComboBox = AllControls(f).OfType(Of ComboBox).FirstOrDefault(Function(c) c.Name = "fileNameComboBox" OrElse c.DropDownStyle = ComboBoxStyle.DropDown)
+                    If oCombo IsNot Nothing Then
+                        ' The first file dialog is cancelled, the second opens the other list.
+                        If iStage = 2 Then oCombo.Text = sOther
+                        Dim oButton As Button = AllControls(f).OfType(Of Button).First(Function(b) b.Text.Replace("&", "") = If(iStage = 2, "Open", "Cancel"))
+                        f.BeginInvoke(New Action(Sub() oButton.PerformClick()))
+                        Return
+                    End If
+                    If Not TypeOf f Is TPPartInfoDialog OrElse Application.OpenForms.Count > 1 Then Return
+                    Dim d As TPPartInfoDialog = CType(f, TPPartInfoDialog)
+                    If d.PLGridView.Rows.Count < 2 Then Return
+                    Select Case iStage
+                        Case 0
+                            d.PLGridView("fld-Device ID", 1).Value = "AB14"
+                            d.BeginInvoke(New Action(Sub() d.mnuOpen.PerformClick()))
+                        Case 1
+                            d.BeginInvoke(New Action(Sub() d.mnuOpen.PerformClick()))
+                        Case 3
+                            d.BeginInvoke(New Action(Sub() d.mnuReturn.PerformClick()))
+                    End Select
+                    iStage += 1
+                End Sub)
+        Assert.Contains(Language.DISPLAYTEXT("InfoDlg-MsgSaveChanges"), Assert.Single(lSeen))
+    End Sub
+
     ''' <summary>
     ''' Edit the list in the dialog: a duplicate Device ID and a bad voting weight are marked and
     ''' block saving; once mended, Save writes a list that opens again with the same content.

@@ -1,4 +1,3 @@
-Imports System.Xml
 Imports NPOI.HSSF.UserModel
 
 ''' <summary>

@@ -301,13 +301,16 @@ Public Class vPadClientAPI
             End If
         End If
         ' This is the same marker that Read treats as a disconnect request, so a peer running this
-        ' class closes its side. Send still works here because bConn is cleared only in
-        ' WhenDisconnected.
+        ' class closes its side. Send still works here because Disconnect itself clears
+        ' bConn only in WhenDisconnected.
         Send("#?$%Command:Disconnect%$?#")
-        m_sHost.BeginDisconnect(False, _
-            New AsyncCallback( _
-                AddressOf WhenDisconnected), _
-                m_sHost)
+        ' A connection that the peer or a failed connect already ended has nothing to close.
+        If bConn Then
+            m_sHost.BeginDisconnect(False, _
+                New AsyncCallback( _
+                    AddressOf WhenDisconnected), _
+                    m_sHost)
+        End If
     End Sub
 
     Public Sub DoEvents()
@@ -375,7 +378,7 @@ Public Class vPadClientAPI
         ContinueProcess = True
 
         ' The reader starts before EndConnect confirms the connection. If EndConnect throws, the
-        ' reader is aborted.
+        ' reader is aborted and the client is not connected.
         ThreadReader = New Thread(AddressOf Read)
         ThreadReader.Start()
         Try
@@ -383,6 +386,7 @@ Public Class vPadClientAPI
             RaiseEvent OnConnected(newEventArgs)
         Catch ex As Exception
             MsgBox(ex.ToString)
+            bConn = False
             ThreadReader.Abort()
             ThreadReader = Nothing
 
@@ -455,9 +459,8 @@ Public Class vPadClientAPI
                         If Not s = "" Then
                             Dim e As DataInEventArgs = New DataInEventArgs
                             e.text = s
-                            ' textB is the whole buffer; only its first numBytes bytes were
-                            ' received.
-                            e.textB = myBuffer
+                            ' textB holds the bytes of the text received.
+                            e.textB = Encoding.ASCII.GetBytes(s)
                             RaiseEvent OnDataIn(e)
                         End If
                     End If

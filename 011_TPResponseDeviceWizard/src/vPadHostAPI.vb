@@ -120,7 +120,7 @@ Public Class vPadHostAPI
                 Dim DataInE As vPadHostAPI.DataInEventArgs = New vPadHostAPI.DataInEventArgs
                 DataInE.connectionId = Me.iConnID
                 DataInE.text = LineIn
-                DataInE.textB = newLine
+                DataInE.textB = Encoding.ASCII.GetBytes(LineIn)
                 sClass.FireOnDataInEvent(DataInE)
               End If
             Else

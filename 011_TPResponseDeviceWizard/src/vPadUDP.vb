@@ -186,9 +186,8 @@ Public Class vPadUDP
                             If Not DatagramIn = "" And bAccept = True Then
                                 Dim e As DataInEventArgs = New DataInEventArgs
                                 e.Datagram = DatagramIn
-                                ' DatagramB is the whole buffer; only its first iBytesRead bytes
-                                ' were received.
-                                e.DatagramB = myBuffer
+                                ' DatagramB holds the bytes of the datagram received.
+                                e.DatagramB = System.Text.Encoding.ASCII.GetBytes(DatagramIn)
                                 ' Reports the configured remote host and port, not the sender of
                                 ' the datagram.
                                 e.SourceAddress = sRemoteHost

@@ -297,7 +297,11 @@ Public Class DeviceTests
     <Fact>
     Public Sub VPadMessages_GoToOnePadOrAll_AndAPadOverTheRangeIsRejected()
         NewPollingWizard()
+        ' The bytes of what each side receives are its text.
+        Dim lBytesNotText As New Concurrent.ConcurrentBag(Of String)
+        AddHandler Setup().vPadHost.OnDataIn, Sub(e) If Text.Encoding.ASCII.GetString(e.textB) <> e.text Then lBytesNotText.Add(e.text)
         Dim lPads As List(Of Pad) = {"P1", "P2"}.Select(Function(s) ConnectPad(s)).ToList()
+        AddHandler lPads(1).Client.OnDataIn, Sub(e) If Text.Encoding.ASCII.GetString(e.textB) <> e.text Then lBytesNotText.Add(e.text)
         OnUi(Sub() Pump(600))
         Dim oFourth As New Pad(m_iPort)
         WaitFor(Function() oFourth.Received() <> "")
@@ -306,6 +310,7 @@ Public Class DeviceTests
         OnUi(Sub() m_oWizard.SendTextMessage("everyone"))
         WaitFor(Function() lPads.All(Function(p) p.Received().Contains("vp2MSG_|everyone_]")))
         Assert.Equal({False, True}, lPads.Select(Function(p) p.Received().Contains("vp2MSG_|just you_]")))
+        Assert.Empty(lBytesNotText)
         Assert.Equal({"presenter just you", "presenter everyone"}, m_lEvents)
         ' The host drops every pad and listens again. A pad reads the disconnect marker only when the
         ' host's asynchronous send of it ends before the host closes the socket.
@@ -361,11 +366,12 @@ Public Class DeviceTests
     End Sub
 
     ''' <summary>
-    ''' A pad whose host name does not resolve can still connect to a host after, and one that
-    ''' changes its local port while connected connects again.
+    ''' A pad whose host name does not resolve can still connect to a host after; one that changes
+    ''' its local port while connected connects again; and one whose host ended the connection
+    ''' disconnects quietly.
     ''' </summary>
     <Fact>
-    Public Sub VPadClient_ConnectsAfterAFailedLookup_AndAgainWhenItsLocalPortChanges()
+    Public Sub VPadClient_ConnectsAfterAFailedLookup_AgainWhenItsLocalPortChanges_AndEndsAfterItsHost()
         NewPollingWizard()
         Dim lEvents As New List(Of String)
         AddHandler Setup().vPadHost.OnConnected, Sub(e) lEvents.Add("connected")
@@ -375,9 +381,20 @@ Public Class DeviceTests
         WaitFor(Function() lEvents.Count = 1)
         oPad.LocalPort = 1002
         WaitFor(Function() lEvents.Count = 2)
+        Dim oPeer As New TcpListener(IPAddress.Loopback, 0)
+        oPeer.Start()
+        Dim oEnded As New vPadClientAPI()
+        oEnded.Connect("127.0.0.1", CType(oPeer.LocalEndpoint, IPEndPoint).Port)
+        Using oHost As TcpClient = oPeer.AcceptTcpClient()
+            WaitFor(Function() oEnded.Connected)
+            oHost.GetStream().Write(Text.Encoding.ASCII.GetBytes("#?$%Command:Disconnect%$?#"), 0, 26)
+            WaitFor(Function() Not oEnded.Connected)
+        End Using
+        oPeer.Stop()
+        oEnded.Disconnect()
     End Sub
 
-    ''' <summary>A UDP client receives the datagrams sent to the local port it was given.</summary>
+    ''' <summary>A UDP client receives the datagrams sent to the local port it was given, as text and as bytes.</summary>
     <Fact>
     Public Sub VPadUDP_ReceivesOnItsLocalPort()
         Dim oFree As New UdpClient(0)
@@ -385,14 +402,14 @@ Public Class DeviceTests
         oFree.Close()
         Dim sIn As String = Nothing
         Dim oUdp As New vPadUDP With {.LocalPort = iPort, .AcceptData = True}
-        AddHandler oUdp.OnDataIn, Sub(e) sIn = e.Datagram
+        AddHandler oUdp.OnDataIn, Sub(e) sIn = e.Datagram & "|" & Text.Encoding.ASCII.GetString(e.DatagramB)
         oUdp.Active = True
         Using oSender As New UdpClient()
             oSender.Send(Text.Encoding.ASCII.GetBytes("vp2PING_]"), 9, "127.0.0.1", iPort)
             WaitFor(Function() sIn IsNot Nothing)
         End Using
         oUdp.Active = False
-        Assert.Equal("vp2PING_]", sIn)
+        Assert.Equal("vp2PING_]|vp2PING_]", sIn)
     End Sub
 
     <Fact>

@@ -533,10 +533,9 @@ Partial Public Module ReportingMethods
                                                             'Increment through each answer to get its association with a particular location
                                                             For imp = 0 To UBound(sResponses) - 1
                                                                 iStudnt = iStartAt + imp
-                                                                ' A correct answer counts for any device in the
-                                                                ' group's list; attendance is not checked here,
-                                                                ' unlike for Total.
-                                                                If CheckKeywords(sKeyWord, sResponses(imp)) AndAlso (Array.IndexOf(struGroup.Groups(k).LocDevice, sError & ":" & CStr(iStudnt)) <> -1) Then
+                                                                ' A correct answer counts for a device in the
+                                                                ' group's list that is present, as for Total.
+                                                                If CheckKeywords(sKeyWord, sResponses(imp)) AndAlso (Array.IndexOf(struGroup.Groups(k).LocDevice, sError & ":" & CStr(iStudnt)) <> -1) AndAlso CBool(h.Item(sError & ":" & CStr(iStudnt))) Then
                                                                     oGroupList(k).TotCorrect = oGroupList(k).TotCorrect + 1
                                                                 End If
                                                             Next
@@ -563,7 +562,7 @@ Partial Public Module ReportingMethods
                                                                 For imp = 0 To UBound(sResponses) - 1
                                                                     bFoundKeys = False
                                                                     iStudnt = iStartAt + imp
-                                                                    If IsNumeric(sResponses(imp)) AndAlso (Array.IndexOf(struGroup.Groups(k).LocDevice, sError & ":" & CStr(iStudnt)) <> -1) Then
+                                                                    If IsNumeric(sResponses(imp)) AndAlso (Array.IndexOf(struGroup.Groups(k).LocDevice, sError & ":" & CStr(iStudnt)) <> -1) AndAlso CBool(h.Item(sError & ":" & CStr(iStudnt))) Then
                                                                         ' The comparison is on the text, so "42.0" does not
                                                                         ' match "42" even though both are numeric.
                                                                         If sResponses(imp) <> sShortAns Then
@@ -635,8 +634,8 @@ Partial Public Module ReportingMethods
                                                             iStudnt = iStartAt + imp
 
                                                             ' Only numeric responses from devices listed in this
-                                                            ' group are scored.
-                                                            If IsNumeric(sResponses(imp)) AndAlso (Array.IndexOf(struGroup.Groups(k).LocDevice, sError & ":" & CStr(iStudnt)) <> -1) Then
+                                                            ' group and present are scored, as for Total.
+                                                            If IsNumeric(sResponses(imp)) AndAlso (Array.IndexOf(struGroup.Groups(k).LocDevice, sError & ":" & CStr(iStudnt)) <> -1) AndAlso CBool(h.Item(sError & ":" & CStr(iStudnt))) Then
                                                                 'change the search method from a sting search to an array search
                                                                 'if sCorrAns contains the answer
                                                                 If sResponses(imp).Length > 1 Then

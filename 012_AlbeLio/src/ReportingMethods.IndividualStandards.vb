@@ -391,10 +391,11 @@ Partial Public Module ReportingMethods
                                                                 For iCount = 0 To UBound(sAnswers)
                                                                     If CInt(aData(1)) + iCount = UID Then
                                                                         sLocation = sAnswers(iCount)
-                                                                        ' bScored is cleared only when an answer for this
-                                                                        ' unit is found. The matching and choice branches
+                                                                        ' bScored is cleared only when a numeric answer for
+                                                                        ' this unit is found, so an empty or non-numeric one
+                                                                        ' is not right. The matching and choice branches
                                                                         ' below set it True for a wrong mark.
-                                                                        bScored = False
+                                                                        bScored = Not IsNumeric(sLocation)
                                                                         Exit For
                                                                     End If
                                                                 Next
@@ -695,8 +696,8 @@ Partial Public Module ReportingMethods
                                                             iCorrectFieldCounter = iCorrectFieldCounter + 1
                                                         Next
                                                 End Select
-                                                ' bScored stays True when no answer was found, and
-                                                ' is set True by every red cross in the matching
+                                                ' bScored stays True when no numeric answer was
+                                                ' found, and is set True by every red cross in the matching
                                                 ' and choice branches, by a "-" answer
                                                 ' from an attendee, and by the fill-in branch,
                                                 ' which counts its own point. If it is still False

@@ -308,8 +308,7 @@ Partial Public Module ReportingMethods
                     y = 0
                     ' For each column, the data below the header is copied and read back as text.
                     ' A column with no text is hidden, and any other column is autofitted. Columns
-                    ' 1 to 21 are handled by letter. After that, only column y2 is handled, and x
-                    ' and y build its letter name.
+                    ' 1 to 21 are handled by letter. After that, x and y build the letter name.
                     For ColValue = 1 To y2 + 1
                         If ColValue <= 21 Then
                             NewLine = Mid("ABCDEFGHIJKLMNOPQRSTUVWXYZ", ColValue, 1)
@@ -324,7 +323,7 @@ Partial Public Module ReportingMethods
                             NewLine = ""
                             Clipboard.SetDataObject("")
                         End If
-                        If ColValue > 21 And ColValue = y2 Then
+                        If ColValue > 21 Then
                             If y = 0 Then
                                 NewLine = Mid("ABCDEFGHIJKLMNOPQRSTUVWXYZ", x, 1)
                             Else

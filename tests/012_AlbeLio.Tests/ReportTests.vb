@@ -29,7 +29,7 @@ Public Class ReportTests
     <InlineData("nResGrp", "|3.) Venus", "|Team B = 100%" & vbLf & vbLf & vbLf & vbLf & "2.)  Year?")>
     <InlineData("nOAllStds", "Math.1 = 75%", "Geo.1 = 50%", "|Keywords: Paris;paris||||||50%|2")>
     <InlineData("nIndStds", " Bo Ng" & vbLf & vbLf & "|Math.1 = 50%", "|Geo.1 = 100%" & vbLf & "|3.)  Capital of France? (fill in the blank)" & vbLf & "ü|Response: Paris", "|Geo.1 = 0%" & vbLf & "|3.)  Capital of France? (fill in the blank)" & vbLf & "û|Response: Rome")>
-    <InlineData("nGrpStds", "Math.1" & vbLf & vbLf & "|Team A = ", "|Team B = 100%", "|Second = 75%", "Geo.1", "|Team B = 0%")>
+    <InlineData("nGrpStds", "Math.1" & vbLf & vbLf & "|Team A = 100%", "|Team B = 100%", "|Second = 75%", "Geo.1", "|Team B = 0%")>
     <InlineData("nIndScor", "5||88.89%|||33.33%||-55.56%", "3||Rome i|||Paris;paris||66.67%")>
     <InlineData("nAttend", "Room1|2|Bo|Ng|ü", "Room1|3|Cy|Oz" & vbLf & "Room2|1|Di|Po|ü")>
     Public Sub EachReport_ShowsWhatItComputesFromTheSession(ByVal sTag As String, ParamArray expected() As String)
@@ -126,14 +126,38 @@ Public Class ReportTests
                  End Sub)
     End Sub
 
-    ''' <summary>Individual Standards: a question that the location's response leaves without an answer for the participant is not right.</summary>
-    <Fact>
-    Public Sub IndividualStandards_AQuestionWithoutAnAnswerIsNotRight()
+    ''' <summary>Individual Standards: a question that the location's response leaves without an answer for the participant, or with an empty one, is not right.</summary>
+    <Theory>
+    <InlineData("<response location=""Room2"" start=""2"" end=""2"">Room2,2,2,2;")>
+    <InlineData("<response location=""Room2"" start=""1"" end=""1"">Room2,1,1,;")>
+    Public Sub IndividualStandards_AQuestionWithoutAnAnswerIsNotRight(ByVal sResponse As String)
         Dim sData As String = Path.Combine(Path.GetTempPath(), "draleza-unanswered.xml")
-        File.WriteAllText(sData, File.ReadAllText(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Data", "Reports.xml")).Replace("<response location=""Room2"" start=""1"" end=""1"">Room2,1,1,2;", "<response location=""Room2"" start=""2"" end=""2"">Room2,2,2,2;"))
+        File.WriteAllText(sData, File.ReadAllText(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Data", "Reports.xml")).Replace("<response location=""Room2"" start=""1"" end=""1"">Room2,1,1,2;", sResponse))
         WithMain(Sub(f)
-                     ' Di answered the first Math.1 question right and has no answer for the second.
+                     ' Di answered the first Math.1 question right and gave no answer to the second.
                      Assert.Contains(" Di Po" & vbLf & vbLf & "|Math.1 = 50%", String.Join(vbLf, Content(Assert.Single(Generate(f, sData, "nIndStds")))))
+                 End Sub)
+    End Sub
+
+    ''' <summary>Participant Results: every column past the twenty-first is fitted to its answers too.</summary>
+    <Fact>
+    Public Sub PartResults_FitsTheColumnsPastTheTwentyFirst()
+        Dim doc As New Xml.XmlDocument()
+        doc.Load(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Data", "Reports.xml"))
+        Dim oQ5 As Xml.XmlElement = CType(doc.SelectSingleNode("//question[@id='Q5']"), Xml.XmlElement)
+        For i As Integer = 6 To 14
+            Dim oCopy As Xml.XmlElement = CType(oQ5.ParentNode.AppendChild(oQ5.CloneNode(True)), Xml.XmlElement)
+            oCopy.SetAttribute("id", "Q" & i) : oCopy.SetAttribute("order", CStr(i)) : oCopy.SetAttribute("slideid", "S" & i)
+        Next
+        CType(oQ5.ParentNode, Xml.XmlElement).SetAttribute("count", "14")
+        Dim sData As String = Path.Combine(Path.GetTempPath(), "draleza-wide.xml")
+        doc.Save(sData)
+        WithMain(Sub(f)
+                     Using fs As New FileStream(Assert.Single(Generate(f, sData, "nPartRes")), FileMode.Open, FileAccess.Read)
+                         Dim ws = New HSSFWorkbook(fs).GetSheetAt(0)
+                         ' Columns 22 and 23 are fitted to the titles of questions 13 and 14.
+                         Assert.Equal({20, 20}, Enumerable.Range(21, 2).Select(Function(c) ws.GetColumnWidth(c) \ 256))
+                     End Using
                  End Sub)
     End Sub
 End Class

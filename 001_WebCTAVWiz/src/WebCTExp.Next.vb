@@ -761,12 +761,12 @@ Partial Public Class WebCTExp
                     mm.format = "PLAIN_TEXT"
                     mm.learningContextId = GrID
                     stdInfos = New PersonData
-                    stdData = mms.getMembers(session, GrID)
                     ' One single-element target array and one MailMessage are reused. Only the
                     ' content and recipient change per student, so each message goes to one
                     ' student alone.
                     ReDim mt(0)
                     Try
+                        stdData = mms.getMembers(session, GrID)
                         Dim ptr, btr As Integer
                         ' When no member matches, the For loop leaves btr equal to stdData.Length,
                         ' so the check below skips that student. A student with no matching

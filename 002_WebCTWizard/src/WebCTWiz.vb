@@ -587,9 +587,9 @@ Public Class WebCTWiz
                             MsgBox(Language.DISPLAYTEXT.Item("wctwiz-MsgSelOneUploadItem"), MsgBoxStyle.Information, "DraleZa")
                         Else
                             UploadClass = classList.CheckedItems(0).Text
+                            summaryStatus = wctEx.UploadList(list, UploadClass)
+                            If summaryStatus.StartsWith("@&%") Then Throw New Exception(Language.DISPLAYTEXT.Item(summaryStatus.Substring(3)))
                         End If
-                        summaryStatus = wctEx.UploadList(list, UploadClass)
-                        If summaryStatus.StartsWith("@&%") Then Throw New Exception(Language.DISPLAYTEXT.Item(summaryStatus.Substring(3)))
                         Me.Cursor = Cursors.Default
                     Else
                         MsgBox(Language.DISPLAYTEXT.Item("wctwiz-MsgSelFileUpload"), MsgBoxStyle.Information, "DraleZa")

@@ -188,9 +188,14 @@ Public Class TPPartInfoDialog
             ' fetched.
             oList.XmlResolver = Nothing
             oList.Load(Path)
-        Catch
-            ' If the file cannot be read or parsed, the method returns with the grid emptied and
-            ' still hidden. The menus and the saved flag are left as they were.
+        Catch ex As Exception
+            ' If the file cannot be read or parsed, the user is told and the method returns with
+            ' the grid emptied and still hidden. The menus that need a list are turned off, so
+            ' the empty grid cannot be saved over the file; the saved flag is left as it was.
+            MessageBox.Show(ex.Message)
+            MnuImport.Enabled = False
+            MnuEdit.Enabled = False
+            mnuSave.Enabled = False
             oHeadersCountHash = Nothing
             oGrpCol = Nothing
             oList = Nothing
@@ -1196,7 +1201,7 @@ Public Class TPPartInfoDialog
             PLGridView.EndEdit()
         End If
 
-        If (CheckDupIDs(True)) Then
+        If (CheckDupIDs(True)) OrElse CheckValidVoteWeight(True) Then
             saveFileDialog1 = Nothing
             Return
         End If

@@ -97,7 +97,20 @@ Public Class WebCTAVWizTests
 
     <Fact>
     Public Sub EmailReports_SendsEachStudentTheirOwnReport()
-        Export(Sub(w) w.chkReports.Checked = True)
+        Dim sMailError As String = Nothing
+        Export(Sub(w)
+                   w.chkReports.Checked = True
+                   ' While the section's members cannot be fetched, the step says so and stays.
+                   Dim sData As String = File.ReadAllText(CourseData)
+                   Dim doc As Xml.XmlDocument = LoadXml(CourseData)
+                   Dim oRole As Xml.XmlNode = doc.SelectSingleNode("//user[@id='dana']/role[@course='BIO101']")
+                   oRole.ParentNode.RemoveChild(oRole)
+                   doc.Save(CourseData)
+                   w.btnNext.PerformClick()
+                   sMailError = If(w.lblWarning4.Visible, w.lblWarning4.Text, "")
+                   File.WriteAllText(CourseData, sData)
+               End Sub)
+        Assert.Equal(CStr(WebCTAVWiz.Language.DISPLAYTEXT("WebCTExp-ErrOutgoingMail")), sMailError)
         Dim lMails As List(Of Xml.XmlElement) = LoadXml(CourseData).SelectNodes("//mail[@delivered='true']").Cast(Of Xml.XmlElement).ToList()
         Assert.Equal({"bob", "ann", "sam"}, lMails.Select(Function(m) m.GetAttribute("to")))
         Assert.All(lMails, Sub(m) Assert.Equal("2001", m.GetAttribute("context")))

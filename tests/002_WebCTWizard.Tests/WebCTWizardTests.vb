@@ -87,8 +87,10 @@ Public Class WebCTWizardTests
         Dim w As New WebCT_Wizard.WebCTWiz()
         Run(w, w.RadioButton3, Sub()
                                    w.btnNext.PerformClick()
-                                   w.classList.Items.Cast(Of ListViewItem).First(Function(i) i.Text = "BIO101").Checked = True
                                    w.txtFN.Text = sFile
+                                   ' With no class checked the wizard says so, uploads nothing and stays open.
+                                   Assert.Single(Answering(Sub() w.btnNext.PerformClick(), "OK", "OK", "Cancel"))
+                                   w.classList.Items.Cast(Of ListViewItem).First(Function(i) i.Text = "BIO101").Checked = True
                                    w.btnNext.PerformClick()
                                End Sub)
         Assert.Equal("sam=0A1B2C;ann=0FFF01;bob=0FFF03", Values("KeyPadID"))

@@ -220,40 +220,51 @@ Public Class ParticipantListTests
         Return sText
     End Function
 
-    ''' <summary>Open keeps an edited list through a cancelled file dialog and offers to save it before another list is opened.</summary>
+    ''' <summary>
+    ''' Open keeps an edited list through a cancelled file dialog and offers to save it before another
+    ''' list is opened; a list that cannot be read is reported, and the emptied grid cannot be saved.
+    ''' </summary>
     <Fact>
-    Public Sub Dialog_OpenAnotherList_OffersToSaveTheEdits()
+    Public Sub Dialog_OpenAnotherList_OffersToSaveTheEdits_AndReportsAnUnreadableOne()
         Dim sFile As String = ListCopy()
         Dim sOther As String = ListCopy()
+        Dim sBad As String = Path.Combine(Path.GetTempPath(), "plist-bad.tpp")
+        File.WriteAllText(sBad, "not a list")
         Dim lSeen As New List(Of String)
         Dim iStage As Integer = 0
+        Dim bSaveOn As Boolean = True
         Driving(Sub() Call New TPPartInfoDialog().ShowPartInfoDialog(sFile),
                 Sub(f)
                     Dim sMessage As String = AnswerMessage(f)
                     If sMessage IsNot Nothing Then lSeen.Add(sMessage) : Return
                     Dim oCombo As ComboBox = AllControls(f).OfType(Of ComboBox).FirstOrDefault(Function(c) c.Name = "fileNameComboBox" OrElse c.DropDownStyle = ComboBoxStyle.DropDown)
                     If oCombo IsNot Nothing Then
-                        ' The first file dialog is cancelled, the second opens the other list.
+                        ' The first file dialog is cancelled, the second opens the other list, the third the unreadable one.
                         If iStage = 2 Then oCombo.Text = sOther
-                        Dim oButton As Button = AllControls(f).OfType(Of Button).First(Function(b) b.Text.Replace("&", "") = If(iStage = 2, "Open", "Cancel"))
+                        If iStage = 4 Then oCombo.Text = sBad
+                        Dim oButton As Button = AllControls(f).OfType(Of Button).First(Function(b) b.Text.Replace("&", "") = If(iStage = 1, "Cancel", "Open"))
                         f.BeginInvoke(New Action(Sub() oButton.PerformClick()))
                         Return
                     End If
                     If Not TypeOf f Is TPPartInfoDialog OrElse Application.OpenForms.Count > 1 Then Return
                     Dim d As TPPartInfoDialog = CType(f, TPPartInfoDialog)
-                    If d.PLGridView.Rows.Count < 2 Then Return
+                    ' Stage 4 waits for the grid that the unreadable list leaves empty.
+                    If (d.PLGridView.Rows.Count < 2) <> (iStage = 4) Then Return
                     Select Case iStage
                         Case 0
                             d.PLGridView("fld-Device ID", 1).Value = "AB14"
                             d.BeginInvoke(New Action(Sub() d.mnuOpen.PerformClick()))
-                        Case 1
+                        Case 1, 3
                             d.BeginInvoke(New Action(Sub() d.mnuOpen.PerformClick()))
-                        Case 3
+                        Case 4
+                            bSaveOn = d.mnuSave.Enabled
                             d.BeginInvoke(New Action(Sub() d.mnuReturn.PerformClick()))
                     End Select
                     iStage += 1
                 End Sub)
-        Assert.Contains(Language.DISPLAYTEXT("InfoDlg-MsgSaveChanges"), Assert.Single(lSeen))
+        Assert.Equal(2, lSeen.Count)
+        Assert.Contains(Language.DISPLAYTEXT("InfoDlg-MsgSaveChanges"), lSeen(0))
+        Assert.False(bSaveOn)
     End Sub
 
     ''' <summary>
@@ -269,6 +280,12 @@ Public Class ParticipantListTests
                 Sub(f)
                     Dim sMessage As String = AnswerMessage(f)
                     If sMessage IsNot Nothing Then lSeen.Add(sMessage) : Return
+                    If AllControls(f).OfType(Of ComboBox).Any(Function(c) c.Name = "fileNameComboBox" OrElse c.DropDownStyle = ComboBoxStyle.DropDown) Then
+                        lSeen.Add("file dialog")
+                        Dim oCancel As Button = AllControls(f).OfType(Of Button).First(Function(b) b.Text.Replace("&", "") = "Cancel")
+                        f.BeginInvoke(New Action(Sub() oCancel.PerformClick()))
+                        Return
+                    End If
                     If Not TypeOf f Is TPPartInfoDialog OrElse Application.OpenForms.Count > 1 Then Return
                     Dim d As TPPartInfoDialog = CType(f, TPPartInfoDialog)
                     If d.PLGridView.Rows.Count < 2 Then Return
@@ -281,17 +298,21 @@ Public Class ParticipantListTests
                             d.PLGridView("fld-Voting Weight", 1).Value = "0"
                             d.BeginInvoke(New Action(Sub() d.mnuSave.PerformClick()))
                         Case 2
+                            d.BeginInvoke(New Action(Sub() d.mnuSaveAs.PerformClick()))
+                        Case 3
                             d.PLGridView("fld-Voting Weight", 1).Value = "3"
                             d.BeginInvoke(New Action(Sub() d.mnuSave.PerformClick()))
-                        Case 3
+                        Case 4
                             d.BeginInvoke(New Action(Sub() d.btnDone.PerformClick()))
                     End Select
                     iStage += 1
                 End Sub)
-        Assert.Equal(3, lSeen.Count)
+        Assert.Equal(4, lSeen.Count)
         Assert.Contains(Language.DISPLAYTEXT("InfoDlg-DupsFound1"), lSeen(0))
+        ' Save and Save As both refuse the bad weight.
         Assert.Contains(Language.DISPLAYTEXT("InfoDlg-InvalWeight1"), lSeen(1))
-        Assert.Contains(Language.DISPLAYTEXT("InfoDlg-Saved"), lSeen(2))
+        Assert.Contains(Language.DISPLAYTEXT("InfoDlg-InvalWeight1"), lSeen(2))
+        Assert.Contains(Language.DISPLAYTEXT("InfoDlg-Saved"), lSeen(3))
         Dim doc As XmlDocument = LoadXml(sFile)
         Assert.Equal("7", CType(doc.SelectSingleNode("//headeritems"), XmlElement).GetAttribute("count"))
         Dim oJones As XmlElement = CType(doc.SelectSingleNode("//participant[@unitid='2']"), XmlElement)

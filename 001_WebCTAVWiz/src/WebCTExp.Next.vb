@@ -222,7 +222,7 @@ Partial Public Class WebCTExp
                 Try
                     ' plists has one row per checked section. Column 0 holds the section name and
                     ' column 1 holds that section's student array.
-                    ReDim Preserve plists(lstSections.CheckedIndices.Count - 1, 1)
+                    ReDim plists(lstSections.CheckedIndices.Count - 1, 1)
                     ' r walks GIDs, not the checked list, so r must match the item index in
                     ' lstSections.
                     For r = 0 To GIDs.Length - 1 Step 1
@@ -232,6 +232,7 @@ Partial Public Class WebCTExp
                             membs = gms.getMemberDescriptions(session, sIDs)
 
                             'Get the students' information from WebCT
+                            ReDim students(-1)
                             For s = 0 To membs.Length - 1 Step 1
                                 ReDim Preserve students(s)
                                 'Create a new student with their info
@@ -473,6 +474,9 @@ Partial Public Class WebCTExp
                             Dim success As Boolean = zip.UnlockComponent("CHILKAT_UNLOCK_CODE")
                             ' The archive is extracted into TempSession before BreakdownData runs,
                             ' just as the current-session branch copies TPSession.xml there first.
+                            ' An earlier pick's TPSession.xml goes first, so an archive that cannot
+                            ' be opened or extracted ends in BreakdownData's retrieval error.
+                            File.Delete(TempSession & "\TPSession.xml")
                             success = zip.OpenZip(n2 & SessionView.SelectedItems(0).Text)
                             success = zip.Extract(TempSession)
                             PBar.Value = 1
@@ -496,6 +500,7 @@ Partial Public Class WebCTExp
                             Dim saStr As New Chilkat.StringArray()
                             'unlock the ChilkatZip
                             Dim success As Boolean = zip.UnlockComponent("CHILKAT_UNLOCK_CODE")
+                            File.Delete(TempSession & "\TPSession.xml")
                             success = zip.OpenZip(n2 & BackupView.SelectedItems(0).Text)
                             success = zip.Extract(TempSession)
                             PBar.Value = 1

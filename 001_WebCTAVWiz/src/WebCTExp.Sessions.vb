@@ -534,6 +534,7 @@ Partial Public Class WebCTExp
                 xmlLastQuestions.Load(TempSession & "\TPSession.xml")
             Catch ex As Exception
                 MessageBox.Show(ex.ToString)
+                xmlLastQuestions = Nothing
 
             End Try
 

@@ -385,7 +385,9 @@ Public Class WebCTWiz
                     Dim listing As New Chilkat.StringArray
                     unzip.UnlockComponent("CHILKAT_UNLOCK_CODE")
                     ' The session file is a zip. Its contents go to TempSession, where
-                    ' BreakdownData reads TPSession.xml.
+                    ' BreakdownData reads TPSession.xml. An earlier TPSession.xml goes first, so a
+                    ' zip that cannot be opened or extracted is not read as the earlier session.
+                    If File.Exists(TempSession & "\TPSession.xml") Then File.Delete(TempSession & "\TPSession.xml")
                     unzip.OpenZip(sess.FileName)
 
                     unzip.Extract(TempSession)
@@ -424,7 +426,7 @@ Public Class WebCTWiz
 
             ' A reply starting with "@&%" is a failure. The rest of it is a language key for the
             ' error text shown in Label11.
-            If Not loginReturn.Substring(0, 3).Equals("@&%") Then
+            If Not loginReturn.StartsWith("@&%") Then
                 Try
                     Dim tempClass As String
                     ' On success the reply is class names, each ended by ";". A name without a
@@ -467,7 +469,7 @@ Public Class WebCTWiz
                     If classList.CheckedItems.Count > 0 Then
                         ' One row per checked class: column 0 holds the class name and column 1
                         ' holds what ImportData returns. ShowWizard hands this array back.
-                        ReDim Preserve outText(classList.CheckedItems.Count - 1, 1)
+                        ReDim outText(classList.CheckedItems.Count - 1, 1)
                         For nxt As Integer = 0 To classList.CheckedItems.Count - 1
                             outText(nxt, 0) = classList.CheckedItems(nxt).Text
                             outText(nxt, 1) = wct.ImportData(classList.CheckedItems(nxt).Text)
@@ -792,6 +794,7 @@ Public Class WebCTWiz
                 XMLDoc.Load(TempSession & "\TPSession.xml")
             Catch ex As Exception
                 MessageBox.Show(ex.ToString)
+                XMLDoc = Nothing
             End Try
 
             If Not XMLDoc Is Nothing Then

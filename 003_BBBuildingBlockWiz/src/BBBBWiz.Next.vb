@@ -559,6 +559,9 @@ Partial Public Class BBBBWiz
                             Dim sZipLibrary As New Zip
                             Dim sArray As New StringArray
                             sZipLibrary.UnlockComponent("CHILKAT-ZIP-UNLOCK-CODE")
+                            ' An earlier pick's TPSession.xml goes first, so an archive that cannot
+                            ' be opened or extracted ends in BreakdownData's retrieval error.
+                            File.Delete(TempSession & "\TPSession.xml")
                             sZipLibrary.OpenZip(testS & SessionView.SelectedItems(0).Text)
                             sZipLibrary.Extract(TempSession)
                             PBar.Value = 1
@@ -580,6 +583,7 @@ Partial Public Class BBBBWiz
                             Dim sZipLibrary As New Zip
                             Dim sArray As New StringArray
                             sZipLibrary.UnlockComponent("CHILKAT-ZIP-UNLOCK-CODE")
+                            File.Delete(TempSession & "\TPSession.xml")
                             sZipLibrary.OpenZip(testS & BackupView.SelectedItems(0).Text)
                             sZipLibrary.Extract(TempSession)
                             PBar.Value = 1
@@ -782,7 +786,17 @@ Partial Public Class BBBBWiz
                         End If
                     Else
                         strStudentsToExport += "</BB_Users>" & vbCrLf & "</DraleZa_BB>"
-                        Dim dRet As String = bbtp.exportGrades(strStudentsToExport)
+                        Try
+                            Dim dRet As String = bbtp.exportGrades(strStudentsToExport)
+                        Catch ex As Exception
+                            lblWarning4.Text = Language.DISPLAYTEXT("WebCTExp-ErrUpload")
+                            lblWarning4.Visible = True
+                            PBar.Visible = False
+                            Cursor.Current = Cursors.Default
+                            btnBack.Enabled = True
+                            btnNext.Enabled = True
+                            Exit Sub
+                        End Try
 
                     End If
                     PBar.Visible = False

@@ -527,6 +527,7 @@ Partial Public Class BBBBWiz
                 x.Load(TempSession & "\" & "TPSession.xml")
             Catch excp As Exception
                 MessageBox.Show(excp.ToString())
+                x = Nothing
             End Try
             PBar.Value = PBar.Value + 1
             If Not x Is Nothing Then

@@ -35,7 +35,8 @@ Public Class WebCTAVWizTests
         For Each f As String In sFiles
             If File.Exists(f) Then File.Delete(f)
         Next
-        Dim sRefused As String = Nothing, sNoneChecked As String = Nothing
+        Dim sRefused As String = Nothing, sNoneChecked As String = Nothing, sFailed As String = Nothing
+        Dim doc As Xml.XmlDocument = LoadXml(CourseData)
         Dim w As New WebCTAVWiz.WebCTExp()
         WhenShown(w, AddressOf w.showWizard, Sub()
                                                  w.rdImp.Checked = True
@@ -49,23 +50,35 @@ Public Class WebCTAVWizTests
                                                  w.btnDSelAll.PerformClick()
                                                  w.btnNext.PerformClick()
                                                  sNoneChecked = If(w.lblWarning5.Visible, w.lblWarning5.Text, "")
+                                                 ' CHEM1's section alone fails while the designer has lost it; by the
+                                                 ' retry with both sections it is back, with no members.
+                                                 Dim oRole As Xml.XmlNode = doc.SelectSingleNode("//user[@id='dana']/role[@course='CHEM1']")
+                                                 oRole.ParentNode.RemoveChild(oRole)
+                                                 doc.Save(CourseData)
+                                                 w.lstSections.SetItemChecked(1, True)
+                                                 w.btnNext.PerformClick()
+                                                 sFailed = If(w.lblWarning5.Visible, w.lblWarning5.Text, "")
+                                                 doc.SelectSingleNode("//user[@id='dana']").AppendChild(oRole)
+                                                 doc.SelectSingleNode("//course[@id='CHEM1']").RemoveChild(doc.SelectSingleNode("//member[@id='cy']"))
+                                                 doc.Save(CourseData)
                                                  w.btnSelAll.PerformClick()
                                                  Answering(Sub() w.btnNext.PerformClick(), sFiles(0), sFiles(1), "OK")
                                              End Sub)
         Assert.Equal(CStr(WebCTAVWiz.Language.DISPLAYTEXT("WebCTExp-LoginError")), sRefused)
         Assert.Equal(CStr(WebCTAVWiz.Language.DISPLAYTEXT("WebCTExp-MustCheckSectionImp")), sNoneChecked)
+        Assert.Equal(CStr(WebCTAVWiz.Language.DISPLAYTEXT("WebCTExp-ErrDownload")), sFailed)
         Dim Rows = Function(f As String) String.Join("|", LoadXml(f).SelectNodes("//participant").Cast(Of Xml.XmlElement).Select(Function(p) p.GetAttribute("id") & " " & String.Join(" ", p.ChildNodes.Cast(Of Xml.XmlNode).Select(Function(n) n.InnerText))))
         ' Sam's entry is found by its summary, Ann's by its fixed times; Bob has none.
         Assert.Equal("0A1B2C Stone Sam sam 1001|0B2C3D Able Ann ann 1002| Baker Bob bob 1003", Rows(sFiles(0)))
-        Assert.Equal("0D4E5F Cole Cy cy 1004", Rows(sFiles(1)))
+        Assert.Equal("", Rows(sFiles(1)))
     End Sub
 
     ''' <summary>
     ''' Logs in for an export, picks BIO101's section and a session of Data/TPSession.xml (Bob in
     ''' Room2, listed first; Ann and Sam in Room1, whose responses come first), then runs the last
-    ''' step. Returns the preview rows.
+    ''' step, after the session steps given. Returns the preview rows.
     ''' </summary>
-    Private Function Export(ByVal oLastStep As Action(Of WebCTAVWiz.WebCTExp)) As List(Of String)
+    Private Function Export(ByVal oLastStep As Action(Of WebCTAVWiz.WebCTExp), Optional ByVal oSessionSteps As Action(Of WebCTAVWiz.WebCTExp) = Nothing) As List(Of String)
         MakeSession(Path.Combine(MyDocs, "Sessions", "quiz.tpz"))
         Dim lPreview As New List(Of String)
         Dim w As New WebCTAVWiz.WebCTExp()
@@ -74,6 +87,7 @@ Public Class WebCTAVWizTests
                                                  LogIn(w, "secret")
                                                  w.lstCourses.SelectedIndex = w.lstCourses.Items.IndexOf("BIO101 Section A")
                                                  w.btnNext.PerformClick()
+                                                 If oSessionSteps IsNot Nothing Then oSessionSteps(w)
                                                  w.SessionView.Items.Cast(Of ListViewItem).First(Function(i) i.Text = "quiz.tpz").Selected = True
                                                  w.btnNext.PerformClick()
                                                  lPreview.AddRange(w.lstPreview.Items.Cast(Of ListViewItem).Select(Function(i) String.Join(" ", i.SubItems.Cast(Of ListViewItem.ListViewSubItem).Select(Function(x) x.Text))))
@@ -83,11 +97,28 @@ Public Class WebCTAVWizTests
         Return lPreview
     End Function
 
+    ''' <summary>
+    ''' A session whose XML is corrupt gives no data; one that is no archive at all is not read as
+    ''' the session picked before it.
+    ''' </summary>
     <Fact>
     Public Sub ExportScores_WritesANewGradebookColumn_WithEachScoredStudent()
+        Dim sCorrupt As String = Path.Combine(Path.GetTempPath(), "corrupt.xml")
+        File.WriteAllText(sCorrupt, "<session><questions>")
+        MakeSession(Path.Combine(MyDocs, "Sessions", "corrupt.tpz"), sCorrupt)
+        File.WriteAllText(Path.Combine(MyDocs, "Sessions", "broken.tpz"), "")
+        Dim lWarnings As New List(Of String)
         Dim lPreview As List(Of String) = Export(Sub(w)
                                                      w.chkAddGrade.Checked = True : w.txtCol.Text = "Quiz 1" : w.txtMax.Text = "15"
-                                                 End Sub)
+                                                 End Sub, Sub(w)
+                                                              For Each sName As String In {"corrupt.tpz", "broken.tpz"}
+                                                                  w.SessionView.Items.Cast(Of ListViewItem).First(Function(i) i.Text = sName).Selected = True
+                                                                  Answering(Sub() w.btnNext.PerformClick(), "OK")
+                                                                  lWarnings.Add(If(w.lblWarning3.Visible, w.lblWarning3.Text, ""))
+                                                                  w.SessionView.SelectedItems(0).Selected = False
+                                                              Next
+                                                          End Sub)
+        Assert.Equal({"WebCTExp-NoData", "WebCTExp-ErrRetrievingSess"}.Select(Function(k) CStr(WebCTAVWiz.Language.DISPLAYTEXT(k))), lWarnings)
         Assert.Equal({"bob Baker, Bob 0", "ann Able, Ann 15", "sam Stone, Sam -"}, lPreview)
         Dim oCourse As Xml.XmlNode = LoadXml(CourseData).SelectSingleNode("//course[@id='BIO101']")
         Dim oColumn As Xml.XmlElement = CType(oCourse.SelectSingleNode("column[@label='Quiz 1']"), Xml.XmlElement)

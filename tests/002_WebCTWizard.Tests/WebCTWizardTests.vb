@@ -35,15 +35,26 @@ Public Class WebCTWizardTests
         Return sResult
     End Function
 
+    ''' <summary>A first import of CHEM1 alone fails while the course is gone and is retried with both classes.</summary>
     <Fact>
     Public Sub Import_ReturnsOneRosterPerCheckedClass()
+        Dim sData As String = File.ReadAllText(CourseData)
+        Dim doc As Xml.XmlDocument = LoadXml(CourseData)
+        doc.DocumentElement.RemoveChild(doc.SelectSingleNode("//course[@id='CHEM1']"))
+        doc.Save(CourseData)
         Dim w As New WebCT_Wizard.WebCTWiz()
         Dim sRows(,) As String = Run(w, w.RadioButton1, Sub()
+                                                           w.btnNext.PerformClick()
+                                                           w.classList.Items.Cast(Of ListViewItem).First(Function(i) i.Text = "CHEM1").Checked = True
+                                                           Answering(Sub() w.btnNext.PerformClick(), "OK", "Retry")
+                                                           File.WriteAllText(CourseData, sData)
+                                                           w.btnNext.PerformClick()
+                                                           FillLogIn(w)
                                                            w.btnNext.PerformClick()
                                                            For Each i As ListViewItem In w.classList.Items
                                                                i.Checked = True
                                                            Next
-                                                           w.btnNext.PerformClick()
+                                                           Answering(Sub() w.btnNext.PerformClick(), "OK", "Cancel")
                                                        End Sub)
         Assert.Equal({"BIO101", "Stone,Sam,0A1B2C,Able,Ann,0B2C3D,Baker,Bob,0C3D4E,", "CHEM1", "Cole,Cy,0D4E5F,"}, sRows.Cast(Of String))
     End Sub
@@ -55,15 +66,18 @@ Public Class WebCTWizardTests
     End Function
 
     ''' <summary>
-    ''' Grade export: a first try with no maximum value fails and is retried with another session;
-    ''' the new column holds the scored students of that session only.
+    ''' Grade export: a first try, with a session whose XML is corrupt and no maximum value, fails
+    ''' and is retried with another session; the new column holds the scored students of that
+    ''' session only.
     ''' </summary>
     <Fact>
     Public Sub ExportGrades_WritesANewColumnWithTheScoredStudents()
-        Dim sZips() As String = {MakeSession(Path.Combine(Path.GetTempPath(), "webct-quiz.tpz")), MakeSession(Path.Combine(Path.GetTempPath(), "webct-makeup.tpz"), "Makeup.xml")}
+        Dim sCorrupt As String = Path.Combine(Path.GetTempPath(), "webct-corrupt.xml")
+        File.WriteAllText(sCorrupt, "<session><questions>")
+        Dim sZips() As String = {MakeSession(Path.Combine(Path.GetTempPath(), "webct-quiz.tpz"), sCorrupt), MakeSession(Path.Combine(Path.GetTempPath(), "webct-makeup.tpz"), "Makeup.xml")}
         Dim w As New WebCT_Wizard.WebCTWiz()
         Run(w, w.RadioButton2, Sub()
-                                   Answering(Sub() w.btnNext.PerformClick(), sZips(0))
+                                   Answering(Sub() w.btnNext.PerformClick(), sZips(0), "OK")
                                    ' With no class checked the wizard says so, exports nothing and stays open.
                                    Assert.Single(Answering(Sub() w.btnNext.PerformClick(), "OK", "OK", "Cancel"))
                                    w.classList.Items.Cast(Of ListViewItem).First(Function(i) i.Text = "BIO101").Checked = True
@@ -78,6 +92,23 @@ Public Class WebCTWizardTests
                                End Sub)
         ' Sam answered both right in the makeup session (100 a correct choice); Ann and Bob gave no answer there and are left out.
         Assert.Equal("sam=200", Values("Quiz 1"))
+    End Sub
+
+    ''' <summary>A designer of one class only, with a one-letter id, gets it listed at the login.</summary>
+    <Fact>
+    Public Sub LogIn_ListsTheDesignersClasses_AOneLetterOneToo()
+        Dim doc As Xml.XmlDocument = LoadXml(CourseData)
+        CType(doc.SelectSingleNode("//user[@id='dana']/role[@course='BIO101']"), Xml.XmlElement).SetAttribute("label", "STUDENT")
+        CType(doc.SelectSingleNode("//user[@id='dana']/role[@course='CHEM1']"), Xml.XmlElement).SetAttribute("course", "C")
+        doc.Save(CourseData)
+        Dim sClasses As String = Nothing
+        Dim w As New WebCT_Wizard.WebCTWiz()
+        Run(w, w.RadioButton1, Sub()
+                                   w.btnNext.PerformClick()
+                                   sClasses = String.Join(";", w.classList.Items.Cast(Of ListViewItem).Select(Function(i) i.Text))
+                                   w.Close()
+                               End Sub)
+        Assert.Equal("C", sClasses)
     End Sub
 
     <Fact>

@@ -164,24 +164,48 @@ Public Class BuildingBlockTests
         OnUi(Sub() Assert.Equal(m_sServer, New BBBuildingBlockWiz.BBBBWiz(False).server.Text))
     End Sub
 
+    ''' <summary>
+    ''' A session whose XML is corrupt gives no data, and one that is no archive at all is not read
+    ''' as the session picked before it. A first Finish fails on the server (its export folder
+    ''' cannot be made) and says so; the second one sends.
+    ''' </summary>
     <Fact>
     Public Sub ExportGrades_SendsEachStudentsScoreAndReport_WithNamesIntact()
         Dim sSessions As String = Path.Combine(MyDocs, "Sessions")
         MakeSession(Path.Combine(sSessions, "quiz.tpz"))
+        Dim sCorrupt As String = Path.Combine(Path.GetTempPath(), "bb-corrupt.xml")
+        File.WriteAllText(sCorrupt, "<session><questions>")
+        MakeSession(Path.Combine(sSessions, "corrupt.tpz"), sCorrupt)
+        File.WriteAllText(Path.Combine(sSessions, "broken.tpz"), "")
+        Dim lWarnings As New List(Of String)
         Dim w As New BBBuildingBlockWiz.BBBBWiz(False)
         Dim lPreview As New List(Of String)
+        Dim sFailed As String = Nothing
         Run(w, Sub()
                    w.rdExp.Checked = True
                    LogIn(w, "secret")
                    w.lstCourses.SelectedIndex = w.lstCourses.Items.IndexOf("Algebra")
                    w.btnNext.PerformClick()
+                   For Each sName As String In {"corrupt.tpz", "broken.tpz"}
+                       w.SessionView.Items.Cast(Of ListViewItem).First(Function(i) i.Text = sName).Selected = True
+                       Answering(Sub() w.btnNext.PerformClick(), "OK")
+                       lWarnings.Add(If(w.lblWarning3.Visible, w.lblWarning3.Text, ""))
+                       w.SessionView.SelectedItems(0).Selected = False
+                   Next
                    w.SessionView.Items.Cast(Of ListViewItem).First(Function(i) i.Text = "quiz.tpz").Selected = True
                    w.btnNext.PerformClick()
                    lPreview.AddRange(AllControls(w.pnlPreview).OfType(Of ListView).SelectMany(Function(v) v.Items.Cast(Of ListViewItem)).Select(Function(i) String.Join(" ", i.SubItems.Cast(Of ListViewItem.ListViewSubItem).Select(Function(x) x.Text))))
                    w.chkAddGrade.Checked = True : w.txtCol.Text = "Quiz 1" : w.txtMax.Text = "15"
                    w.chkReports.Checked = True : w.txtYourEmail.Text = "tess.hall@north.example"
+                   If Directory.Exists(m_sExports) Then Directory.Delete(m_sExports, True)
+                   File.WriteAllText(m_sExports, "")
+                   w.btnNext.PerformClick()
+                   sFailed = If(w.lblWarning4.Visible, w.lblWarning4.Text, "")
+                   File.Delete(m_sExports)
                    Answering(Sub() w.btnNext.PerformClick(), "OK")
                End Sub)
+        Assert.Equal({"WebCTExp-NoData", "WebCTExp-ErrRetrievingSess"}.Select(Function(k) CStr(BBBuildingBlockWiz.Language.DISPLAYTEXT(k))), lWarnings)
+        Assert.Equal(CStr(BBBuildingBlockWiz.Language.DISPLAYTEXT("WebCTExp-ErrUpload")), sFailed)
         Dim sFile As String = Directory.GetFiles(m_sExports).Single()
         Dim doc As New Xml.XmlDocument()
         doc.Load(sFile)

@@ -153,8 +153,7 @@ Public Class vPadClientAPI
 
     WriteOnly Property DataToSendB() As Byte()
         Set(ByVal Value As Byte())
-            ' Bytes pass through ASCII decoding, so any byte above 127 is sent as '?'.
-            Call Send(System.Text.Encoding.ASCII.GetString(Value))
+            Call Send(Value)
         End Set
     End Property
 

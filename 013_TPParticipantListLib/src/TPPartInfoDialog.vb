@@ -1326,6 +1326,8 @@ skip_value_cell:
         If (oDataSet.GetDataPresent(System.Type.GetType("System.String"))) Then
             'get the string from the clipboard
             dataInClipboard = CType(oDataSet.GetData(System.Type.GetType("System.String")), String)
+        Else
+            Exit Sub
         End If
 
         'Split the string by row

@@ -367,8 +367,8 @@ Public Class DeviceTests
 
     ''' <summary>
     ''' A pad whose host name does not resolve can still connect to a host after; one that changes
-    ''' its local port while connected connects again; and one whose host ended the connection
-    ''' disconnects quietly.
+    ''' its local port while connected connects again; and one sends the bytes it is given as they
+    ''' are, then disconnects quietly when its host ended the connection.
     ''' </summary>
     <Fact>
     Public Sub VPadClient_ConnectsAfterAFailedLookup_AgainWhenItsLocalPortChanges_AndEndsAfterItsHost()
@@ -387,6 +387,8 @@ Public Class DeviceTests
         oEnded.Connect("127.0.0.1", CType(oPeer.LocalEndpoint, IPEndPoint).Port)
         Using oHost As TcpClient = oPeer.AcceptTcpClient()
             WaitFor(Function() oEnded.Connected)
+            oEnded.DataToSendB = New Byte() {200, 65}
+            Assert.Equal(New Byte() {200, 65}, New BinaryReader(oHost.GetStream()).ReadBytes(2))
             oHost.GetStream().Write(Text.Encoding.ASCII.GetBytes("#?$%Command:Disconnect%$?#"), 0, 26)
             WaitFor(Function() Not oEnded.Connected)
         End Using

@@ -301,6 +301,11 @@ Public Class ParticipantListTests
                             d.BeginInvoke(New Action(Sub() d.mnuSaveAs.PerformClick()))
                         Case 3
                             d.PLGridView("fld-Voting Weight", 1).Value = "3"
+                            ' Paste with an image on the clipboard leaves the selected cell as it is.
+                            Clipboard.SetImage(New Drawing.Bitmap(1, 1))
+                            d.PLGridView.ClearSelection()
+                            d.PLGridView("fld-Shoe", 1).Selected = True
+                            CallPrivate(d, "mnuPaste_Click", d.mnuPaste, EventArgs.Empty)
                             d.BeginInvoke(New Action(Sub() d.mnuSave.PerformClick()))
                         Case 4
                             d.BeginInvoke(New Action(Sub() d.btnDone.PerformClick()))

@@ -102,6 +102,8 @@ Public Class ParticipantListTests
         Dim Locations(0, 2) As String
         Locations(0, 0) = "COM3" : Locations(0, 1) = "1" : Locations(0, 2) = "2"
         Dim iStage As Integer = 0
+        ' While the wizard changes step (its events run meanwhile), it ignores Next.
+        Dim OnHold = Function() CBool(GetType(frmPList).Assembly.GetType("TPParticipantListLib.PListData").GetField("m_bOnHold").GetValue(Nothing))
         Driving(Sub() Call New TPParticipantListWizard().ShowWizard(Locations),
                 Sub(f)
                     If AnswerMessage(f) IsNot Nothing Then Return
@@ -109,7 +111,7 @@ Public Class ParticipantListTests
                         iStage = 2
                     ElseIf TypeOf f Is TPPartInfoDialog Then
                         f.BeginInvoke(New Action(AddressOf f.Close))
-                    ElseIf TypeOf f Is frmPList AndAlso iStage <> 1 AndAlso iStage < 3 AndAlso Application.OpenForms.Count = 1 Then
+                    ElseIf TypeOf f Is frmPList AndAlso iStage <> 1 AndAlso iStage < 3 AndAlso Application.OpenForms.Count = 1 AndAlso Not OnHold() Then
                         Dim w As frmPList = CType(f, frmPList)
                         If iStage = 0 Then
                             w.txtNamePlist.Text = "Class T"
